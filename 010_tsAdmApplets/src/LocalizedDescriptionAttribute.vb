@@ -1,0 +1,35 @@
+Friend NotInheritable Class LocalizedDescriptionAttribute
+    Inherits System.ComponentModel.DescriptionAttribute
+
+    Private _localized As [Boolean]
+    Private Property Localized() As [Boolean]
+        Get
+            Return Me._localized
+        End Get
+        Set(ByVal value As Boolean)
+            Me._localized = value
+        End Set
+    End Property
+
+    Private Shared Function GetLocalizedDescription(ByVal key As String) As String
+        Return LocalizedStrings.GetResourceManager().GetString(StringResolver.GetString(1237676877) & key)
+    End Function
+
+    Public Overrides Function ToString() As String
+        Return Me.Description
+    End Function
+
+    ''' <summary>
+    ''' The first read swaps the stored key for its resource text and caches it. A missing resource
+    ''' leaves Nothing as the description.
+    ''' </summary>
+    Public Overrides ReadOnly Property Description() As String
+        Get
+            If Not Me.Localized Then
+                Me.DescriptionValue = GetLocalizedDescription(Me.DescriptionValue)
+                Me.Localized = True
+            End If
+            Return Me.DescriptionValue
+        End Get
+    End Property
+End Class

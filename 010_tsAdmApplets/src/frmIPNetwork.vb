@@ -1,0 +1,70 @@
+Imports System
+Imports System.Collections.Generic
+Imports QuataRo.Shared.Components
+Imports System.Data.SqlClient
+Imports tsAdmApplets.Obneren.DAL
+
+Partial Public Class frmIPNetwork
+    Public cnString As String
+    Public ProviderID As Integer
+    Private Loaded As Boolean
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler cmdOK.Click, AddressOf cmdOK_Click
+    End Sub
+
+    Private Sub frmIPNetwork_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The caller must replace DataSource with an IPNetwork instance before showing the form,
+        ' or this cast throws.
+        Dim Network As IPNetwork = DirectCast(Me.DataItem.DataSource, IPNetwork)
+
+        Using scn As New SqlConnection(cnString)
+
+            Try
+                scn.Open()
+
+                Dim daCat As New CategoryAccess(scn)
+                Dim cList As List(Of Category) = daCat.GetCategoryTree()
+
+                Me.cmbCategory.DataSource = cList
+                Me.cmbCategory.DisplayMember = "Name"
+
+                ' A stored ID with no match leaves the list's default selection in place.
+                For Each Cat As Category In cList
+                    If Cat.ID = Network.CategoryID Then
+                        Me.cmbCategory.SelectedItem = Cat
+                        Exit For
+                    End If
+                Next
+                daCat = Nothing
+
+
+                Dim daZone As New ZoneRepository(scn)
+                ' Only zones use ProviderID; categories are loaded unfiltered.
+                Dim zList As List(Of Zone) = daZone.GetZones(ProviderID)
+
+                Me.cmbZone.DataSource = zList
+                Me.cmbZone.DisplayMember = "Name"
+
+                For Each Zone As Zone In zList
+                    If Zone.ID = Network.ZoneID Then
+                        Me.cmbZone.SelectedItem = Zone
+                        Exit For
+                    End If
+                Next
+                daZone = Nothing
+            Catch ex As Exception
+                ' Any load error is swallowed, so the dialog still opens with whichever lists were
+                ' filled.
+                Return
+            End Try
+        End Using
+
+    End Sub
+
+    Private Sub ValidateInput(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNetwork.TextChanged, txtDescription.TextChanged, txtMask.TextChanged
+        ' Category and zone play no part in enabling OK.
+        Me.cmdOK.Enabled = (Me.txtNetwork.IsValid() AndAlso Me.txtMask.IsValid() AndAlso Me.txtDescription.TextLength > 0)
+    End Sub
+End Class
