@@ -80,7 +80,7 @@ Public Class InteropUserControl
     Private Sub InteropUserControl_ControlAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs) Handles Me.ControlAdded
         ' Each added child reports its focus loss to ValidationHandler, so the control as a whole
         ' raises Leave and the validation events.
-        Microsoft.InteropFormTools.ActiveXControlHelpers.WireUpHandlers(e.Control, AddressOf Me.ValidationHandler)
+        AxFocusHost.HookFocusEvents(e.Control, AddressOf Me.ValidationHandler)
     End Sub
 
     ''' <summary>
@@ -151,20 +151,20 @@ Public Class InteropUserControl
     Public Property ForegroundColor() As Integer
         Get
             ' Colors cross COM as OLE color integers, converted in both directions by the toolkit.
-            Return Microsoft.InteropFormTools.ActiveXControlHelpers.GetOleColorFromColor(Me.ForeColor)
+            Return AxFocusHost.OleColorFromColor(Me.ForeColor)
         End Get
         Set(ByVal value As Integer)
-            Me.ForeColor = Microsoft.InteropFormTools.ActiveXControlHelpers.GetColorFromOleColor(value)
+            Me.ForeColor = AxFocusHost.ColorFromOleColor(value)
         End Set
     End Property
 
     ''' <summary>Used for garvoRio Interop User Control only</summary>
     Public Property BackgroundColor() As Integer
         Get
-            Return Microsoft.InteropFormTools.ActiveXControlHelpers.GetOleColorFromColor(Me.BackColor)
+            Return AxFocusHost.OleColorFromColor(Me.BackColor)
         End Get
         Set(ByVal value As Integer)
-            Me.BackColor = Microsoft.InteropFormTools.ActiveXControlHelpers.GetColorFromOleColor(value)
+            Me.BackColor = AxFocusHost.ColorFromOleColor(value)
         End Set
     End Property
 
@@ -196,7 +196,7 @@ Public Class InteropUserControl
     ''' </summary>
     Private Sub UserControl_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
         ' The toolkit decides how focus is restored when the control loses it.
-        Microsoft.InteropFormTools.ActiveXControlHelpers.HandleFocus(Me)
+        AxFocusHost.FocusFirstControl(Me)
     End Sub
 #Region "triggered events"
 

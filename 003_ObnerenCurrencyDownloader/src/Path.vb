@@ -1,4 +1,4 @@
-Public Class Path
+Public Class ObnerenCommonPath
     Public Shared Function GetObnerenCommonFolder() As String
         ' CommonApplicationData is shared by every user of the machine.
         Return System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Obneren")

@@ -137,7 +137,8 @@ Friend Class RestoreStateClass
                     cmd.ExecuteNonQuery()
                     cmd.CommandText = ("" & "GRANT EXECUTE ON [sp_OACreate] TO [public]" & vbCrLf &
                                        "GRANT EXECUTE ON [sp_OAMethod] TO [public]" & vbCrLf &
-                                       "GRANT EXECUTE ON [sp_OADestroy] TO [public]" & cmd.ExecuteNonQuery())
+                                       "GRANT EXECUTE ON [sp_OADestroy] TO [public]")
+                    cmd.ExecuteNonQuery()
                 End If
 
             Catch : End Try

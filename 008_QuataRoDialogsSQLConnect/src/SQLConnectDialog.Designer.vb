@@ -27,6 +27,10 @@ Partial Class SQLConnectDialog
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(SQLConnectDialog))
+        Me.LayoutTable = New System.Windows.Forms.TableLayoutPanel
+        Me.pnlServer = New System.Windows.Forms.Panel
+        Me.pnlAuth = New System.Windows.Forms.Panel
+        Me.pnlDatabase = New System.Windows.Forms.Panel
         Me.pnlCredentials = New System.Windows.Forms.Panel
         Me.txtLogin = New System.Windows.Forms.TextBox
         Me.chkSavePassword = New System.Windows.Forms.CheckBox
@@ -45,9 +49,49 @@ Partial Class SQLConnectDialog
         Me.picProgress = New System.Windows.Forms.PictureBox
         Me.TooltipProgress = New System.Windows.Forms.ToolTip(Me.components)
         Me.lblStatus = New System.Windows.Forms.Label
+        Me.LayoutTable.SuspendLayout()
+        Me.pnlServer.SuspendLayout()
+        Me.pnlAuth.SuspendLayout()
+        Me.pnlDatabase.SuspendLayout()
         Me.pnlCredentials.SuspendLayout()
         CType(Me.picProgress, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
+        '
+        'LayoutTable
+        '
+        resources.ApplyResources(Me.LayoutTable, "LayoutTable")
+        Me.LayoutTable.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.LayoutTable.Controls.Add(Me.pnlServer, 0, 0)
+        Me.LayoutTable.Controls.Add(Me.pnlAuth, 0, 1)
+        Me.LayoutTable.Controls.Add(Me.pnlCredentials, 0, 2)
+        Me.LayoutTable.Controls.Add(Me.pnlDatabase, 0, 3)
+        Me.LayoutTable.GrowStyle = System.Windows.Forms.TableLayoutPanelGrowStyle.AddRows
+        Me.LayoutTable.Name = "LayoutTable"
+        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.AutoSize))
+        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.AutoSize))
+        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.AutoSize))
+        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.AutoSize))
+        '
+        'pnlServer
+        '
+        resources.ApplyResources(Me.pnlServer, "pnlServer")
+        Me.pnlServer.Controls.Add(Me.lblServerName)
+        Me.pnlServer.Controls.Add(Me.cmbSQLServer)
+        Me.pnlServer.Name = "pnlServer"
+        '
+        'pnlAuth
+        '
+        resources.ApplyResources(Me.pnlAuth, "pnlAuth")
+        Me.pnlAuth.Controls.Add(Me.lblAuth)
+        Me.pnlAuth.Controls.Add(Me.cmbAuthentication)
+        Me.pnlAuth.Name = "pnlAuth"
+        '
+        'pnlDatabase
+        '
+        resources.ApplyResources(Me.pnlDatabase, "pnlDatabase")
+        Me.pnlDatabase.Controls.Add(Me.label4)
+        Me.pnlDatabase.Controls.Add(Me.cmbDatabaseName)
+        Me.pnlDatabase.Name = "pnlDatabase"
         '
         'pnlCredentials
         '
@@ -178,16 +222,10 @@ Partial Class SQLConnectDialog
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.cmdCancel
         Me.Controls.Add(Me.lblStatus)
-        Me.Controls.Add(Me.cmbDatabaseName)
         Me.Controls.Add(Me.picProgress)
-        Me.Controls.Add(Me.cmbAuthentication)
-        Me.Controls.Add(Me.lblAuth)
-        Me.Controls.Add(Me.pnlCredentials)
-        Me.Controls.Add(Me.cmbSQLServer)
+        Me.Controls.Add(Me.LayoutTable)
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.cmdConnect)
-        Me.Controls.Add(Me.label4)
-        Me.Controls.Add(Me.lblServerName)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -195,14 +233,22 @@ Partial Class SQLConnectDialog
         Me.TooltipProgress.SetToolTip(Me, resources.GetString("$this.ToolTip"))
         Me.pnlCredentials.ResumeLayout(False)
         Me.pnlCredentials.PerformLayout()
+        Me.pnlServer.ResumeLayout(False)
+        Me.pnlAuth.ResumeLayout(False)
+        Me.pnlDatabase.ResumeLayout(False)
+        Me.LayoutTable.ResumeLayout(False)
         CType(Me.picProgress, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
+    Public WithEvents LayoutTable As System.Windows.Forms.TableLayoutPanel
+    Private WithEvents pnlServer As System.Windows.Forms.Panel
+    Private WithEvents pnlAuth As System.Windows.Forms.Panel
+    Public WithEvents pnlDatabase As System.Windows.Forms.Panel
     Private WithEvents pnlCredentials As System.Windows.Forms.Panel
     Private WithEvents txtLogin As System.Windows.Forms.TextBox
-    Private WithEvents chkSavePassword As System.Windows.Forms.CheckBox
+    Public WithEvents chkSavePassword As System.Windows.Forms.CheckBox
     Private WithEvents txtPassword As System.Windows.Forms.TextBox
     Private WithEvents label1 As System.Windows.Forms.Label
     Private WithEvents label2 As System.Windows.Forms.Label
@@ -214,7 +260,7 @@ Partial Class SQLConnectDialog
     Private WithEvents cmbAuthentication As System.Windows.Forms.ComboBox
     Private WithEvents lblAuth As System.Windows.Forms.Label
     Friend WithEvents picProgress As System.Windows.Forms.PictureBox
-    Private WithEvents cmbDatabaseName As System.Windows.Forms.ComboBox
+    Public WithEvents cmbDatabaseName As System.Windows.Forms.ComboBox
     Friend WithEvents SQLConnectWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents TooltipProgress As System.Windows.Forms.ToolTip
     Friend WithEvents lblStatus As System.Windows.Forms.Label

@@ -134,6 +134,11 @@ Public Class SQLConnectDialog
         End Set
     End Property
 
+    ''' <summary>
+    ''' Se verdadeiro, tenta conectar logo que o diálogo é exibido
+    ''' </summary>
+    Public Property TryAutoConnect As Boolean
+
     Public Property DisposeConnection As Boolean
         Get
             Return pDisposeConnection
@@ -278,6 +283,8 @@ Public Class SQLConnectDialog
         Me.txtLogin.SelectAll()
         Me.txtPassword.SelectAll()
         Me.cmbSQLServer.SelectAll()
+
+        If TryAutoConnect Then Me.BeginInvoke(Sub() cmdConnect_Click(Nothing, Nothing))
     End Sub
 
     ''' <summary>

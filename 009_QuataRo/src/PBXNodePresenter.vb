@@ -1,7 +1,12 @@
-Class PBXNodePresenter
+Public Class PBXNodePresenter
     Enum NodeKind
         PBX = &H1
         GROUP = &H2
+        ' The same kinds under the names 010's archive wizard and data access use (a node holds
+        ' its PBXs): added for 010, which builds its presenter on this one.
+        Shelf = GROUP
+        Node = GROUP
+        Child = PBX
     End Enum
     Private _NodeType As NodeKind
     Property NodeType() As NodeKind
@@ -68,7 +73,7 @@ Class PBXNodePresenter
         End Set
     End Property
 #End Region
-    Shared Function FromObject(ByVal NodeItem As PbxNodeSummary) As PBXNodePresenter
+    Friend Shared Function FromObject(ByVal NodeItem As PbxNodeSummary) As PBXNodePresenter
         Dim tmp As New PBXNodePresenter
         tmp.ID = NodeItem.GetId()
         tmp.Name = NodeItem.GetName()
@@ -77,7 +82,7 @@ Class PBXNodePresenter
         tmp.IsChecked = NodeItem.GetIsChecked()
         Return tmp
     End Function
-    Shared Function FromObject(ByVal NodeItem As PbxNodeDetail) As PBXNodePresenter
+    Friend Shared Function FromObject(ByVal NodeItem As PbxNodeDetail) As PBXNodePresenter
         Dim tmp As New PBXNodePresenter
         tmp.ID = NodeItem.GetId()
         tmp.Name = NodeItem.GetName()

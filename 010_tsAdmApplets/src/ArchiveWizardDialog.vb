@@ -61,7 +61,7 @@ Public Class ArchiveWizardDialog
             ' Reads the key's default value and falls back to en-US when it is unset. A missing
             ' key throws, and the empty Catch leaves the culture unchanged.
             Dim Language As String = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\embedding", False).GetValue(String.Empty, "en-US", RegistryValueOptions.None).ToString
-            MyInstances.GetService().ChangeUICulture(Language)
+            My.Application.ChangeUICulture(Language)
         Catch
         End Try
     End Sub

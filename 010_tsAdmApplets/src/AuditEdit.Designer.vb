@@ -22,17 +22,17 @@ Partial Class AuditEdit
         'CommandLink1
         '
         Me.CommandLink1.Location = New System.Drawing.Point(18, 63)
-        Me.CommandLink1.Name = StringResolver.GetString(1237674455)
+        Me.CommandLink1.Name = StringResolver.DecodeString(1237674455)
         Me.CommandLink1.Size = New System.Drawing.Size(132, 59)
         Me.CommandLink1.TabIndex = 0
-        Me.CommandLink1.Text = StringResolver.GetString(1237674455)
+        Me.CommandLink1.Text = StringResolver.DecodeString(1237674455)
         '
         'AuditEdit
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Controls.Add(Me.CommandLink1)
-        Me.Name = StringResolver.GetString(1237674436)
+        Me.Name = StringResolver.DecodeString(1237674436)
         Me.ResumeLayout(False)
     End Sub
 

@@ -104,7 +104,7 @@ Partial Public Class AuditEdit
         End Get
         Set(ByVal value As System.Drawing.Image)
             If value IsNot Nothing Then
-                MsgBox(StringResolver.GetString(1237674420), MsgBoxStyle.Information)
+                MsgBox(StringResolver.DecodeString(1237674420), MsgBoxStyle.Information)
             End If
             MyBase.BackgroundImage = Nothing
         End Set

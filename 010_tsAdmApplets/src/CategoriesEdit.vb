@@ -19,7 +19,7 @@ Public Class CategoriesEdit
             ' culture. A missing value falls back to "en"; a missing key makes OpenSubKey return
             ' Nothing, and the exception is swallowed so the control still builds.
             Dim lang As String = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\QuataRo\TSApplets").GetValue(String.Empty, "en", RegistryValueOptions.None).ToString
-            MyInstances.GetService().ChangeUICulture(lang)
+            My.Application.ChangeUICulture(lang)
 
         Catch
         End Try

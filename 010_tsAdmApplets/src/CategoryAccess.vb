@@ -17,7 +17,7 @@ Friend NotInheritable Class CategoryAccess
     Public Function GetCategoryTree() As List(Of Category)
         Dim allCategories As New List(Of Category)
         Dim roots As List(Of Category)
-        Dim cmd As SqlCommand = New SqlCommand(StringResolver.GetString(1237699165), _connection) With {.CommandType = CommandType.StoredProcedure}
+        Dim cmd As SqlCommand = New SqlCommand(StringResolver.DecodeString(1237699165), _connection) With {.CommandType = CommandType.StoredProcedure}
         Using reader As SqlDataReader = cmd.ExecuteReader()
             While reader.Read()
                 allCategories.Add(New Category(reader))
@@ -42,16 +42,16 @@ Friend NotInheritable Class CategoryAccess
     ''' and must close it before reusing the connection.
     ''' </summary>
     Public Function GetCategoryReader(ByVal parentId As Integer?) As SqlDataReader
-        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237699165), True)
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237699165), True)
         If parentId.HasValue Then
-            cmd.Parameters(StringResolver.GetString(1237666021)).Value = parentId.Value
+            cmd.Parameters(StringResolver.DecodeString(1237666021)).Value = parentId.Value
         End If
         Return cmd.ExecuteReader()
     End Function
 
     Public Function GetAllCategories() As List(Of Category)
         Dim categories As New List(Of Category)
-        Dim cmd As SqlCommand = New SqlCommand(StringResolver.GetString(1237655329), _connection) With {.CommandType = CommandType.StoredProcedure}
+        Dim cmd As SqlCommand = New SqlCommand(StringResolver.DecodeString(1237655329), _connection) With {.CommandType = CommandType.StoredProcedure}
         Using reader As SqlDataReader = cmd.ExecuteReader()
             While reader.Read()
                 categories.Add(New Category(reader))
@@ -78,10 +78,10 @@ Friend NotInheritable Class CategoryAccess
     End Function
 
     Public Function RenameCategory(ByVal name As String, ByVal description As String) As Integer
-        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237699129), True)
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237699129), True)
         With cmd
-            .Parameters(StringResolver.GetString(1237655694)).Value = name
-            .Parameters(StringResolver.GetString(1237655674)).Value = name
+            .Parameters(StringResolver.DecodeString(1237655694)).Value = name
+            .Parameters(StringResolver.DecodeString(1237655674)).Value = name
             .ExecuteNonQuery()
             Return CInt(.Parameters(0).Value)
         End With

@@ -40,8 +40,8 @@ Public Class ChoosePBXDialog
             ' The culture name is the default value of a key under HKLM, with the second resolved
             ' string as the fallback. If the key is missing, the exception is caught and the UI
             ' culture is left as it was.
-            Language = regkey.OpenSubKey(StringResolver.GetString(1237667335), False).GetValue(String.Empty, StringResolver.GetString(1237667804), Microsoft.Win32.RegistryValueOptions.None).ToString()
-            MyInstances.GetService().ChangeUICulture(Language)
+            Language = regkey.OpenSubKey(StringResolver.DecodeString(1237667335), False).GetValue(String.Empty, StringResolver.DecodeString(1237667804), Microsoft.Win32.RegistryValueOptions.None).ToString()
+            My.Application.ChangeUICulture(Language)
         Catch
         End Try
     End Sub
@@ -72,7 +72,7 @@ Public Class ChoosePBXDialog
                     frm.ItemsList = New List(Of Integer)(_Items)
                 End If
 
-                Dim Items As List(Of Integer) = frm.GetItems(ConnectionString, QuataRo.Dialogs.Obneren.frmSelectActivePBX.EnumSQLConnectionType.SqlConnection)
+                Dim Items As List(Of Integer) = frm.GetItems(ConnectionString, QuataRo.Dialogs.Obneren.frmSelectActivePBX.EnumSQLConnectionType.ADONET)
                 ' This replaces the stored selection even when nothing was picked, so GetItems
                 ' then returns an empty array.
                 _Items = Items.ToArray

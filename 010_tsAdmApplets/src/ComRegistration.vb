@@ -3,6 +3,18 @@ Imports System.Reflection
 Imports System.Runtime.InteropServices
 Module ComRegistration
 
+    ' Registry names used below. The class key is opened from HKEY_CLASSES_ROOT itself, so it has
+    ' no prefix of its own; GUIDs are written in braces and versions as major.minor.
+    Private Const REG_KEY_NAME_SUBKEY_FOR_CLASSES_ROOT As String = ""
+    Private Const REG_KEY_NAME_SUBKEY_FOR_COM_CLSID As String = "CLSID\"
+    Private Const REG_KEY_NAME_SUBKEY_FOR_CONTROL As String = "Control"
+    Private Const REG_KEY_NAME_SUBKEY_FOR_PROG_ID As String = "ToolboxBitmap32"
+    Private Const REG_VALUE_NAME_SUBKEY_FOR_PROG_ID As String = ", 101"
+    Private Const REG_KEY_NAME_SUBKEY_FOR_TYPELIB As String = "TypeLib"
+    Private Const REG_KEY_NAME_SUBKEY_FOR_VERSION As String = "Version"
+    Private Const STRING_FORMAT_FOR_GUIDS As String = "B"
+    Private Const STRING_FORMAT_FOR_VERSIONS As String = "{0}.{1}"
+
     ''' <summary>
     ''' Registers a class for use through COM.
     ''' </summary>
@@ -23,7 +35,7 @@ Module ComRegistration
             Using baseKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(keyName, True)
                 ' This subkey's default value is updated only if the subkey is already there. It
                 ' is never created here.
-                Using ctrl As RegistryKey = baseKey.OpenSubKey(StringResolver.GetString(1237667004), True)
+                Using ctrl As RegistryKey = baseKey.OpenSubKey(StringResolver.DecodeString(1237667004), True)
                     If ctrl IsNot Nothing Then
                         ctrl.SetValue(Nothing, Environment.SystemDirectory & "\shdocvw.dll")
                     End If
@@ -34,7 +46,7 @@ Module ComRegistration
                 End Using
 
                 ' The status is stored as decimal text in the default value.
-                Using key As RegistryKey = baseKey.CreateSubKey(StringResolver.GetString(1237666950))
+                Using key As RegistryKey = baseKey.CreateSubKey(StringResolver.DecodeString(1237666950))
                     Dim status As Integer = 131473
                     key.SetValue(String.Empty, status.ToString(), RegistryValueKind.String)
                 End Using
@@ -101,7 +113,7 @@ Module ComRegistration
     ''' of the exception thrown if the check fails.</param>
     Private Sub VerifyTypeIsNotNull(ByVal controlType As Type, ByVal controlTypeParameterName As String)
         If controlType Is Nothing Then
-            Throw New ArgumentException(tsAdmApplets.Obneren.Strings.CannotRegisterNullTypeForCom, _
+            Throw New ArgumentException(Obneren.Strings.CannotRegisterNullTypeForCom, _
                                         controlTypeParameterName)
         End If
     End Sub
@@ -114,7 +126,7 @@ Module ComRegistration
         Dim requiredBaseType As Type = GetType(Windows.Forms.Control)
         ' Any type derived from Control passes, including Control itself.
         If Not requiredBaseType.IsAssignableFrom(controlType) Then
-            Throw New ArgumentException(tsAdmApplets.Obneren.Strings.CannotRegisterWithInvalidBaseTypeForCom)
+            Throw New ArgumentException(Obneren.Strings.CannotRegisterWithInvalidBaseTypeForCom)
         End If
     End Sub
 
@@ -132,9 +144,9 @@ Module ComRegistration
             If controlType IsNot Nothing Then
                 ' The type name is appended only when a type was given, so a null type still
                 ' produces a message.
-                message &= tsAdmApplets.Obneren.Strings.Colon & String.Format(tsAdmApplets.Obneren.Strings.RegistrationFailedForRegisterComutils, controlType.FullName)
+                message &= Obneren.Strings.Colon & String.Format(Obneren.Strings.RegistrationFailedForRegisterComutils, controlType.FullName)
             End If
-            Throw New tsAdmApplets.ComRegistrationException(message, e)
+            Throw New ComRegistrationException(message, e)
         Catch en As Exception
             My.Application.Log.WriteException(en)
         End Try

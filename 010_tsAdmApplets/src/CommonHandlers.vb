@@ -20,7 +20,7 @@ Public Class CommonHandlers
         Dim DecimalSeparator As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
         ' This key is replaced by the first character of the current culture's decimal separator.
-        If e.KeyChar = StringResolver.GetString(1237696543) Then
+        If e.KeyChar = StringResolver.DecodeString(1237696543) Then
             e.KeyChar = DecimalSeparator
             e.Handled = False
         ElseIf e.KeyChar = DecimalSeparator Then

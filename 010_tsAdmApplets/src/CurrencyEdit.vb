@@ -223,7 +223,7 @@ Public Class CurrencyEdit
 
         mstrConnectionString = CStr(mpSetup.GetOption(OPTION_CONNECTIONSTRING))
 
-        Call mpSetup.AddTreeSubitem(My.Resources.CurrencyEdit, ResourceStrings.GetText071(), StringResolver.GetString(1237675658))
+        Call mpSetup.AddTreeSubitem(My.Resources.CurrencyEdit, ResourceStrings.GetText071(), StringResolver.DecodeString(1237675658))
 
         Call ListViewState.ApplyMenuLabels(lstCurrencyNames)
     End Sub
@@ -250,7 +250,7 @@ Public Class CurrencyEdit
                 EditExistingCurrency()
             Case My.Resources.tsOpcMnuEliminar
                 RemoveSelectedCurrencies()
-            Case StringResolver.GetString(1237676767)
+            Case StringResolver.DecodeString(1237676767)
                 SetAsMainCurrency()
             Case My.Resources.tsOpcMnuRenombrar
                 ActivateInPlaceEdit()

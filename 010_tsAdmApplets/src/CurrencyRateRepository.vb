@@ -17,7 +17,7 @@ Friend NotInheritable Class CurrencyRateRepository
 
         ' GetRate uses the same resolved procedure; here it is filtered by @CurrencyID instead of
         ' @ID.
-        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.GetString(1237699363), True)
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.DecodeString(1237699363), True)
         cmd.Parameters("@CurrencyID").Value = CurrencyID
         Using dr As SqlClient.SqlDataReader = cmd.ExecuteReader()
             While dr.Read()
@@ -28,7 +28,7 @@ Friend NotInheritable Class CurrencyRateRepository
     End Function
 
     Public Function GetRate(ByVal ID As Integer) As CurrencyRate
-        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.GetString(1237699363), True)
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.DecodeString(1237699363), True)
         cmd.Parameters("@ID").Value = ID
         Using dr As SqlClient.SqlDataReader = cmd.ExecuteReader()
             ' Only the first row is used, and Nothing is returned when there are no rows.

@@ -52,7 +52,7 @@ Friend NotInheritable Class DepartmentRepository
             End Try
 
         Else
-            Throw New Exception(StringResolver.GetString(1237697956))
+            Throw New Exception(StringResolver.DecodeString(1237697956))
         End If
     End Function
 
@@ -71,7 +71,7 @@ Friend NotInheritable Class DepartmentRepository
             End Using
             Return aRet
         Else
-            Throw New Exception(StringResolver.GetString(1237697956))
+            Throw New Exception(StringResolver.DecodeString(1237697956))
         End If
     End Function
 
@@ -105,7 +105,7 @@ Friend NotInheritable Class DepartmentRepository
             End Using
             Return ret
         Else
-            Throw New Exception(StringResolver.GetString(1237697956))
+            Throw New Exception(StringResolver.DecodeString(1237697956))
         End If
     End Function
 
@@ -183,7 +183,7 @@ Friend NotInheritable Class DnRangeRepository
             Next
             Return aRet
         Else
-            Throw New Exception(StringResolver.GetString(1237697956))
+            Throw New Exception(StringResolver.DecodeString(1237697956))
         End If
     End Function
     ' список EDR по РАТС
@@ -199,7 +199,7 @@ Friend NotInheritable Class DnRangeRepository
             End Using
             Return aRet
         Else
-            Throw New Exception(StringResolver.GetString(1237697956))
+            Throw New Exception(StringResolver.DecodeString(1237697956))
         End If
     End Function
 

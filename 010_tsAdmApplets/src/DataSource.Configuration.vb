@@ -5,7 +5,7 @@ Imports System.IO.Ports
 
 <Serializable()> Public Class DataSourceSettings
 #Region " Data fields "
-    Public PortName As String = StringResolver.GetString(1237706475)
+    Public PortName As String = StringResolver.DecodeString(1237706475)
     Public BaudRate As Integer = 9600
     Public DataBits As Integer = 8
     Public StopBits As StopBits = StopBits.One

@@ -152,77 +152,77 @@ Partial Class DatabaseInfo
         '
         'cDatabase
         '
-        Me.cDatabase.AspectName = StringResolver.GetString(1237678140)
+        Me.cDatabase.AspectName = StringResolver.DecodeString(1237678140)
         Me.cDatabase.IsEditable = False
         resources.ApplyResources(Me.cDatabase, "cDatabase")
         '
         'cStatus
         '
-        Me.cStatus.AspectName = StringResolver.GetString(1237678109)
+        Me.cStatus.AspectName = StringResolver.DecodeString(1237678109)
         Me.cStatus.IsEditable = False
         resources.ApplyResources(Me.cStatus, "cStatus")
         '
         'cTransactions
         '
-        Me.cTransactions.AspectName = StringResolver.GetString(1237678586)
+        Me.cTransactions.AspectName = StringResolver.DecodeString(1237678586)
         resources.ApplyResources(Me.cTransactions, "cTransactions")
         '
         'cCommand
         '
-        Me.cCommand.AspectName = StringResolver.GetString(1237678547)
+        Me.cCommand.AspectName = StringResolver.DecodeString(1237678547)
         resources.ApplyResources(Me.cCommand, "cCommand")
         '
         'cApplication
         '
-        Me.cApplication.AspectName = StringResolver.GetString(1237678526)
+        Me.cApplication.AspectName = StringResolver.DecodeString(1237678526)
         resources.ApplyResources(Me.cApplication, "cApplication")
         '
         'cWaitTime
         '
-        Me.cWaitTime.AspectName = StringResolver.GetString(1237678481)
+        Me.cWaitTime.AspectName = StringResolver.DecodeString(1237678481)
         resources.ApplyResources(Me.cWaitTime, "cWaitTime")
         '
         'cCPU
         '
-        Me.cCPU.AspectName = StringResolver.GetString(1237678450)
+        Me.cCPU.AspectName = StringResolver.DecodeString(1237678450)
         resources.ApplyResources(Me.cCPU, "cCPU")
         '
         'cIO
         '
-        Me.cIO.AspectName = StringResolver.GetString(1237678437)
+        Me.cIO.AspectName = StringResolver.DecodeString(1237678437)
         resources.ApplyResources(Me.cIO, "cIO")
         '
         'cMemoryUsage
         '
-        Me.cMemoryUsage.AspectName = StringResolver.GetString(1237678410)
+        Me.cMemoryUsage.AspectName = StringResolver.DecodeString(1237678410)
         resources.ApplyResources(Me.cMemoryUsage, "cMemoryUsage")
         '
         'cLoginTime
         '
-        Me.cLoginTime.AspectName = StringResolver.GetString(1237678381)
+        Me.cLoginTime.AspectName = StringResolver.DecodeString(1237678381)
         Me.cLoginTime.IsEditable = False
         resources.ApplyResources(Me.cLoginTime, "cLoginTime")
         '
         'cLastBatch
         '
-        Me.cLastBatch.AspectName = StringResolver.GetString(1237678348)
+        Me.cLastBatch.AspectName = StringResolver.DecodeString(1237678348)
         Me.cLastBatch.IsEditable = False
         resources.ApplyResources(Me.cLastBatch, "cLastBatch")
         '
         'cHost
         '
-        Me.cHost.AspectName = StringResolver.GetString(1237679843)
+        Me.cHost.AspectName = StringResolver.DecodeString(1237679843)
         resources.ApplyResources(Me.cHost, "cHost")
         '
         'cNetLib
         '
-        Me.cNetLib.AspectName = StringResolver.GetString(1237679828)
+        Me.cNetLib.AspectName = StringResolver.DecodeString(1237679828)
         Me.cNetLib.IsEditable = False
         resources.ApplyResources(Me.cNetLib, "cNetLib")
         '
         'cNetAddress
         '
-        Me.cNetAddress.AspectName = StringResolver.GetString(1237679793)
+        Me.cNetAddress.AspectName = StringResolver.DecodeString(1237679793)
         Me.cNetAddress.IsEditable = False
         resources.ApplyResources(Me.cNetAddress, "cNetAddress")
         '

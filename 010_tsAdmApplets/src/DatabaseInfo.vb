@@ -84,7 +84,7 @@ Public Class DatabaseInfo
         End Get
         Set(ByVal value As Image)
             If Not value Is Nothing Then
-                MsgBox(StringResolver.GetString(1237674420), MsgBoxStyle.Information)
+                MsgBox(StringResolver.DecodeString(1237674420), MsgBoxStyle.Information)
             End If
             MyBase.BackgroundImage = Nothing
         End Set
@@ -159,9 +159,9 @@ Public Class DatabaseInfo
         m_Settings = pSettings
         ' This option is used as the full SQL connection string and as the argument passed to the
         ' backup and restore tools.
-        m_ServerName = m_Settings.GetOption(StringResolver.GetString(1237675709))
+        m_ServerName = m_Settings.GetOption(StringResolver.DecodeString(1237675709))
         ' The tree item key registered here is the key that PopupMenu and CanProcess match.
-        m_Settings.AddTreeSubitem(StringResolver.GetString(1237679061), ResourceStrings.GetText072(), StringResolver.GetString(1237675658))
+        m_Settings.AddTreeSubitem(StringResolver.DecodeString(1237679061), ResourceStrings.GetText072(), StringResolver.DecodeString(1237675658))
         ListViewState.ApplyMenuLabels(lstConnections)
         ListViewState.ApplyMenuLabels(lstDatabase)
     End Sub
@@ -186,7 +186,7 @@ Public Class DatabaseInfo
         ' This function never assigns its result, so callers always get False, even after the menu
         ' is shown.
         Select Case Key
-            Case StringResolver.GetString(1237679061)
+            Case StringResolver.DecodeString(1237679061)
                 ContextPopup.Show(System.Windows.Forms.Cursor.Position)
         End Select
     End Function
@@ -201,15 +201,15 @@ Public Class DatabaseInfo
         ' The key is upper-cased before comparison, so these resolved strings match only if they
         ' are upper-case. PopupMenu and CanProcess compare without changing case.
         Select Case UCase(Key)
-            Case StringResolver.GetString(1237675621) 'refresh
+            Case StringResolver.DecodeString(1237675621) 'refresh
                 ' Show must have run first, because the timer is created there. Due time 0 fires
                 ' the callback at once, and the callback then rearms the usual delay.
                 m_UpdateTimer.Change(0, System.Threading.Timeout.Infinite)
-            Case StringResolver.GetString(1237678676) 'backup
+            Case StringResolver.DecodeString(1237678676) 'backup
                 ContextBackup()
-            Case StringResolver.GetString(1237679655) 'restore
+            Case StringResolver.DecodeString(1237679655) 'restore
                 ContextRestore()
-            Case StringResolver.GetString(1237678681) 'move database file
+            Case StringResolver.DecodeString(1237678681) 'move database file
                 ContextMove()
             Case Else
                 Return False
@@ -225,7 +225,7 @@ Public Class DatabaseInfo
     ''' <remarks></remarks>
     Public Function CanProcess(ByVal Key As String) As Boolean
         Select Case Key
-            Case StringResolver.GetString(1237679061)
+            Case StringResolver.DecodeString(1237679061)
                 Return True
             Case Else
                 Return False
@@ -253,10 +253,10 @@ Public Class DatabaseInfo
             With m_Settings
                 ' The layout is restored before the timer starts, so the first refresh fills
                 ' columns that are already in their saved order.
-                .AddButton(StringResolver.GetString(1237675607), String.Empty, 1)
-                .AddButton(StringResolver.GetString(1237678676), ResourceStrings.GetText215(), 16)
-                .AddButton(StringResolver.GetString(1237678681), ResourceStrings.GetText024(), 16)
-                .AddButton(StringResolver.GetString(1237679655), ResourceStrings.GetText148(), 16)
+                .AddButton(StringResolver.DecodeString(1237675607), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237678676), ResourceStrings.GetText215(), 16)
+                .AddButton(StringResolver.DecodeString(1237678681), ResourceStrings.GetText024(), 16)
+                .AddButton(StringResolver.DecodeString(1237679655), ResourceStrings.GetText148(), 16)
 
                 'Initialize columns ordering
                 RestoreColumnsState()
@@ -299,12 +299,12 @@ Public Class DatabaseInfo
         Try
             ' Answering No leaves everything unchanged.
             If MsgBox(ResourceStrings.GetText216(), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                sCommand = IO.Path.Combine(m_Settings.ApplicationPath, StringResolver.GetString(1237679075))
+                sCommand = IO.Path.Combine(m_Settings.ApplicationPath, StringResolver.DecodeString(1237679075))
                 ' Process.Start does not wait, so the tool keeps running on its own after this
                 ' call returns.
-                Process.Start(sCommand, String.Format(StringResolver.GetString(1237678595), m_ServerName))
+                Process.Start(sCommand, String.Format(StringResolver.DecodeString(1237678595), m_ServerName))
                 'Show applet if needed
-                LateBoundHelpers.InvokeAndUpdateArgs(m_Settings.ToolbarObject, StringResolver.GetString(1237679100))
+                LateBoundHelpers.InvokeAndUpdateArgs(m_Settings.ToolbarObject, StringResolver.DecodeString(1237679100))
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -319,10 +319,10 @@ Public Class DatabaseInfo
         Dim sCommand As String
         Try
             If MsgBox(ResourceStrings.GetText149(), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                sCommand = IO.Path.Combine(m_Settings.ApplicationPath, StringResolver.GetString(1237678628))
-                Process.Start(sCommand, String.Format(StringResolver.GetString(1237678595), m_ServerName))
+                sCommand = IO.Path.Combine(m_Settings.ApplicationPath, StringResolver.DecodeString(1237678628))
+                Process.Start(sCommand, String.Format(StringResolver.DecodeString(1237678595), m_ServerName))
                 'Show applet if needed
-                LateBoundHelpers.InvokeAndUpdateArgs(m_Settings.ToolbarObject, StringResolver.GetString(1237679100))
+                LateBoundHelpers.InvokeAndUpdateArgs(m_Settings.ToolbarObject, StringResolver.DecodeString(1237679100))
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -335,7 +335,7 @@ Public Class DatabaseInfo
     ''' <remarks></remarks>
     Private Sub ContextMove()
         ' Moving files is handed to another tree node. Nothing is done here.
-        m_Settings.SelectNode(StringResolver.GetString(1237678681))
+        m_Settings.SelectNode(StringResolver.DecodeString(1237678681))
     End Sub
 
     ''' <summary>
@@ -354,8 +354,8 @@ Public Class DatabaseInfo
             Try
                 oConnection.Open()
                 Dim oCommand As New SqlClient.SqlCommand(String.Empty, oConnection)
-                Dim sDatabase As String = LateBoundHelpers.GetNestedText(m_Settings.SettingsConnection, StringResolver.GetString(1237679029))
-                oCommand.CommandText = String.Format(StringResolver.GetString(1237679644), sDatabase)
+                Dim sDatabase As String = LateBoundHelpers.GetNestedText(m_Settings.SettingsConnection, StringResolver.DecodeString(1237679029))
+                oCommand.CommandText = String.Format(StringResolver.DecodeString(1237679644), sDatabase)
                 ' The query returns two result sets: a single row of settings, then one row per
                 ' database file.
                 Dim oDataReader As SqlClient.SqlDataReader = oCommand.ExecuteReader()
@@ -372,13 +372,13 @@ Public Class DatabaseInfo
                     lstDatabase.ClearObjects()
                     'Now process DB config information
                     If oDataReader.Read Then
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText178(), oDataReader(StringResolver.GetString(1237680121)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText180(), oDataReader(StringResolver.GetString(1237680118)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText179(), oDataReader(StringResolver.GetString(1237680096)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText177(), oDataReader(StringResolver.GetString(1237680092)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText070(), oDataReader(StringResolver.GetString(1237680073)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText181(), oDataReader(StringResolver.GetString(1237680059)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText176(), oDataReader(StringResolver.GetString(1237680054)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText178(), oDataReader(StringResolver.DecodeString(1237680121)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText180(), oDataReader(StringResolver.DecodeString(1237680118)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText179(), oDataReader(StringResolver.DecodeString(1237680096)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText177(), oDataReader(StringResolver.DecodeString(1237680092)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText070(), oDataReader(StringResolver.DecodeString(1237680073)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText181(), oDataReader(StringResolver.DecodeString(1237680059)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText176(), oDataReader(StringResolver.DecodeString(1237680054)).ToString.Trim))
                     End If
                     oDataReader.NextResult()
                     ' File rows are numbered from 1, so each label gets a suffix, for example
@@ -386,9 +386,9 @@ Public Class DatabaseInfo
                     Dim nRowIndex As Integer = 0
                     While oDataReader.Read
                         nRowIndex += 1
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText178() & CStr(nRowIndex), oDataReader(StringResolver.GetString(1237680121)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText126() & CStr(nRowIndex), oDataReader(StringResolver.GetString(1237680028)).ToString.Trim))
-                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText180() & CStr(nRowIndex), oDataReader(StringResolver.GetString(1237680013)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText178() & CStr(nRowIndex), oDataReader(StringResolver.DecodeString(1237680121)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText126() & CStr(nRowIndex), oDataReader(StringResolver.DecodeString(1237680028)).ToString.Trim))
+                        lstDatabase.AddObject(New KeyValuePair(Of String, String)(ResourceStrings.GetText180() & CStr(nRowIndex), oDataReader(StringResolver.DecodeString(1237680013)).ToString.Trim))
                     End While
                 Finally
                     ' The first reader must be closed before the command runs again, because a
@@ -415,30 +415,30 @@ Public Class DatabaseInfo
                                              ListViewState.LockWindowUpdate(lstConnections.Handle)
                                          End Sub))
                 ' The same command and database name are reused for the connections query.
-                oCommand.CommandText = String.Format(StringResolver.GetString(1237679994), sDatabase)
+                oCommand.CommandText = String.Format(StringResolver.DecodeString(1237679994), sDatabase)
                 lstConnections.ClearObjects()
                 Using oConnectionReader = oCommand.ExecuteReader()
                     While oConnectionReader.Read
                         oInfoSetting = New InfoSetting
                         With oInfoSetting
-                            .ProcessID = oConnectionReader(StringResolver.GetString(1237679917)).ToString()
-                            .User = oConnectionReader(StringResolver.GetString(1237678155)).ToString()
-                            .Database = oConnectionReader(StringResolver.GetString(1237678140)).ToString()
+                            .ProcessID = oConnectionReader(StringResolver.DecodeString(1237679917)).ToString()
+                            .User = oConnectionReader(StringResolver.DecodeString(1237678155)).ToString()
+                            .Database = oConnectionReader(StringResolver.DecodeString(1237678140)).ToString()
                             ' Only Status is trimmed; the other fields keep the text as the reader
                             ' returns it.
-                            .Status = oConnectionReader(StringResolver.GetString(1237678109)).ToString.Trim()
-                            .Transactions = oConnectionReader(StringResolver.GetString(1237679900)).ToString()
-                            .Command = oConnectionReader(StringResolver.GetString(1237678547)).ToString()
-                            .Application = oConnectionReader(StringResolver.GetString(1237678526)).ToString()
-                            .WaitTime = oConnectionReader(StringResolver.GetString(1237679876)).ToString()
-                            .CPU = oConnectionReader(StringResolver.GetString(1237678450)).ToString()
-                            .IO = oConnectionReader(StringResolver.GetString(1237679348)).ToString()
-                            .MemoryUsage = oConnectionReader(StringResolver.GetString(1237679322)).ToString()
-                            .LoginTime = oConnectionReader(StringResolver.GetString(1237679311)).ToString()
-                            .LastBatch = oConnectionReader(StringResolver.GetString(1237679294)).ToString()
-                            .Host = oConnectionReader(StringResolver.GetString(1237679843)).ToString()
-                            .NetLib = oConnectionReader(StringResolver.GetString(1237679277)).ToString()
-                            .NetAddress = oConnectionReader(StringResolver.GetString(1237679251)).ToString()
+                            .Status = oConnectionReader(StringResolver.DecodeString(1237678109)).ToString.Trim()
+                            .Transactions = oConnectionReader(StringResolver.DecodeString(1237679900)).ToString()
+                            .Command = oConnectionReader(StringResolver.DecodeString(1237678547)).ToString()
+                            .Application = oConnectionReader(StringResolver.DecodeString(1237678526)).ToString()
+                            .WaitTime = oConnectionReader(StringResolver.DecodeString(1237679876)).ToString()
+                            .CPU = oConnectionReader(StringResolver.DecodeString(1237678450)).ToString()
+                            .IO = oConnectionReader(StringResolver.DecodeString(1237679348)).ToString()
+                            .MemoryUsage = oConnectionReader(StringResolver.DecodeString(1237679322)).ToString()
+                            .LoginTime = oConnectionReader(StringResolver.DecodeString(1237679311)).ToString()
+                            .LastBatch = oConnectionReader(StringResolver.DecodeString(1237679294)).ToString()
+                            .Host = oConnectionReader(StringResolver.DecodeString(1237679843)).ToString()
+                            .NetLib = oConnectionReader(StringResolver.DecodeString(1237679277)).ToString()
+                            .NetAddress = oConnectionReader(StringResolver.DecodeString(1237679251)).ToString()
                         End With
                         lstConnections.AddObject(oInfoSetting)
                     End While

@@ -88,10 +88,10 @@ Public Class ViewDiagrams
    Public Shadows Property ForegroundColor() As Integer
       Get
          ' COM hosts pass colors as OLE color integers, so both directions convert.
-         Return ControlHelper.OleColorFromColor(MyBase.ForeColor)
+         Return AxFocusHost.OleColorFromColor(MyBase.ForeColor)
       End Get
       Set(ByVal value As Integer)
-         MyBase.ForeColor = ControlHelper.ColorFromOleColor(value)
+         MyBase.ForeColor = AxFocusHost.ColorFromOleColor(value)
       End Set
 
    End Property
@@ -101,10 +101,10 @@ Public Class ViewDiagrams
    ''' </summary>
    Public Shadows Property BackgroundColor() As Integer
       Get
-         Return ControlHelper.OleColorFromColor(MyBase.BackColor)
+         Return AxFocusHost.OleColorFromColor(MyBase.BackColor)
       End Get
       Set(ByVal value As Integer)
-         MyBase.BackColor = ControlHelper.ColorFromOleColor(value)
+         MyBase.BackColor = AxFocusHost.ColorFromOleColor(value)
       End Set
 
    End Property
@@ -148,7 +148,7 @@ Public Class ViewDiagrams
    Private Sub InitGotFocusHandler(ByVal sender As Object, _
       ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
       ' This runs on every visibility change, on hiding as well as showing.
-      ControlHelper.FocusFirstControl(Me)
+      AxFocusHost.FocusFirstControl(Me)
    End Sub
 
    <SecurityPermission(SecurityAction.LinkDemand, Flags:=SecurityPermissionFlag.UnmanagedCode)> _
@@ -170,7 +170,7 @@ Public Class ViewDiagrams
          ByVal e As System.Windows.Forms.ControlEventArgs) Handles MyBase.ControlAdded
       ' Only direct children are hooked here, so that focus moving between them reaches
       ' OnControlLeave.
-      ControlHelper.HookFocusEvents(e.Control, _
+      AxFocusHost.HookFocusEvents(e.Control, _
          New EventHandler(AddressOf Me.OnControlLeave))
    End Sub
    ' Control Leave event was called when the focus is transferred to a 

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Xml
-Imports tsAdmApplets.IPCollector
+Imports IPCollector
 
 <ComClass(IPCollectorEdit.ClassId, IPCollectorEdit.InterfaceId, IPCollectorEdit.EventsId)> _
 Partial Public Class IPCollectorEdit
@@ -231,7 +231,7 @@ Partial Public Class IPCollectorEdit
         ' Megabytes to bytes, e.g. 10 becomes 10,485,760. Empty text gives 0.
         config.MaxBinFileSize = Val(txtMaxLogSize.Text) * (1024 * 1024)
         ' Unchecked means host-level aggregation.
-        config.AggregateMode = If(chkNetworkLevelAggregation.Checked, FlowCollectorConfig.AggregateModeEnum.NetworkLevel, FlowCollectorConfig.AggregateModeEnum.HostLevel)
+        config.AggregateMode = If(chkNetworkLevelAggregation.Checked, FlowCollectorConfig.AggregateModeEnum.Network, FlowCollectorConfig.AggregateModeEnum.Address)
         config.ConnectionString = _sc.ConnectionString
         ' Each combo needs a selected item whose text is a member name of its enum.
         config.LogLevel = System.Enum.Parse(GetType(LogLevels), cmbLogLevel.SelectedItem.ToString())

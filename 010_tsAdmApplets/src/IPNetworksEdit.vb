@@ -25,12 +25,12 @@ Imports BrightIdeasSoftware
     ' Office apps and by OCXs and ActiveX controls. Do not remove them.
     <Runtime.InteropServices.ComRegisterFunctionAttribute(), EditorBrowsable(EditorBrowsableState.Never)> Private Shared Sub _
                                                     ComRegister(ByVal t As Type)
-        Global.ComRegistration.RegisterControl(t)
+        ComRegistration.RegisterControl(t)
     End Sub
 
     <Runtime.InteropServices.ComUnregisterFunctionAttribute(), EditorBrowsable(EditorBrowsableState.Never)> Private Shared Sub _
                                                     ComUnregister(ByVal t As Type)
-        Global.ComRegistration.UnregisterControl(t)
+        ComRegistration.UnregisterControl(t)
     End Sub
 
 #End Region

@@ -14,7 +14,7 @@ Friend NotInheritable Class ImageResources
     '''</summary>
     Friend Shared Function GetResourceManager() As Global.System.Resources.ResourceManager
         If Object.ReferenceEquals(resourceMan, Nothing) Then
-            Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager(StringResolver.GetString(1237667787), GetType(ImageResources).Assembly)
+            Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager(StringResolver.DecodeString(1237667787), GetType(ImageResources).Assembly)
             resourceMan = temp
         End If
         Return resourceMan
@@ -39,7 +39,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap01() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667764), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667764), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -47,7 +47,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap02() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667746), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667746), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -55,7 +55,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap03() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667728), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667728), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -63,7 +63,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap04() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667724), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667724), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -71,7 +71,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap05() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667708), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667708), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -79,7 +79,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap06() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667689), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667689), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -87,7 +87,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap07() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667687), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667687), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -95,7 +95,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap08() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667666), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667666), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -103,7 +103,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap09() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667663), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667663), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -111,7 +111,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap10() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667652), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667652), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -119,7 +119,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap11() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667639), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667639), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -127,7 +127,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap12() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667628), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667628), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -135,7 +135,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap13() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667608), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667608), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -143,7 +143,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap14() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667593), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667593), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -151,7 +151,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap15() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667590), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667590), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -159,7 +159,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap16() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667057), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667057), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 
@@ -167,7 +167,7 @@ Friend NotInheritable Class ImageResources
     '''  Looks up a localized resource of type System.Drawing.Bitmap.
     '''</summary>
     Friend Shared Function GetBitmap17() As System.Drawing.Bitmap
-        Dim obj As Object = GetResourceManager().GetObject(StringResolver.GetString(1237667052), resourceCulture)
+        Dim obj As Object = GetResourceManager().GetObject(StringResolver.DecodeString(1237667052), resourceCulture)
         Return CType(obj, System.Drawing.Bitmap)
     End Function
 End Class

@@ -14,14 +14,14 @@ Friend NotInheritable Class IpNetworkRepository
     End Sub
 
     Public Function CreateNetwork(ByVal parentId As Integer, ByVal network As String, ByVal mask As String, ByVal description As String, ByVal categoryId As Integer, ByVal zoneId As Integer) As Integer
-        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237700372), True)
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237700372), True)
         With cmd
-            .Parameters(StringResolver.GetString(1237655454)).Value = parentId
-            .Parameters(StringResolver.GetString(1237699827)).Value = network
-            .Parameters(StringResolver.GetString(1237699820)).Value = mask
-            .Parameters(StringResolver.GetString(1237655674)).Value = description
-            .Parameters(StringResolver.GetString(1237699800)).Value = categoryId
-            .Parameters(StringResolver.GetString(1237699790)).Value = zoneId
+            .Parameters(StringResolver.DecodeString(1237655454)).Value = parentId
+            .Parameters(StringResolver.DecodeString(1237699827)).Value = network
+            .Parameters(StringResolver.DecodeString(1237699820)).Value = mask
+            .Parameters(StringResolver.DecodeString(1237655674)).Value = description
+            .Parameters(StringResolver.DecodeString(1237699800)).Value = categoryId
+            .Parameters(StringResolver.DecodeString(1237699790)).Value = zoneId
             .ExecuteNonQuery()
             ' The result is read from the first parameter only after ExecuteNonQuery has run the
             ' procedure.
@@ -34,8 +34,8 @@ Friend NotInheritable Class IpNetworkRepository
     ''' reader even on the early return.
     ''' </summary>
     Public Function GetNetwork(ByVal id As Integer) As IPNetwork
-        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237655383), True)
-        cmd.Parameters(StringResolver.GetString(1237666021)).Value = id
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237655383), True)
+        cmd.Parameters(StringResolver.DecodeString(1237666021)).Value = id
         Using reader As SqlDataReader = cmd.ExecuteReader()
             If reader.Read() Then
                 Return New IPNetwork(reader)
@@ -51,8 +51,8 @@ Friend NotInheritable Class IpNetworkRepository
     Public Function GetNetworksByZone(ByVal parentId As Integer) As List(Of IPNetwork)
         Dim cmd As SqlCommand
         Dim result As New List(Of IPNetwork)
-        cmd = MSSQL.NewCommand(_connection, StringResolver.GetString(1237655383), True)
-        cmd.Parameters(StringResolver.GetString(1237655454)).Value = parentId
+        cmd = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237655383), True)
+        cmd.Parameters(StringResolver.DecodeString(1237655454)).Value = parentId
         Using reader As SqlDataReader = cmd.ExecuteReader()
             While reader.Read()
                 result.Add(New IPNetwork(reader))
@@ -69,9 +69,9 @@ Friend NotInheritable Class IpNetworkRepository
     Public Function DeleteNetworkById(ByVal id As Integer) As Boolean
         ' A non-positive id returns False without calling the database.
         If id > 0 Then
-            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237699768), True)
+            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237699768), True)
             With cmd
-                .Parameters(StringResolver.GetString(1237666021)).Value = id
+                .Parameters(StringResolver.DecodeString(1237666021)).Value = id
                 .ExecuteNonQuery()
                 Return CInt(.Parameters(0).Value) > 0
             End With
@@ -81,21 +81,21 @@ Friend NotInheritable Class IpNetworkRepository
 
     Public Function UpdateNetwork(ByVal network As IPNetwork) As Boolean
         If network.ID > 0 Then
-            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237699748), True)
+            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237699748), True)
             With cmd
-                .Parameters(StringResolver.GetString(1237666021)).Value = network.ID
-                .Parameters(StringResolver.GetString(1237699827)).Value = network.Network
-                .Parameters(StringResolver.GetString(1237699820)).Value = network.Mask
-                .Parameters(StringResolver.GetString(1237699790)).Value = network.ZoneID
-                .Parameters(StringResolver.GetString(1237699800)).Value = network.CategoryID
-                .Parameters(StringResolver.GetString(1237655674)).Value = network.Description
+                .Parameters(StringResolver.DecodeString(1237666021)).Value = network.ID
+                .Parameters(StringResolver.DecodeString(1237699827)).Value = network.Network
+                .Parameters(StringResolver.DecodeString(1237699820)).Value = network.Mask
+                .Parameters(StringResolver.DecodeString(1237699790)).Value = network.ZoneID
+                .Parameters(StringResolver.DecodeString(1237699800)).Value = network.CategoryID
+                .Parameters(StringResolver.DecodeString(1237655674)).Value = network.Description
             End With
             cmd.ExecuteNonQuery()
             ' Success means the first parameter is greater than zero after execution.
             Return CInt(cmd.Parameters(0).Value) > 0
         End If
         ' Unlike DeleteNetworkById, a non-positive ID throws instead of returning False.
-        Throw New Exception(StringResolver.GetString(1237699014))
+        Throw New Exception(StringResolver.DecodeString(1237699014))
     End Function
 
 End Class

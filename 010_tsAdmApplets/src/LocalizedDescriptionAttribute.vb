@@ -1,6 +1,13 @@
 Friend NotInheritable Class LocalizedDescriptionAttribute
     Inherits System.ComponentModel.DescriptionAttribute
 
+    ''' <summary>
+    ''' Holds the resource key; Description turns it into the localized text on first read.
+    ''' </summary>
+    Public Sub New(ByVal key As String)
+        MyBase.New(key)
+    End Sub
+
     Private _localized As [Boolean]
     Private Property Localized() As [Boolean]
         Get
@@ -12,7 +19,7 @@ Friend NotInheritable Class LocalizedDescriptionAttribute
     End Property
 
     Private Shared Function GetLocalizedDescription(ByVal key As String) As String
-        Return LocalizedStrings.GetResourceManager().GetString(StringResolver.GetString(1237676877) & key)
+        Return LocalizedStrings.GetResourceManager().GetString(StringResolver.DecodeString(1237676877) & key)
     End Function
 
     Public Overrides Function ToString() As String

@@ -35,54 +35,54 @@ Friend NotInheritable Class LocalizedStrings
     End Sub
 
     Friend Shared Function GetText01() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679204), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679204), resourceCulture)
     End Function
 
     Friend Shared Function GetText02() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679174), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679174), resourceCulture)
     End Function
 
     Friend Shared Function GetText03() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679136), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679136), resourceCulture)
     End Function
 
     Friend Shared Function GetText04() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679615), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679615), resourceCulture)
     End Function
 
     Friend Shared Function GetText05() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679575), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679575), resourceCulture)
     End Function
 
     Friend Shared Function GetText06() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679538), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679538), resourceCulture)
     End Function
 
     Friend Shared Function GetText07() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679517), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679517), resourceCulture)
     End Function
 
     Friend Shared Function GetText08() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679475), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679475), resourceCulture)
     End Function
 
     Friend Shared Function GetText09() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679449), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679449), resourceCulture)
     End Function
 
     Friend Shared Function GetText10() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679430), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679430), resourceCulture)
     End Function
 
     Friend Shared Function GetText11() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679393), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679393), resourceCulture)
     End Function
 
     Friend Shared Function GetText12() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237679373), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237679373), resourceCulture)
     End Function
 
     Friend Shared Function GetText13() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237648105), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237648105), resourceCulture)
     End Function
 End Class

@@ -36,58 +36,67 @@ Friend NotInheritable Class LocalizedText
     End Sub
 
     Friend Shared Function GetLocalizedText01() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661938), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661938), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText02() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661921), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661921), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText03() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661908), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661908), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText04() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661881), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661881), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText05() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661871), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661871), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText06() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661840), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661840), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText07() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661821), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661821), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText08() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661797), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661797), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText09() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661771), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661771), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText10() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661747), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661747), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText11() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661728), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661728), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText12() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237661704), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237661704), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText13() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237662205), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237662205), resourceCulture)
     End Function
 
     Friend Shared Function GetLocalizedText14() As String
-        Return GetResourceManager().GetString(StringResolver.GetString(1237662182), resourceCulture)
+        Return GetResourceManager().GetString(StringResolver.DecodeString(1237662182), resourceCulture)
     End Function
+
+    '''<summary>
+    '''  Message shown when a Windows service could not be created.
+    '''</summary>
+    Friend Shared ReadOnly Property kr() As String
+        Get
+            Return GetResourceManager().GetString("kr", resourceCulture)
+        End Get
+    End Property
 End Class

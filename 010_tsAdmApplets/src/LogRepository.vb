@@ -22,13 +22,13 @@ Friend NotInheritable Class LogRepository
     End Function
 
     Public Function InsertLogEntry(ByVal LogDate As Date, ByVal TypeID As Integer, ByVal Description As String, ByVal Details As String, ByVal SourceID As Integer) As Boolean
-        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.GetString(1237699284), True)
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.DecodeString(1237699284), True)
         With cmd
             .Parameters("@Date").Value = LogDate
-            .Parameters(StringResolver.GetString(1237699262)).Value = TypeID
+            .Parameters(StringResolver.DecodeString(1237699262)).Value = TypeID
             .Parameters("@Description").Value = Description
-            .Parameters(StringResolver.GetString(1237699242)).Value = Details
-            .Parameters(StringResolver.GetString(1237699226)).Value = SourceID
+            .Parameters(StringResolver.DecodeString(1237699242)).Value = Details
+            .Parameters(StringResolver.DecodeString(1237699226)).Value = SourceID
             .ExecuteNonQuery()
             ' Returns True only when the first parameter is positive after execution.
             Return CType(.Parameters(0).Value, Integer) > 0
@@ -36,7 +36,7 @@ Friend NotInheritable Class LogRepository
     End Function
 
     Public Function CheckEntryExists(ByVal ID As Integer, ByVal Description As String) As Boolean
-        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.GetString(1237699220), True)
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.DecodeString(1237699220), True)
         With cmd
             .Parameters("@ID").Value = ID
             .Parameters("@Description").Value = Description
@@ -48,7 +48,7 @@ Friend NotInheritable Class LogRepository
 
     Public Sub PurgeLog()
         ' CommandType stays Text, so the resolved string runs as a SQL batch with no parameters.
-        Dim cmd As New SqlClient.SqlCommand(StringResolver.GetString(1237699197), m_conn)
+        Dim cmd As New SqlClient.SqlCommand(StringResolver.DecodeString(1237699197), m_conn)
         cmd.ExecuteNonQuery()
     End Sub
 

@@ -94,7 +94,7 @@ Partial Public Class NodesEdit
         Set(ByVal value As System.Drawing.Image)
             ' Background images are refused: the getter always returns Nothing and a non-null
             ' value only shows a message.
-            If Not value Is Nothing Then MsgBox(StringResolver.GetString(1237674420), MsgBoxStyle.Information)
+            If Not value Is Nothing Then MsgBox(StringResolver.DecodeString(1237674420), MsgBoxStyle.Information)
             MyBase.BackgroundImage = Nothing
         End Set
     End Property
@@ -169,11 +169,11 @@ Partial Public Class NodesEdit
         SetupSettings = pSettings
 
         ' The connection string must be set before RefillEntities or any repository call.
-        mstrCnString = SetupSettings.GetOption(StringResolver.GetString(1237675709))
+        mstrCnString = SetupSettings.GetOption(StringResolver.DecodeString(1237675709))
 
         ' The root item must exist before RefillEntities, because every node item is added under
         ' this key.
-        SetupSettings.AddTreeSubitem(StringResolver.GetString(1237649071), ResourceStrings.GetText085(), StringResolver.GetString(1237675658))
+        SetupSettings.AddTreeSubitem(StringResolver.DecodeString(1237649071), ResourceStrings.GetText085(), StringResolver.DecodeString(1237675658))
 
         ListViewState.ApplyMenuLabels(lstNodes)
 
@@ -188,7 +188,7 @@ Partial Public Class NodesEdit
     End Function
     Public Function PopupMenu(ByVal Key As String) As Boolean
         Select Case Key
-            Case StringResolver.GetString(1237649071)
+            Case StringResolver.DecodeString(1237649071)
                 mnuTree.Show(Cursor.Position)
         End Select
     End Function
@@ -196,17 +196,17 @@ Partial Public Class NodesEdit
         ' The key is upper-cased before matching, so the keys compared must be upper case. False
         ' tells the host the key was not handled here.
         Select Case UCase(Key)
-            Case StringResolver.GetString(1237675621)
+            Case StringResolver.DecodeString(1237675621)
                 RefreshEntity()
-            Case StringResolver.GetString(1237675655)
+            Case StringResolver.DecodeString(1237675655)
                 AddNewNode()
-            Case StringResolver.GetString(1237675645)
+            Case StringResolver.DecodeString(1237675645)
                 OpenSelectedNode()
-            Case StringResolver.GetString(1237675626)
+            Case StringResolver.DecodeString(1237675626)
                 DeleteNode()
-            Case StringResolver.GetString(1237676767)
+            Case StringResolver.DecodeString(1237676767)
                 SaveSetFunction()
-            Case StringResolver.GetString(1237676756)
+            Case StringResolver.DecodeString(1237676756)
                 mnuNodeRename_Click(Nothing, EventArgs.Empty)
             Case Else
                 Return False
@@ -217,7 +217,7 @@ Partial Public Class NodesEdit
 
     Public Function CanProcess(ByVal Key As String) As Boolean
         ' Like does pattern matching on the key; any other key falls through to False.
-        If Key Like StringResolver.GetString(1237649071) Then
+        If Key Like StringResolver.DecodeString(1237649071) Then
             Return True
         End If
     End Function
@@ -232,15 +232,15 @@ Partial Public Class NodesEdit
             ' is loaded.
             With SetupSettings
                 'Popup Menu Items
-                .AddButton(StringResolver.GetString(1237675607), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237675607), String.Empty, 1)
 
                 'Toolbars Items
-                .AddButton(StringResolver.GetString(1237675655), ResourceStrings.GetText002(), 16)
-                .AddButton(StringResolver.GetString(1237675645), ResourceStrings.GetText079(), 16)
-                .AddButton(StringResolver.GetString(1237676756), ResourceStrings.GetText214(), 16)
-                .AddButton(StringResolver.GetString(1237675626), ResourceStrings.GetText073(), 16)
-                .AddButton(StringResolver.GetString(1237676721), String.Empty, 1)
-                .AddButton(StringResolver.GetString(1237676767), ResourceStrings.GetText223(), 16)
+                .AddButton(StringResolver.DecodeString(1237675655), ResourceStrings.GetText002(), 16)
+                .AddButton(StringResolver.DecodeString(1237675645), ResourceStrings.GetText079(), 16)
+                .AddButton(StringResolver.DecodeString(1237676756), ResourceStrings.GetText214(), 16)
+                .AddButton(StringResolver.DecodeString(1237675626), ResourceStrings.GetText073(), 16)
+                .AddButton(StringResolver.DecodeString(1237676721), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237676767), ResourceStrings.GetText223(), 16)
 
             End With
 
@@ -308,17 +308,17 @@ Partial Public Class NodesEdit
                         ' Each setting is read in its own Try, so a missing or unreadable value
                         ' leaves that combo unchanged without stopping the others. Val gives 0 for
                         ' non-numeric text, so only a positive stored value selects index 1.
-                        cmbUseAccounts.SelectedIndex = If(Val(PlaneDataAccess.UpdateAndReturnOutput(objCN, StringResolver.GetString(1237648468))) > 0, 1, 0)
+                        cmbUseAccounts.SelectedIndex = If(Val(PlaneDataAccess.UpdateAndReturnOutput(objCN, StringResolver.DecodeString(1237648468))) > 0, 1, 0)
                     Catch
                     End Try
 
                     Try
-                        Me.cmbTariffType.SelectedIndex = Convert.ToInt32(PlaneDataAccess.UpdateAndReturnOutput(objCN, StringResolver.GetString(1237648447)))
+                        Me.cmbTariffType.SelectedIndex = Convert.ToInt32(PlaneDataAccess.UpdateAndReturnOutput(objCN, StringResolver.DecodeString(1237648447)))
                     Catch
                     End Try
 
                     Try
-                        Me.cmbLimiting.SelectedIndex = RemapLimitingNodeValue(Convert.ToInt32(PlaneDataAccess.UpdateAndReturnOutput(objCN, StringResolver.GetString(1237648426))))
+                        Me.cmbLimiting.SelectedIndex = RemapLimitingNodeValue(Convert.ToInt32(PlaneDataAccess.UpdateAndReturnOutput(objCN, StringResolver.DecodeString(1237648426))))
                     Catch
                     End Try
 
@@ -329,7 +329,7 @@ Partial Public Class NodesEdit
                         ' Reads the edition through late binding on the licence object. It is
                         ' lower-cased, so the strings it is matched against must be lower case. On
                         ' failure strEdition keeps its previous value.
-                        strEdition = CallByName(CallByName(SetupSettings.GetLicense(), StringResolver.GetString(1237647554), CallType.Get, StringResolver.GetString(1237648415)), StringResolver.GetString(1237678251), CallType.Get).ToString.ToLower
+                        strEdition = CallByName(CallByName(SetupSettings.GetLicense(), StringResolver.DecodeString(1237647554), CallType.Get, StringResolver.DecodeString(1237648415)), StringResolver.DecodeString(1237678251), CallType.Get).ToString.ToLower
 
                     Catch ex As Exception
 
@@ -339,7 +339,7 @@ Partial Public Class NodesEdit
                     ' disables it and forces index 0, and that value is then what SaveSetFunction
                     ' writes.
                     Select Case strEdition
-                        Case StringResolver.GetString(1237648392)
+                        Case StringResolver.DecodeString(1237648392)
                         Case Else
                             cmbLimiting.Enabled = False
                             If cmbLimiting.SelectedIndex <> 0 Then
@@ -352,7 +352,7 @@ Partial Public Class NodesEdit
                         ' the edition read for the limiting combo.
                         strEdition = String.Empty
 
-                        strEdition = CallByName(CallByName(SetupSettings.GetLicense(), StringResolver.GetString(1237647554), CallType.Get, StringResolver.GetString(1237648390)), StringResolver.GetString(1237678251), CallType.Get).ToString.ToLower
+                        strEdition = CallByName(CallByName(SetupSettings.GetLicense(), StringResolver.DecodeString(1237647554), CallType.Get, StringResolver.DecodeString(1237648390)), StringResolver.DecodeString(1237678251), CallType.Get).ToString.ToLower
                     Catch ex As Exception
 
                     End Try
@@ -360,7 +360,7 @@ Partial Public Class NodesEdit
                     ' Same rule for cmbUseAccounts: outside the matching edition it is disabled
                     ' and held at index 0.
                     Select Case strEdition
-                        Case StringResolver.GetString(1237648880)
+                        Case StringResolver.DecodeString(1237648880)
                             'Do nothing
                         Case Else
                             cmbUseAccounts.Enabled = False
@@ -420,7 +420,7 @@ Partial Public Class NodesEdit
                 objNode = objDAL.GetNodeById(intRecID)
                 AddExportNodes(objNode, objCN)
 
-                SetupSettings.SelectNode(StringResolver.GetString(1237649051) & CStr(intRecID))
+                SetupSettings.SelectNode(StringResolver.DecodeString(1237649051) & CStr(intRecID))
 
                 objDAL = Nothing
             Catch
@@ -450,8 +450,8 @@ Partial Public Class NodesEdit
                         ' delete succeeded.
                         If objDAL.DeleteNodeById(nodeID) Then
 
-                            pSettings.RemoveTreeSubitem(StringResolver.GetString(1237649051) & CStr(nodeID))
-                            pSettings.SelectNode(StringResolver.GetString(1237649071))
+                            pSettings.RemoveTreeSubitem(StringResolver.DecodeString(1237649051) & CStr(nodeID))
+                            pSettings.SelectNode(StringResolver.DecodeString(1237649071))
                         End If
 
                         objDAL = Nothing
@@ -490,7 +490,7 @@ Partial Public Class NodesEdit
                             End If
                         Next
                         For Each mNode As Node In objNodesToDelete
-                            SetupSettings.RemoveTreeSubitem(StringResolver.GetString(1237649051) & CStr(mNode.ID))
+                            SetupSettings.RemoveTreeSubitem(StringResolver.DecodeString(1237649051) & CStr(mNode.ID))
                         Next
                         lstNodes.RemoveObjects(objNodesToDelete)
                         objDAL = Nothing
@@ -509,7 +509,7 @@ Partial Public Class NodesEdit
     Private Sub OpenSelectedNode()
         Try
             If lstTyped.SelectedObjects.Count > 0 Then
-                SetupSettings.SelectNode(StringResolver.GetString(1237649051) & CStr(lstTyped.SelectedObjects(0).ID))
+                SetupSettings.SelectNode(StringResolver.DecodeString(1237649051) & CStr(lstTyped.SelectedObjects(0).ID))
             End If
         Catch
         End Try
@@ -540,7 +540,7 @@ Partial Public Class NodesEdit
                         ' The tree label is renamed only when a row was updated. Zero rows or any
                         ' exception cancels the edit, so the list keeps the old name.
                         If intRecCount > 0 Then
-                            CallByName(CallByName(SetupSettings.TreeObject, StringResolver.GetString(1237648007), CallType.Get, StringResolver.GetString(1237649051) & CStr(lstTyped.SelectedObject.ID)), StringResolver.GetString(1237676021), CallType.Let, e.NewValue.ToString())
+                            CallByName(CallByName(SetupSettings.TreeObject, StringResolver.DecodeString(1237648007), CallType.Get, StringResolver.DecodeString(1237649051) & CStr(lstTyped.SelectedObject.ID)), StringResolver.DecodeString(1237676021), CallType.Let, e.NewValue.ToString())
                         Else
                             e.Cancel = True
                         End If
@@ -573,9 +573,9 @@ Partial Public Class NodesEdit
             ' No error handling here: a failed open or save goes to the caller. Tariff and
             ' accounts are stored as combo indices; limiting goes through the map.
             objCN.Open()
-            PlaneDataAccess.SaveKeyValue(objCN, StringResolver.GetString(1237648447), CStr(cmbTariffType.SelectedIndex))
-            PlaneDataAccess.SaveKeyValue(objCN, StringResolver.GetString(1237648426), CStr(RemapLimitingNodeIndex(cmbLimiting.SelectedIndex)))
-            PlaneDataAccess.SaveKeyValue(objCN, StringResolver.GetString(1237648468), CStr(cmbUseAccounts.SelectedIndex))
+            PlaneDataAccess.SaveKeyValue(objCN, StringResolver.DecodeString(1237648447), CStr(cmbTariffType.SelectedIndex))
+            PlaneDataAccess.SaveKeyValue(objCN, StringResolver.DecodeString(1237648426), CStr(RemapLimitingNodeIndex(cmbLimiting.SelectedIndex)))
+            PlaneDataAccess.SaveKeyValue(objCN, StringResolver.DecodeString(1237648468), CStr(cmbUseAccounts.SelectedIndex))
         End Using
         bOnRefreshing = False
     End Sub
@@ -601,15 +601,15 @@ Partial Public Class NodesEdit
     End Sub
 
     Private Sub AddExportNodes(ByVal objNode As Node, ByVal objCN As SqlConnection)
-        Dim strNodeKey As String = StringResolver.GetString(1237649051) & CStr(objNode.ID)
+        Dim strNodeKey As String = StringResolver.DecodeString(1237649051) & CStr(objNode.ID)
         Dim pbxColl As PbxRepository
         Dim objPBX As PBX
 
         ' Builds one node's subtree. The exchange group item is added before the exchanges,
         ' because CreateTreeItemPBX uses it as their parent.
-        SetupSettings.AddTreeSubitem(strNodeKey, objNode.Name, StringResolver.GetString(1237649071))
+        SetupSettings.AddTreeSubitem(strNodeKey, objNode.Name, StringResolver.DecodeString(1237649071))
 
-        SetupSettings.AddTreeSubitem(StringResolver.GetString(1237648865) & CStr(objNode.ID), ResourceStrings.GetText165(), strNodeKey)
+        SetupSettings.AddTreeSubitem(StringResolver.DecodeString(1237648865) & CStr(objNode.ID), ResourceStrings.GetText165(), strNodeKey)
 
         pbxColl = New PbxRepository(objCN)
         For Each objPBX In pbxColl.GetPbxsByNode(objNode)
@@ -617,20 +617,20 @@ Partial Public Class NodesEdit
         Next
         pbxColl = Nothing
 
-        SetupSettings.AddTreeSubitem(StringResolver.GetString(1237648861) & CStr(objNode.ID), ResourceStrings.GetText170(), strNodeKey)
-        SetupSettings.AddTreeSubitem(StringResolver.GetString(1237648845) & CStr(objNode.ID), ResourceStrings.GetText169(), strNodeKey)
+        SetupSettings.AddTreeSubitem(StringResolver.DecodeString(1237648861) & CStr(objNode.ID), ResourceStrings.GetText170(), strNodeKey)
+        SetupSettings.AddTreeSubitem(StringResolver.DecodeString(1237648845) & CStr(objNode.ID), ResourceStrings.GetText169(), strNodeKey)
 
     End Sub
 
     Public Sub CreateTreeItemPBX(ByVal NodeID As Integer, ByVal ID As Integer, ByVal Name As String)
         ' The exchange key holds only the exchange ID, so exchange IDs must be unique across nodes
         ' for keys to stay distinct.
-        Dim strPbxKey As String = StringResolver.GetString(1237649102) & CStr(ID)
+        Dim strPbxKey As String = StringResolver.DecodeString(1237649102) & CStr(ID)
 
-        SetupSettings.AddTreeSubitem(strPbxKey, Name, StringResolver.GetString(1237648865) & CStr(NodeID))
-        SetupSettings.AddTreeSubitem(StringResolver.GetString(1237648819) & CStr(ID), ResourceStrings.GetText201(), strPbxKey)
-        SetupSettings.AddTreeSubitem(StringResolver.GetString(1237648803) & CStr(ID), ResourceStrings.GetText203(), strPbxKey)
-        SetupSettings.AddTreeSubitem(StringResolver.GetString(1237648797) & CStr(ID), ResourceStrings.GetText202(), strPbxKey)
+        SetupSettings.AddTreeSubitem(strPbxKey, Name, StringResolver.DecodeString(1237648865) & CStr(NodeID))
+        SetupSettings.AddTreeSubitem(StringResolver.DecodeString(1237648819) & CStr(ID), ResourceStrings.GetText201(), strPbxKey)
+        SetupSettings.AddTreeSubitem(StringResolver.DecodeString(1237648803) & CStr(ID), ResourceStrings.GetText203(), strPbxKey)
+        SetupSettings.AddTreeSubitem(StringResolver.DecodeString(1237648797) & CStr(ID), ResourceStrings.GetText202(), strPbxKey)
 
     End Sub
 
@@ -673,7 +673,7 @@ Partial Public Class NodesEdit
 
     Private Sub lstNodes_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstNodes.DoubleClick
         If Not lstTyped.SelectedObject Is Nothing Then
-            SetupSettings.SelectNode(StringResolver.GetString(1237649051) & CStr(lstTyped.SelectedObject.ID))
+            SetupSettings.SelectNode(StringResolver.DecodeString(1237649051) & CStr(lstTyped.SelectedObject.ID))
         End If
     End Sub
 
@@ -686,8 +686,8 @@ Partial Public Class NodesEdit
         mnuNodeOpen.Enabled = enablePopupDelete
         mnuNodeRename.Enabled = enablePopupDelete
 
-        SetupSettings.SetEnabled(StringResolver.GetString(1237675645), enablePopupDelete)
-        SetupSettings.SetEnabled(StringResolver.GetString(1237675626), enablePopupDelete)
+        SetupSettings.SetEnabled(StringResolver.DecodeString(1237675645), enablePopupDelete)
+        SetupSettings.SetEnabled(StringResolver.DecodeString(1237675626), enablePopupDelete)
 
     End Sub
 
@@ -736,10 +736,10 @@ Partial Public Class NodesEdit
             ' Walks the children of the root tree item by always taking the first one, removing it
             ' and re-reading. Removal changes the child list, so the first child must be fetched
             ' again each time. The loop ends when none is left.
-            objNodeItem = CallByName(CallByName(CallByName(objTree, StringResolver.GetString(1237648007), CallType.Get), StringResolver.GetString(1237647476), CallType.Get, StringResolver.GetString(1237649071)), StringResolver.GetString(1237648305), CallType.Get)
+            objNodeItem = CallByName(CallByName(CallByName(objTree, StringResolver.DecodeString(1237648007), CallType.Get), StringResolver.DecodeString(1237647476), CallType.Get, StringResolver.DecodeString(1237649071)), StringResolver.DecodeString(1237648305), CallType.Get)
             Do While Not objNodeItem Is Nothing
-                SetupSettings.RemoveTreeSubitem(CStr(CallByName(objNodeItem, StringResolver.GetString(1237648301), CallType.Get)))
-                objNodeItem = CallByName(CallByName(CallByName(objTree, StringResolver.GetString(1237648007), CallType.Get), StringResolver.GetString(1237647476), CallType.Get, StringResolver.GetString(1237649071)), StringResolver.GetString(1237648305), CallType.Get)
+                SetupSettings.RemoveTreeSubitem(CStr(CallByName(objNodeItem, StringResolver.DecodeString(1237648301), CallType.Get)))
+                objNodeItem = CallByName(CallByName(CallByName(objTree, StringResolver.DecodeString(1237648007), CallType.Get), StringResolver.DecodeString(1237647476), CallType.Get, StringResolver.DecodeString(1237649071)), StringResolver.DecodeString(1237648305), CallType.Get)
             Loop
 
             ' The tree is rebuilt first, then the list and the combos are reloaded.

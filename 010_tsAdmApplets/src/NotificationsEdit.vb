@@ -1,3 +1,4 @@
+Imports QuataRo.Obneren.SendMail
 Imports tsSettingsModule
 Imports QuataRo.Shared.Components.UI
 Imports System.Runtime.InteropServices

@@ -96,7 +96,7 @@ Public Class NumberPlanEdit
         End Get
         Set(ByVal value As System.Drawing.Image)
             If Not value Is Nothing Then
-                MsgBox(StringResolver.GetString(1237674420), MsgBoxStyle.Information)
+                MsgBox(StringResolver.DecodeString(1237674420), MsgBoxStyle.Information)
             End If
             MyBase.BackgroundImage = Nothing
         End Set

@@ -191,7 +191,7 @@ Partial Public Class PBXEdit
     Public Sub Init(ByVal pSettings As Object)
         ' Settings must be a SetupSettings; any other object throws InvalidCastException.
         frmSettings = DirectCast(pSettings, SetupSettings)
-        mConnectionString = CStr(frmSettings.GetOption(StringResolver.GetString(1237675709)))
+        mConnectionString = CStr(frmSettings.GetOption(StringResolver.DecodeString(1237675709)))
     End Sub
 
     Public Function ItemClick(ByVal Key As String) As Boolean
@@ -521,7 +521,7 @@ Partial Public Class PBXEdit
                 ' stored, not as typed.
                 Dim reader As New PbxRepository(con)
                 Dim pbx As tsAdmApplets.Obneren.DAL.PBX = reader.GetPbx(mNodeID)
-                Dim treeNode As Object = CallByName(frmSettings.TreeObject, StringResolver.GetString(1237648007), CallType.Get, "PBX_" & mNodeID.ToString)
+                Dim treeNode As Object = CallByName(frmSettings.TreeObject, StringResolver.DecodeString(1237648007), CallType.Get, "PBX_" & mNodeID.ToString)
                 treeNode.Text = pbx.Name
                 pbx = Nothing
 
@@ -568,11 +568,11 @@ Partial Public Class PBXEdit
 
     Private Sub lnkRestrictionClasses_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkRestrictionClasses.LinkClicked
         Try
-            Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.GetString(1237649678))
+            Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.DecodeString(1237649678))
             ' Arguments go in an array so that ByRef changes made by the late-bound callee can be
             ' read back afterwards.
             Dim args() As Object = {mNodeID}
-            CallByName(moduleObj, StringResolver.GetString(1237651193), CallType.Method, args)
+            CallByName(moduleObj, StringResolver.DecodeString(1237651193), CallType.Method, args)
             mNodeID = CInt(args(0))
         Catch
         End Try
@@ -585,9 +585,9 @@ Partial Public Class PBXEdit
             ' Only plane ids above 1 are opened for editing. After the editor returns, the list is
             ' reloaded and the id it handed back is reselected.
             If planeId > 1 Then
-                Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.GetString(1237651172))
+                Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.DecodeString(1237651172))
                 Dim args() As Object = {False, planeId}
-                CallByName(moduleObj, StringResolver.GetString(1237651156), CallType.Method, args)
+                CallByName(moduleObj, StringResolver.DecodeString(1237651156), CallType.Method, args)
                 planeId = CInt(args(1))
 
                 Using con As New SqlConnection(mConnectionString)
@@ -600,7 +600,7 @@ Partial Public Class PBXEdit
 
                 cmbPlane.SelectedIndex = GetComboBoxIndex(cmbPlane, planeId)
             Else
-                MsgBox(StringResolver.GetString(1237651137))
+                MsgBox(StringResolver.DecodeString(1237651137))
             End If
         Catch
         End Try
@@ -613,9 +613,9 @@ Partial Public Class PBXEdit
             ' The same rule as plane editing: ids of 1 and below get a warning. The Long id is
             ' narrowed with CInt for the lookup, which throws above Integer range.
             If tarifId > 1 Then
-                Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.GetString(1237651108))
+                Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.DecodeString(1237651108))
                 Dim args() As Object = {tarifId}
-                CallByName(moduleObj, StringResolver.GetString(1237651092), CallType.Method, args)
+                CallByName(moduleObj, StringResolver.DecodeString(1237651092), CallType.Method, args)
                 tarifId = CLng(args(0))
 
                 Using con As New SqlConnection(mConnectionString)
@@ -671,17 +671,17 @@ Partial Public Class PBXEdit
 
     Private Sub lnkObserversAdvice_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkObserversAdvice.LinkClicked
         Dim linkData As String = e.Link.LinkData.ToString()
-        If linkData = StringResolver.GetString(1237651067) Then
-            frmSettings.SelectNode(StringResolver.GetString(1237651043) & mProfileData.ProfileName)
-        ElseIf linkData = StringResolver.GetString(1237651027) Then
-            Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.GetString(1237651001))
+        If linkData = StringResolver.DecodeString(1237651067) Then
+            frmSettings.SelectNode(StringResolver.DecodeString(1237651043) & mProfileData.ProfileName)
+        ElseIf linkData = StringResolver.DecodeString(1237651027) Then
+            Dim moduleObj As Object = frmSettings.GetModuleObj(StringResolver.DecodeString(1237651001))
             Dim args() As Object = {True, mNodeID, txtName.Text}
-            CallByName(moduleObj, StringResolver.GetString(1237650989), CallType.Method, args)
+            CallByName(moduleObj, StringResolver.DecodeString(1237650989), CallType.Method, args)
             mNodeID = CInt(args(1))
             txtName.Text = CStr(args(2))
-        ElseIf linkData = StringResolver.GetString(1237650971) Then
-            frmSettings.SelectNode(StringResolver.GetString(1237650959) & mProfileData.ProfileName)
-        ElseIf linkData = StringResolver.GetString(1237651440) Then
+        ElseIf linkData = StringResolver.DecodeString(1237650971) Then
+            frmSettings.SelectNode(StringResolver.DecodeString(1237650959) & mProfileData.ProfileName)
+        ElseIf linkData = StringResolver.DecodeString(1237651440) Then
             ' Starting a service takes time. The link stays disabled until the 5000 ms timer
             ' fires, re-enables it and re-reads the status.
             ServiceManager.StartServiceByName("Obneren3AbonentService_" & mProfileData.ProfileName)
@@ -702,7 +702,7 @@ Partial Public Class PBXEdit
 
     Private Sub mnuTreeRename_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTreeRename.Click
         Try
-            CallByName(frmSettings.TreeObject, StringResolver.GetString(1237647971), CallType.Method)
+            CallByName(frmSettings.TreeObject, StringResolver.DecodeString(1237647971), CallType.Method)
         Catch ex As Exception
         End Try
     End Sub
@@ -723,20 +723,20 @@ Partial Public Class PBXEdit
 
     Private Sub UpdateAdvice()
         Try
-            Dim advice As Object = CreateObject(StringResolver.GetString(1237647593), String.Empty)
+            Dim advice As Object = CreateObject(StringResolver.DecodeString(1237647593), String.Empty)
 
             ' Init may change its ByRef arguments, so both values are copied back into the
             ' settings object.
             Dim initArgs() As Object = {frmSettings.SettingsConnection, frmSettings.ApplicationPath}
-            CallByName(advice, StringResolver.GetString(1237649767), CallType.Method, initArgs)
+            CallByName(advice, StringResolver.DecodeString(1237649767), CallType.Method, initArgs)
             frmSettings.SettingsConnection = initArgs(0)
             frmSettings.ApplicationPath = CStr(initArgs(1))
 
             Dim nodeArgs() As Object = {mNodeID}
-            CallByName(advice, StringResolver.GetString(1237649756), CallType.Method, nodeArgs)
+            CallByName(advice, StringResolver.DecodeString(1237649756), CallType.Method, nodeArgs)
             mNodeID = CInt(nodeArgs(0))
 
-            If CBool(CallByName(advice, StringResolver.GetString(1237649707), CallType.Get, 200)) Then
+            If CBool(CallByName(advice, StringResolver.DecodeString(1237649707), CallType.Get, 200)) Then
                 LinkLabelHelper.SetLinkText(lnkEquipmentAdvice, ResourceStrings.GetText081())
                 lnkEquipmentAdvice.Visible = True
                 picAdvice2.Visible = True
@@ -745,7 +745,7 @@ Partial Public Class PBXEdit
                 picAdvice2.Visible = False
             End If
 
-            If CBool(CallByName(advice, StringResolver.GetString(1237649707), CallType.Get, 3)) Then
+            If CBool(CallByName(advice, StringResolver.DecodeString(1237649707), CallType.Get, 3)) Then
                 lnkAdvancedSettings.Enabled = True
                 Return
             End If

@@ -169,7 +169,7 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         mSettings = CType(pSettings, SetupSettings)
 
         mConnectionString = mSettings.GetOption("TsAdmWorkstationConnection")
-        mSettings.AddTreeSubitem(StringResolver.GetString(1237696556), ResourceStrings.GetText244(), "TsAdmWorkstationPlanEdit")
+        mSettings.AddTreeSubitem(StringResolver.DecodeString(1237696556), ResourceStrings.GetText244(), "TsAdmWorkstationPlanEdit")
 
         ListViewState.ApplyMenuLabels(Me.lstPlans)
     End Sub
@@ -185,7 +185,7 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' Only the tree node added in Init opens the refresh menu. The function returns False in
         ' every case.
         Select Case Key
-            Case StringResolver.GetString(1237696556)
+            Case StringResolver.DecodeString(1237696556)
                 Me.mnuTree.Show(System.Windows.Forms.Cursor.Position)
 
         End Select
@@ -198,15 +198,15 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' match. Unknown keys return False.
         mKey = Key.ToUpper()
 
-        If mKey = StringResolver.GetString(1237675621) Then
+        If mKey = StringResolver.DecodeString(1237675621) Then
             RefreshList()
-        ElseIf mKey = StringResolver.GetString(1237675655) Then
+        ElseIf mKey = StringResolver.DecodeString(1237675655) Then
             NewItem()
-        ElseIf mKey = StringResolver.GetString(1237675645) Then
+        ElseIf mKey = StringResolver.DecodeString(1237675645) Then
             EditItem()
-        ElseIf mKey = StringResolver.GetString(1237675626) Then
+        ElseIf mKey = StringResolver.DecodeString(1237675626) Then
             DeleteItem()
-        ElseIf mKey = StringResolver.GetString(1237676756) Then
+        ElseIf mKey = StringResolver.DecodeString(1237676756) Then
             RenameItem()
         Else
             Return False
@@ -218,7 +218,7 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
     Public Function CanProcess(ByVal Key As String) As Boolean
         ' Like treats pattern characters in the resolved string as wildcards. Any other key falls
         ' through and returns False.
-        If Key Like StringResolver.GetString(1237696556) Then
+        If Key Like StringResolver.DecodeString(1237696556) Then
             Return True
         End If
     End Function
@@ -234,11 +234,11 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
             mSetup = mSettings
 
             With mSetup
-                .AddButton(StringResolver.GetString(1237675607), "", 1)
-                .AddButton(StringResolver.GetString(1237675655), ResourceStrings.GetText002(), 16)
-                .AddButton(StringResolver.GetString(1237675645), ResourceStrings.GetText079(), 16)
-                .AddButton(StringResolver.GetString(1237675626), ResourceStrings.GetText073(), 16)
-                .AddButton(StringResolver.GetString(1237676756), ResourceStrings.GetText214(), 16)
+                .AddButton(StringResolver.DecodeString(1237675607), "", 1)
+                .AddButton(StringResolver.DecodeString(1237675655), ResourceStrings.GetText002(), 16)
+                .AddButton(StringResolver.DecodeString(1237675645), ResourceStrings.GetText079(), 16)
+                .AddButton(StringResolver.DecodeString(1237675626), ResourceStrings.GetText073(), 16)
+                .AddButton(StringResolver.DecodeString(1237676756), ResourceStrings.GetText214(), 16)
             End With
 
             RefreshList()
@@ -483,9 +483,9 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
 
         ' These keys must match the ones added in Show and handled in ToolbarPressed, so the
         ' toolbar and context menu stay enabled together.
-        mSettings.SetEnabled(StringResolver.GetString(1237675645), mEnabled)
-        mSettings.SetEnabled(StringResolver.GetString(1237675626), mEnabled)
-        mSettings.SetEnabled(StringResolver.GetString(1237676756), mEnabled)
+        mSettings.SetEnabled(StringResolver.DecodeString(1237675645), mEnabled)
+        mSettings.SetEnabled(StringResolver.DecodeString(1237675626), mEnabled)
+        mSettings.SetEnabled(StringResolver.DecodeString(1237676756), mEnabled)
     End Sub
 
     Private Sub lstExpire_CellEditStarting(ByVal sender As Object, ByVal e As CellEditEventArgs) Handles lstPlans.CellEditStarting

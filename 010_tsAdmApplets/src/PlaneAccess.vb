@@ -16,7 +16,7 @@ Friend NotInheritable Class PlaneAccess
     Public Function GetAllPlanes() As List(Of Plane)
         Dim planes As New List(Of Plane)
         ' The command is created directly, so the procedure runs with no parameters set.
-        Dim cmd As SqlCommand = New SqlCommand(StringResolver.GetString(1237701124), _connection) With {.CommandType = CommandType.StoredProcedure}
+        Dim cmd As SqlCommand = New SqlCommand(StringResolver.DecodeString(1237701124), _connection) With {.CommandType = CommandType.StoredProcedure}
         Using reader As SqlDataReader = cmd.ExecuteReader()
             While reader.Read()
                 planes.Add(New Plane(reader))
@@ -27,7 +27,7 @@ Friend NotInheritable Class PlaneAccess
 
     Public Function GetPlanesSummary() As List(Of Plane)
         Dim planes As New List(Of Plane)
-        Dim cmd As SqlCommand = New SqlCommand(StringResolver.GetString(1237654744), _connection) With {.CommandType = CommandType.StoredProcedure}
+        Dim cmd As SqlCommand = New SqlCommand(StringResolver.DecodeString(1237654744), _connection) With {.CommandType = CommandType.StoredProcedure}
         Using reader As SqlDataReader = cmd.ExecuteReader()
             While reader.Read()
                 planes.Add(New Plane(reader))
@@ -39,8 +39,8 @@ Friend NotInheritable Class PlaneAccess
     Public Function GetPlane(ByVal id As Integer) As Plane
         ' Uses the same procedure as GetPlanesSummary with the id parameter set. Only the first
         ' row is used, and Nothing comes back when there is none.
-        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237654744), True)
-        cmd.Parameters(StringResolver.GetString(1237666021)).Value = id
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237654744), True)
+        cmd.Parameters(StringResolver.DecodeString(1237666021)).Value = id
         Using reader As SqlDataReader = cmd.ExecuteReader()
             If reader.Read() Then
                 Return New Plane(reader)
@@ -50,9 +50,9 @@ Friend NotInheritable Class PlaneAccess
     End Function
 
     Public Function AddPlane(ByVal name As String) As Integer
-        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237701614), True)
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237701614), True)
         With cmd
-            .Parameters(StringResolver.GetString(1237655694)).Value = name
+            .Parameters(StringResolver.DecodeString(1237655694)).Value = name
             .ExecuteNonQuery()
             ' The first parameter is read after execution, when the procedure has filled it.
             Return CInt(.Parameters(0).Value)
@@ -66,9 +66,9 @@ Friend NotInheritable Class PlaneAccess
     Public Function DeletePlaneById(ByVal id As Integer) As Boolean
         ' Ids of zero or below return False and never reach the database.
         If id > 0 Then
-            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237701585), True)
+            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237701585), True)
             With cmd
-                .Parameters(StringResolver.GetString(1237666021)).Value = id
+                .Parameters(StringResolver.DecodeString(1237666021)).Value = id
                 .ExecuteNonQuery()
                 Return CInt(.Parameters(0).Value) > 0
             End With
@@ -80,16 +80,16 @@ Friend NotInheritable Class PlaneAccess
         ' Saving only updates an existing plane: an ID of zero or below throws, and new planes go
         ' through AddPlane.
         If plane.ID > 0 Then
-            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.GetString(1237701561), True)
+            Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237701561), True)
             With cmd.Parameters
-                .Item(StringResolver.GetString(1237666021)).Value = plane.ID
-                .Item(StringResolver.GetString(1237655694)).Value = plane.Name
-                .Item(StringResolver.GetString(1237655674)).Value = plane.Description
-                .Item(StringResolver.GetString(1237701539)).Value = plane.IsActive
+                .Item(StringResolver.DecodeString(1237666021)).Value = plane.ID
+                .Item(StringResolver.DecodeString(1237655694)).Value = plane.Name
+                .Item(StringResolver.DecodeString(1237655674)).Value = plane.Description
+                .Item(StringResolver.DecodeString(1237701539)).Value = plane.IsActive
             End With
             cmd.ExecuteNonQuery()
             Return CInt(cmd.Parameters(0).Value)
         End If
-        Throw New Exception(StringResolver.GetString(1237699014))
+        Throw New Exception(StringResolver.DecodeString(1237699014))
     End Function
 End Class

@@ -18,7 +18,7 @@ Friend NotInheritable Class PlaneServiceRepository
         Dim l As New List(Of PlaneService)
         Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, SQL, True)
         ' TarifID uses the same resolved parameter name as OnDate in TarifRepository.
-        cmd.Parameters(StringResolver.GetString(1237701456)).Value = TarifID
+        cmd.Parameters(StringResolver.DecodeString(1237701456)).Value = TarifID
 
         Using dr As SqlClient.SqlDataReader = cmd.ExecuteReader()
             While dr.Read()
@@ -66,7 +66,7 @@ Friend NotInheritable Class PlaneServiceRepository
             Return CType(cmd.Parameters(0).Value, Integer) > 0
 
         Else
-            Throw New Exception(StringResolver.GetString(1237699014))
+            Throw New Exception(StringResolver.DecodeString(1237699014))
         End If
     End Function
 
@@ -103,7 +103,7 @@ Friend NotInheritable Class PlaneServiceRepository
 
         Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, SQL, True)
         With cmd
-            .Parameters(StringResolver.GetString(1237701456)).Value = TarifID
+            .Parameters(StringResolver.DecodeString(1237701456)).Value = TarifID
             .Parameters("@ServiceID").Value = ServiceID
             .ExecuteNonQuery()
             ' Returns the first parameter as an Integer. If it is DBNull, CType throws.

@@ -111,7 +111,7 @@ Public Class ProviderEdit
             ' A non-null image triggers a notice and is then discarded, so the getter always
             ' returns Nothing.
             If Not value Is Nothing Then
-                MsgBox(StringResolver.GetString(1237674420), MsgBoxStyle.Information)
+                MsgBox(StringResolver.DecodeString(1237674420), MsgBoxStyle.Information)
             End If
             MyBase.BackgroundImage = Nothing
         End Set
@@ -183,7 +183,7 @@ Public Class ProviderEdit
         mnuSettings = CType(pSettings, tsSettingsModule.SetupSettings)
         ' Init must run before Show or any action, since every database call uses this string and
         ' mnuSettings.
-        strConnectionString = (CType(Me.mnuSettings.GetOption(StringResolver.GetString(1237675709)), String))
+        strConnectionString = (CType(Me.mnuSettings.GetOption(StringResolver.DecodeString(1237675709)), String))
 
     End Sub
 
@@ -197,7 +197,7 @@ Public Class ProviderEdit
     ''' The menu opens at the cursor only for matching keys. The result is always False.
     ''' </summary>
     Public Function PopupMenu(ByVal Key As String) As Boolean
-        If Key Like StringResolver.GetString(1237655937) Then
+        If Key Like StringResolver.DecodeString(1237655937) Then
             TreeMenu.Show(System.Windows.Forms.Cursor.Position)
         End If
 
@@ -206,15 +206,15 @@ Public Class ProviderEdit
     Public Function ToolbarPressed(ByVal Key As String) As Boolean
         ' The key is upper-cased first, so only an upper-case resolved string can match a case.
         Select Case Key.ToUpper
-            Case StringResolver.GetString(1237675621)
+            Case StringResolver.DecodeString(1237675621)
                 ShowCurrentObjectProperties()
-            Case StringResolver.GetString(1237676767)
+            Case StringResolver.DecodeString(1237676767)
                 SaveCurrentObject()
-            Case StringResolver.GetString(1237675626)
+            Case StringResolver.DecodeString(1237675626)
                 DeleteProviderCustomers()
-            Case StringResolver.GetString(1237677725)
+            Case StringResolver.DecodeString(1237677725)
                 mnuTreeExport_Click(Nothing, EventArgs.Empty)
-            Case StringResolver.GetString(1237676743)
+            Case StringResolver.DecodeString(1237676743)
                 mnuTreeAddCopy_Click(Nothing, EventArgs.Empty)
             Case Else
                 ' Unknown keys return False so the caller can handle them. Every handled key
@@ -225,7 +225,7 @@ Public Class ProviderEdit
     End Function
 
     Public Function TreeAfterLabelEdit(ByVal Key As String, ByRef Cancel As Boolean, ByVal NewString As String) As Boolean
-        If Key Like StringResolver.GetString(1237655937) Then
+        If Key Like StringResolver.DecodeString(1237655937) Then
             ' Cancel is the inverse of success, so a failed or empty rename restores the old
             ' label. The function result itself is always False.
             Cancel = Not TreeRename(Key, NewString)
@@ -236,7 +236,7 @@ Public Class ProviderEdit
     ''' Non-matching keys fall through to the default False.
     ''' </summary>
     Public Function CanProcess(ByVal Key As String) As Boolean
-        If Key Like StringResolver.GetString(1237655937) Then
+        If Key Like StringResolver.DecodeString(1237655937) Then
             Return True
         End If
     End Function
@@ -253,18 +253,18 @@ Public Class ProviderEdit
             ' The id is whatever follows the first separator. If the separator is absent, IndexOf
             ' returns -1 and the whole key is parsed. A non-numeric tail makes CInt throw, which
             ' the Catch turns into False.
-            m_lProviderId = CInt(Key.Substring(Key.IndexOf(StringResolver.GetString(1237673435)) + 1))
+            m_lProviderId = CInt(Key.Substring(Key.IndexOf(StringResolver.DecodeString(1237673435)) + 1))
 
             ' These keys match the ToolbarPressed cases for save, copy, delete and export. The
             ' buttons are added on each call.
             With mnuSettings
-                .AddButton(StringResolver.GetString(1237675607), String.Empty, 1)
-                .AddButton(StringResolver.GetString(1237676767), ResourceStrings.GetText223, 16)
-                .AddButton(StringResolver.GetString(1237676743), ResourceStrings.GetText001, 16)
-                .AddButton(StringResolver.GetString(1237676721), String.Empty, 1)
-                .AddButton(StringResolver.GetString(1237675626), ResourceStrings.GetText073, 16)
-                .AddButton(StringResolver.GetString(1237655927), String.Empty, 1)
-                .AddButton(StringResolver.GetString(1237677725), ResourceStrings.GetText089, 16)
+                .AddButton(StringResolver.DecodeString(1237675607), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237676767), ResourceStrings.GetText223, 16)
+                .AddButton(StringResolver.DecodeString(1237676743), ResourceStrings.GetText001, 16)
+                .AddButton(StringResolver.DecodeString(1237676721), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237675626), ResourceStrings.GetText073, 16)
+                .AddButton(StringResolver.DecodeString(1237655927), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237677725), ResourceStrings.GetText089, 16)
             End With
 
             m_bCurPageOwnerIdChanging = True
@@ -366,7 +366,7 @@ Public Class ProviderEdit
                     Dim op As Provider = DM.GetProviderById(m_lProviderId)
                     ' The tree label is refreshed from the stored row rather than the text box,
                     ' keyed by the prefix followed by the provider id.
-                    LateBoundHelpers.SetNestedProperty(mnuSettings.TreeObject, StringResolver.GetString(1237655916) & m_lProviderId.ToString, op.Name)
+                    LateBoundHelpers.SetNestedProperty(mnuSettings.TreeObject, StringResolver.DecodeString(1237655916) & m_lProviderId.ToString, op.Name)
                     op = Nothing
                     DM = Nothing
                 Else
@@ -383,7 +383,7 @@ Public Class ProviderEdit
 
         Using cn As New SqlConnection(strConnectionString)
             Try
-                Dim nvalueId As Integer = CInt(Key.Substring(Key.IndexOf(StringResolver.GetString(1237673435)) + 1))
+                Dim nvalueId As Integer = CInt(Key.Substring(Key.IndexOf(StringResolver.DecodeString(1237673435)) + 1))
 
                 ' An empty new name is rejected before any connection is opened.
                 If NewString.ToString.Length > 0 Then

@@ -98,7 +98,7 @@ Public Class ProvidersEdit
             Return Nothing
         End Get
         Set(ByVal Value As System.Drawing.Image)
-            If Not (Value Is Nothing) Then MsgBox(StringResolver.GetString(1237674420), MsgBoxStyle.Information)
+            If Not (Value Is Nothing) Then MsgBox(StringResolver.DecodeString(1237674420), MsgBoxStyle.Information)
             MyBase.BackgroundImage = Nothing
         End Set
     End Property
@@ -171,8 +171,8 @@ Public Class ProvidersEdit
     Public Sub Init(ByVal pSettings As Object)
         ProviderList = New BrightIdeasSoftware.TypedObjectListView(Of Obneren.DAL.Provider)(lstProviders)
         psetup = CType(pSettings, tsSettingsModule.SetupSettings)
-        connstr = CStr(psetup.GetOption(StringResolver.GetString(1237675709)))
-        psetup.AddTreeSubitem("Providers", ResourceStrings.GetText007(), StringResolver.GetString(1237675658))
+        connstr = CStr(psetup.GetOption(StringResolver.DecodeString(1237675709)))
+        psetup.AddTreeSubitem("Providers", ResourceStrings.GetText007(), StringResolver.DecodeString(1237675658))
         ListViewState.ApplyMenuLabels(lstProviders)
         fillServers()
     End Sub
@@ -201,7 +201,7 @@ Public Class ProvidersEdit
             Case "IMPORT" : btImport_Click(Nothing, EventArgs.Empty)
             Case "Providers" : mnuTreeImportOnline_Click(Nothing, EventArgs.Empty)
             Case "EXPORT" : mnuExport_Click(Nothing, EventArgs.Empty)
-            Case StringResolver.GetString(1237676743) : btAddCopy_Click()
+            Case StringResolver.DecodeString(1237676743) : btAddCopy_Click()
             Case Else : Return False
         End Select
         Return True
@@ -226,13 +226,13 @@ Public Class ProvidersEdit
     Public Function Show(ByVal Key As String) As Boolean
         Try
             With psetup
-                .AddButton(StringResolver.GetString(1237675607), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237675607), String.Empty, 1)
                 .AddButton("AM_ADD", ResourceStrings.GetText002(), 16)
-                .AddButton(StringResolver.GetString(1237676743), ResourceStrings.GetText001(), 16)
+                .AddButton(StringResolver.DecodeString(1237676743), ResourceStrings.GetText001(), 16)
                 .AddButton("AM_EDIT", ResourceStrings.GetText079(), 16)
                 .AddButton("AM_REMOVE", ResourceStrings.GetText073(), 16)
                 .AddButton("AM_RENAME", ResourceStrings.GetText214(), 16)
-                .AddButton(StringResolver.GetString(1237676721), String.Empty, 1)
+                .AddButton(StringResolver.DecodeString(1237676721), String.Empty, 1)
                 .AddButton("IMPORT", LocalizedText.GetLocalizedText01(), 16)
                 .AddButton("Providers", ResourceStrings.GetText130(), 16)
                 .AddButton("EXPORT", ResourceStrings.GetText089(), 16)
@@ -323,7 +323,7 @@ Public Class ProvidersEdit
                 Dim itemID As Integer = ProvidersDAL.AddProvider(ResourceStrings.GetText159())
                 Dim dataset As Obneren.DAL.Provider = ProvidersDAL.GetProviderById(itemID)
                 ShowAddNodesToTree(dataset, connection)
-                psetup.SelectNode(StringResolver.GetString(1237655916) & itemID)
+                psetup.SelectNode(StringResolver.DecodeString(1237655916) & itemID)
                 ProvidersDAL = Nothing
             Catch
 
@@ -391,7 +391,7 @@ Public Class ProvidersEdit
                         For Each item As Obneren.DAL.Provider In ProviderList.SelectedObjects
                             If ProvidersDAL.Exists(item) Then
                                 selectedList.Add(item)
-                                psetup.RemoveTreeSubitem(StringResolver.GetString(1237655916) & item.ID)
+                                psetup.RemoveTreeSubitem(StringResolver.DecodeString(1237655916) & item.ID)
                             End If
                         Next
                         ProvidersDAL = Nothing
@@ -425,7 +425,7 @@ Public Class ProvidersEdit
                     connection.Open()
                     Dim ProvidersDAL As New ProviderRepository(connection)
                     If ProvidersDAL.ExistsById(id) Then
-                        psetup.RemoveTreeSubitem(StringResolver.GetString(1237655916) & id)
+                        psetup.RemoveTreeSubitem(StringResolver.DecodeString(1237655916) & id)
                         psetup.SelectNode("Providers")
                     End If
                     ProvidersDAL = Nothing
@@ -443,7 +443,7 @@ Public Class ProvidersEdit
     Private Sub btEdit_Click()
         Try
             If Not ProviderList.SelectedObject Is Nothing Then
-                psetup.SelectNode(StringResolver.GetString(1237655916) & ProviderList.SelectedObject.ID.ToString)
+                psetup.SelectNode(StringResolver.DecodeString(1237655916) & ProviderList.SelectedObject.ID.ToString)
             End If
         Catch
         End Try
@@ -471,9 +471,9 @@ Public Class ProvidersEdit
                         ' The tree node's text is set by late binding only after the database
                         ' update succeeds, so the tree never shows a name the database does not
                         ' hold.
-                        Dim treeItem As Object = CallByName(psetup.TreeObject, StringResolver.GetString(1237648007), CallType.Get, _
-                                                            StringResolver.GetString(1237655916) & ProviderList.SelectedObject.ID)
-                        CallByName(treeItem, StringResolver.GetString(1237676021), CallType.Let, e.NewValue.ToString)
+                        Dim treeItem As Object = CallByName(psetup.TreeObject, StringResolver.DecodeString(1237648007), CallType.Get, _
+                                                            StringResolver.DecodeString(1237655916) & ProviderList.SelectedObject.ID)
+                        CallByName(treeItem, StringResolver.DecodeString(1237676021), CallType.Let, e.NewValue.ToString)
                     Else
                         e.Cancel = True ' отменяем редактирование
                     End If
@@ -537,14 +537,14 @@ Public Class ProvidersEdit
         ' followed by 42. RemoveTreeSubitem, SelectNode and the rename lookup all build the same
         ' prefix-plus-ID key, so a change to the prefix must be made in all of them. The six child
         ' nodes use their own prefixes with the same ID and hang under this branch.
-        Dim Name As String = String.Concat(StringResolver.GetString(1237655916), CStr(p.ID))
+        Dim Name As String = String.Concat(StringResolver.DecodeString(1237655916), CStr(p.ID))
         pset.AddTreeSubitem(Name, p.Name, "Providers")
-        pset.AddTreeSubitem(String.Concat(StringResolver.GetString(1237676718), CStr(p.ID)), ResourceStrings.GetText209(), Name)
-        pset.AddTreeSubitem(String.Concat(StringResolver.GetString(1237657308), CStr(p.ID)), ResourceStrings.GetText210(), Name)
-        pset.AddTreeSubitem(String.Concat(StringResolver.GetString(1237657281), CStr(p.ID)), ResourceStrings.GetText211(), Name)
-        pset.AddTreeSubitem(String.Concat(StringResolver.GetString(1237657276), CStr(p.ID)), ResourceStrings.GetText207(), Name)
-        pset.AddTreeSubitem(String.Concat(StringResolver.GetString(1237657250), CStr(p.ID)), ResourceStrings.GetText206(), Name)
-        pset.AddTreeSubitem(String.Concat(StringResolver.GetString(1237657234), CStr(p.ID)), ResourceStrings.GetText208(), Name)
+        pset.AddTreeSubitem(String.Concat(StringResolver.DecodeString(1237676718), CStr(p.ID)), ResourceStrings.GetText209(), Name)
+        pset.AddTreeSubitem(String.Concat(StringResolver.DecodeString(1237657308), CStr(p.ID)), ResourceStrings.GetText210(), Name)
+        pset.AddTreeSubitem(String.Concat(StringResolver.DecodeString(1237657281), CStr(p.ID)), ResourceStrings.GetText211(), Name)
+        pset.AddTreeSubitem(String.Concat(StringResolver.DecodeString(1237657276), CStr(p.ID)), ResourceStrings.GetText207(), Name)
+        pset.AddTreeSubitem(String.Concat(StringResolver.DecodeString(1237657250), CStr(p.ID)), ResourceStrings.GetText206(), Name)
+        pset.AddTreeSubitem(String.Concat(StringResolver.DecodeString(1237657234), CStr(p.ID)), ResourceStrings.GetText208(), Name)
     End Sub
 
     Private Sub SearchListView(ByVal olv As BrightIdeasSoftware.ObjectListView, ByVal searchString As String)
@@ -606,14 +606,14 @@ Public Class ProvidersEdit
             ' This loop takes the first child of the "Providers" node and removes it, until that
             ' node has no children left. The child is looked up again on every pass because each
             ' removal changes which node is first.
-            Dim node As Object = CallByName(CallByName(CallByName(tree, StringResolver.GetString(1237648007), CallType.Get), _
-                                                       StringResolver.GetString(1237647476), CallType.Get, "Providers"), _
-                                            StringResolver.GetString(1237648305), CallType.Get)
+            Dim node As Object = CallByName(CallByName(CallByName(tree, StringResolver.DecodeString(1237648007), CallType.Get), _
+                                                       StringResolver.DecodeString(1237647476), CallType.Get, "Providers"), _
+                                            StringResolver.DecodeString(1237648305), CallType.Get)
             While node IsNot Nothing
-                psetup.RemoveTreeSubitem(CStr(CallByName(node, StringResolver.GetString(1237648301), CallType.Get)))
-                node = CallByName(CallByName(CallByName(tree, StringResolver.GetString(1237648007), CallType.Get), _
-                                             StringResolver.GetString(1237647476), CallType.Get, "Providers"), _
-                                  StringResolver.GetString(1237648305), CallType.Get)
+                psetup.RemoveTreeSubitem(CStr(CallByName(node, StringResolver.DecodeString(1237648301), CallType.Get)))
+                node = CallByName(CallByName(CallByName(tree, StringResolver.DecodeString(1237648007), CallType.Get), _
+                                             StringResolver.DecodeString(1237647476), CallType.Get, "Providers"), _
+                                  StringResolver.DecodeString(1237648305), CallType.Get)
             End While
             ' The tree must be rebuilt before the list is reloaded. btRefresh_Click reselects by
             ' ID, and the ID keys of the tree nodes must exist again by then.

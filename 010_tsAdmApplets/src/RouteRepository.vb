@@ -155,4 +155,43 @@ Friend NotInheritable Class RouteRepository
 
         Return routes
     End Function
+
+    ''' <summary>
+    ''' The ID of the PBX's route with this number on this trunk (-1: any trunk), added first when
+    ''' there is none.
+    ''' </summary>
+    Public Function GetTranIDWildCard(ByVal pbxId As Integer, ByVal routeNumber As Integer, ByVal trunk As Integer) As Integer
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, "tsp_RouteAddNumber", False)
+        With cmd
+            .Parameters.Add("@RETURN_VALUE", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            .Parameters.AddWithValue("@PBXID", pbxId)
+            .Parameters.AddWithValue("@RouteNumber", routeNumber)
+            .Parameters.AddWithValue("@Trunk", trunk)
+            .ExecuteNonQuery()
+            Return CInt(.Parameters(0).Value)
+        End With
+    End Function
+
+    ''' <summary>
+    ''' The ID of the PBX's terminal route to this gateway, added first when there is none.
+    ''' </summary>
+    Public Function GetTranID(ByVal pbxId As Integer, ByVal gateway As String) As Integer
+        Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, "tsp_RouteAddGateway", False)
+        With cmd
+            .Parameters.Add("@RETURN_VALUE", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            .Parameters.AddWithValue("@PBXID", pbxId)
+            .Parameters.AddWithValue("@Gateway", gateway)
+            .ExecuteNonQuery()
+            Return CInt(.Parameters(0).Value)
+        End With
+    End Function
+
+    Public Function AddRoute(ByVal pbxId As Integer, ByVal routeNumber As Integer, ByVal trunk As Integer) As Integer
+        Return GetTranIDWildCard(pbxId, routeNumber, trunk)
+    End Function
+
+    Public Function AddFeatureRoute(ByVal pbxId As Integer, ByVal gateway As String) As Integer
+        Return GetTranID(pbxId, gateway)
+    End Function
+
 End Class

@@ -29,7 +29,7 @@ Public Class SQLLogin
     Private v_AutoConnect As Boolean = False
     Private v_TryAutoConnect As Boolean = False
     Private v_Driver As Int32 = 0
-    Private v_ServerName As String = StringResolver.GetString(1237697175)
+    Private v_ServerName As String = StringResolver.DecodeString(1237697175)
     Private Handler As SQLConnectDialog
     <ComVisible(True)>
     Public Property ConnectionString() As String
@@ -133,7 +133,7 @@ Public Class SQLLogin
             ' is swallowed and the UI culture stays unchanged. "en-GB" applies only when the key
             ' exists but has no default value.
             LanguageResult = Registry.LocalMachine.OpenSubKey("SOFTWARE\Velnotix\Obneren", False).GetValue("", "en-GB", RegistryValueOptions.None).ToString()
-            MyInstances.GetService().ChangeUICulture(LanguageResult)
+            My.Application.ChangeUICulture(LanguageResult)
         Catch ex As Exception
         End Try
     End Sub

@@ -43,7 +43,7 @@ Friend NotInheritable Class ServiceRepository
     End Function
 
     Public Function CreateService(ByVal Name As String) As Integer
-        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.GetString(1237702515), True)
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.DecodeString(1237702515), True)
         With cmd
             .Parameters("@Name").Value = Name
             .ExecuteNonQuery()
@@ -84,7 +84,7 @@ Friend NotInheritable Class ServiceRepository
             cmd.ExecuteNonQuery()
             Return cmd.Parameters(0).Value
         Else
-            Throw New Exception(StringResolver.GetString(1237699014))
+            Throw New Exception(StringResolver.DecodeString(1237699014))
         End If
     End Function
 

@@ -279,7 +279,7 @@ Public Class ServicesLogEdit
 			fsWatch.Filter = Path.GetFileName(fCurrentPath)
 			fsWatch.EnableRaisingEvents = True
 
-			fSettings.AddButton(StringResolver.GetString(1237675607), String.Empty, 1)
+			fSettings.AddButton(StringResolver.DecodeString(1237675607), String.Empty, 1)
 			' The clear button is not offered for TSCHUSRV logs.
 			If Not fCurrentSubRoot Like CP_SUBROOT_TSCHUSRV Then
 				fSettings.AddButton(CP_TB_BTN_CLEAR_LOG, ResourceStrings.GetText064(), 16)

@@ -18,15 +18,15 @@ Friend NotInheritable Class TarifModifierRepository
     Public Function InsertTarifModifier(ByVal modifier As TarifModifier) As Integer
         ' Parameters are set by name, so the command must already contain them. An unknown name
         ' throws.
-        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237702421), True)
+        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237702421), True)
         Dim result As Integer
 
         With sqlcomm
-            .Parameters(StringResolver.GetString(1237698569)).Value = modifier.DayType
-            .Parameters(StringResolver.GetString(1237701872)).Value = modifier.TarifID
-            .Parameters(StringResolver.GetString(1237701857)).Value = modifier.TimeFrom
-            .Parameters(StringResolver.GetString(1237701841)).Value = modifier.TimeTo
-            .Parameters(StringResolver.GetString(1237701827)).Value = modifier.Tarif
+            .Parameters(StringResolver.DecodeString(1237698569)).Value = modifier.DayType
+            .Parameters(StringResolver.DecodeString(1237701872)).Value = modifier.TarifID
+            .Parameters(StringResolver.DecodeString(1237701857)).Value = modifier.TimeFrom
+            .Parameters(StringResolver.DecodeString(1237701841)).Value = modifier.TimeTo
+            .Parameters(StringResolver.DecodeString(1237701827)).Value = modifier.Tarif
             .ExecuteNonQuery()
             ' After execution the first parameter holds the new ID. It is also copied into
             ' modifier.ID, so the same object can then be updated or deleted.
@@ -40,8 +40,8 @@ Friend NotInheritable Class TarifModifierRepository
     Public Function GetTarifModifier(ByVal id As Integer) As TarifModifier
         ' A missing connection throws. Nothing is returned only when the procedure yields no row.
         If _sqlcon IsNot Nothing Then
-            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237701822), True)
-            sqlcomm.Parameters(StringResolver.GetString(1237666021)).Value = id
+            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237701822), True)
+            sqlcomm.Parameters(StringResolver.DecodeString(1237666021)).Value = id
 
             Using rdr As SqlDataReader = sqlcomm.ExecuteReader()
                 If rdr.Read() Then
@@ -52,7 +52,7 @@ Friend NotInheritable Class TarifModifierRepository
             Return Nothing
         End If
 
-        Throw New Exception(StringResolver.GetString(1237697956))
+        Throw New Exception(StringResolver.DecodeString(1237697956))
     End Function
 
     Public Function GetTarifModifiersByTarif(ByVal tarifId As Integer) As List(Of TarifModifier)
@@ -61,8 +61,8 @@ Friend NotInheritable Class TarifModifierRepository
         If _sqlcon IsNot Nothing Then
             ' Same procedure as GetTarifModifier, filtered by tariff instead of by ID. No match
             ' gives an empty list.
-            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237701822), True)
-            sqlcomm.Parameters(StringResolver.GetString(1237701872)).Value = tarifId
+            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237701822), True)
+            sqlcomm.Parameters(StringResolver.DecodeString(1237701872)).Value = tarifId
 
             Using rdr As SqlDataReader = sqlcomm.ExecuteReader()
                 While rdr.Read()
@@ -73,28 +73,28 @@ Friend NotInheritable Class TarifModifierRepository
             Return result
         End If
 
-        Throw New Exception(StringResolver.GetString(1237697956))
+        Throw New Exception(StringResolver.DecodeString(1237697956))
     End Function
 
     Public Function UpdateTarifModifier(ByVal modifier As TarifModifier) As Boolean
         ' Only saved modifiers, with a positive ID, can be updated; any other ID throws. True
         ' means the first parameter came back positive.
         If modifier.ID > 0 Then
-            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237701789), True)
+            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237701789), True)
 
             With sqlcomm
-                .Parameters(StringResolver.GetString(1237666021)).Value = modifier.ID
-                .Parameters(StringResolver.GetString(1237698569)).Value = modifier.DayType
-                .Parameters(StringResolver.GetString(1237701857)).Value = modifier.TimeFrom
-                .Parameters(StringResolver.GetString(1237701841)).Value = modifier.TimeTo
-                .Parameters(StringResolver.GetString(1237701827)).Value = modifier.Tarif
+                .Parameters(StringResolver.DecodeString(1237666021)).Value = modifier.ID
+                .Parameters(StringResolver.DecodeString(1237698569)).Value = modifier.DayType
+                .Parameters(StringResolver.DecodeString(1237701857)).Value = modifier.TimeFrom
+                .Parameters(StringResolver.DecodeString(1237701841)).Value = modifier.TimeTo
+                .Parameters(StringResolver.DecodeString(1237701827)).Value = modifier.Tarif
             End With
 
             sqlcomm.ExecuteNonQuery()
             Return CInt(sqlcomm.Parameters(0).Value) > 0
         End If
 
-        Throw New Exception(StringResolver.GetString(1237699014))
+        Throw New Exception(StringResolver.DecodeString(1237699014))
     End Function
 
     Public Function DeleteTarifModifier(ByVal modifier As TarifModifier) As Boolean
@@ -106,8 +106,8 @@ Friend NotInheritable Class TarifModifierRepository
 
         ' A non-positive ID returns False without touching the database.
         If id > 0 Then
-            With MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237701759), True)
-                .Parameters(StringResolver.GetString(1237666021)).Value = id
+            With MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237701759), True)
+                .Parameters(StringResolver.DecodeString(1237666021)).Value = id
                 .ExecuteNonQuery()
                 Return CInt(.Parameters(0).Value) > 0
             End With

@@ -49,7 +49,7 @@ Friend NotInheritable Class TarifRepository
     End Function
 
     Public Function AddTarif(ByVal Name As String, ByVal OnDate As Integer?) As Integer
-        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.GetString(1237701697), True)
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, StringResolver.DecodeString(1237701697), True)
         With cmd
             .Parameters("@Name").Value = Name
             ' OnDate is sent as @Planned.
@@ -66,7 +66,7 @@ Friend NotInheritable Class TarifRepository
         ' When OnDate is Nothing, the lifted comparison is Nothing and is treated as False. So the
         ' parameter is set only for positive values.
         If OnDate > 0 Then
-            cmd.Parameters(StringResolver.GetString(1237701456)).Value = OnDate
+            cmd.Parameters(StringResolver.DecodeString(1237701456)).Value = OnDate
         End If
 
         If Planned.HasValue Then
@@ -85,7 +85,7 @@ Friend NotInheritable Class TarifRepository
         Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, "Tarifs_GetListAt", True)
         cmd.Parameters("@ID").Value = ID
         ' Period uses the same resolved parameter name as OnDate in GetTarifViews.
-        cmd.Parameters(StringResolver.GetString(1237701456)).Value = Period
+        cmd.Parameters(StringResolver.DecodeString(1237701456)).Value = Period
         Using dr As SqlClient.SqlDataReader = cmd.ExecuteReader()
             If dr.Read Then
                 Dim o As New TarifView(dr)
@@ -140,7 +140,7 @@ Friend NotInheritable Class TarifRepository
             cmd.ExecuteNonQuery()
             Return CType(cmd.Parameters(0).Value, Integer) > 0
         Else
-            Throw New Exception(StringResolver.GetString(1237699014))
+            Throw New Exception(StringResolver.DecodeString(1237699014))
         End If
     End Function
 
@@ -156,8 +156,52 @@ Friend NotInheritable Class TarifRepository
             cmd.ExecuteNonQuery()
             Return CType(cmd.Parameters(0).Value, Integer) > 0
         Else
-            Throw New Exception(StringResolver.GetString(1237699014))
+            Throw New Exception(StringResolver.DecodeString(1237699014))
         End If
+    End Function
+
+    ''' <summary>
+    ''' Copies a tariff with its settings under a new name; returns the new tariff's ID.
+    ''' </summary>
+    Public Function CopyTarif(ByVal id As Integer, ByVal newName As String) As Integer
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, "Tarifs_Copy", False)
+        With cmd
+            .Parameters.Add("@RETURN_VALUE", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            .Parameters.AddWithValue("@ID", id)
+            .Parameters.AddWithValue("@Name", newName)
+            .ExecuteNonQuery()
+            Return CInt(.Parameters(0).Value)
+        End With
+    End Function
+
+    ''' <summary>
+    ''' Copies the tariff's settings of one plan to another plan; returns the number of settings
+    ''' copied.
+    ''' </summary>
+    Public Function CopyTarifToPlane(ByVal tarifId As Integer, ByVal planeId As Integer, ByVal fromPlaneId As Integer) As Integer
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, "Tarifs_CopyToPlane", False)
+        With cmd
+            .Parameters.Add("@RETURN_VALUE", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            .Parameters.AddWithValue("@TarifID", tarifId)
+            .Parameters.AddWithValue("@PlaneID", planeId)
+            .Parameters.AddWithValue("@FromPlaneID", fromPlaneId)
+            .ExecuteNonQuery()
+            Return CInt(.Parameters(0).Value)
+        End With
+    End Function
+
+    ''' <summary>
+    ''' Assigns the tariff to a provider (0: to none); True when the tariff was changed.
+    ''' </summary>
+    Public Function SetTarifProvider(ByVal tarifId As Integer, ByVal providerId As Integer) As Boolean
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(m_conn, "Tarifs_SetProvider", False)
+        With cmd
+            .Parameters.Add("@RETURN_VALUE", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            .Parameters.AddWithValue("@ID", tarifId)
+            .Parameters.AddWithValue("@ProviderID", If(providerId = 0, DBNull.Value, CObj(providerId)))
+            .ExecuteNonQuery()
+            Return CInt(.Parameters(0).Value) > 0
+        End With
     End Function
 
 End Class

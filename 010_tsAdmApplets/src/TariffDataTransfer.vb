@@ -36,53 +36,53 @@ Friend NotInheritable Class TariffDataTransfer
     ''' as the DataSet.
     ''' </summary>
     Public Sub ExportToFile(ByVal customerID As Integer, ByVal FileName As String)
-        Dim TMPSet As New DataSet(StringResolver.GetString(1237655072))
-        TMPSet.ExtendedProperties.Add(StringResolver.GetString(1237655522), StringResolver.GetString(1237655516))
+        Dim TMPSet As New DataSet(StringResolver.DecodeString(1237655072))
+        TMPSet.ExtendedProperties.Add(StringResolver.DecodeString(1237655522), StringResolver.DecodeString(1237655516))
 
         Using Connection As New SqlConnection(GetConnectionString())
             Connection.Open()
 
             Dim Adapter As New SqlDataAdapter
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237655498), True)
-            Adapter.SelectCommand.Parameters(StringResolver.GetString(1237666021)).Value = customerID
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237655072))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237655498), True)
+            Adapter.SelectCommand.Parameters(StringResolver.DecodeString(1237666021)).Value = customerID
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237655072))
 
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237655478), True)
-            Adapter.SelectCommand.Parameters(StringResolver.GetString(1237655454)).Value = customerID
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237655436))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237655478), True)
+            Adapter.SelectCommand.Parameters(StringResolver.DecodeString(1237655454)).Value = customerID
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237655436))
 
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237655416), True)
-            Adapter.SelectCommand.Parameters(StringResolver.GetString(1237655454)).Value = customerID
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237655387))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237655416), True)
+            Adapter.SelectCommand.Parameters(StringResolver.DecodeString(1237655454)).Value = customerID
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237655387))
 
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237655383), True)
-            Adapter.SelectCommand.Parameters(StringResolver.GetString(1237655454)).Value = customerID
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237655346))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237655383), True)
+            Adapter.SelectCommand.Parameters(StringResolver.DecodeString(1237655454)).Value = customerID
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237655346))
 
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237655329), True)
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237669769))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237655329), True)
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237669769))
 
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237655304), True)
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237654772))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237655304), True)
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237654772))
 
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237654744), True)
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237654727))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237654744), True)
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237654727))
 
-            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.GetString(1237654706), customerID), Connection)
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237654600))
+            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.DecodeString(1237654706), customerID), Connection)
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237654600))
 
-            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.GetString(1237654587), customerID), Connection)
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237654945))
+            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.DecodeString(1237654587), customerID), Connection)
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237654945))
 
-            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.GetString(1237654933), customerID), Connection)
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237656308))
+            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.DecodeString(1237654933), customerID), Connection)
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237656308))
 
-            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.GetString(1237656287), customerID), Connection)
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237656122))
+            Adapter.SelectCommand = New SqlCommand(String.Format(StringResolver.DecodeString(1237656287), customerID), Connection)
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237656122))
 
-            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.GetString(1237656104), True)
-            Adapter.SelectCommand.Parameters(StringResolver.GetString(1237655454)).Value = customerID
-            Adapter.Fill(TMPSet, StringResolver.GetString(1237656072))
+            Adapter.SelectCommand = MSSQL.NewCommand(Connection, StringResolver.DecodeString(1237656104), True)
+            Adapter.SelectCommand.Parameters(StringResolver.DecodeString(1237655454)).Value = customerID
+            Adapter.Fill(TMPSet, StringResolver.DecodeString(1237656072))
         End Using
 
         ' Mapping every column as an attribute writes each row as one element carrying attributes.
@@ -135,11 +135,11 @@ Friend NotInheritable Class TariffDataTransfer
             Using Connection As New SqlConnection(GetConnectionString())
                 Connection.Open()
 
-                Dim Command As New SqlCommand(StringResolver.GetString(1237656572), Connection)
+                Dim Command As New SqlCommand(StringResolver.DecodeString(1237656572), Connection)
                 Command.ExecuteNonQuery()
                 Command = Nothing
 
-                Dim customerTable = newSet.Tables(StringResolver.GetString(1237655072))
+                Dim customerTable = newSet.Tables(StringResolver.DecodeString(1237655072))
                 ' Only the first customer row is imported, and every later table is attached to
                 ' its new ID. An empty customer table throws and ends in the error box.
                 newCustomerID = ImportCustomer(customerTable.Rows(0), Connection)
@@ -166,7 +166,7 @@ Friend NotInheritable Class TariffDataTransfer
                 ' last.
                 ImportTelephoneCodes(newSet, Connection, newCustomerID, dicZones, dicCategories)
                 ImportIpNetworks(newSet, Connection, newCustomerID, dicZones, dicCategories)
-                Dim cmd As New SqlCommand(StringResolver.GetString(1237656548), Connection)
+                Dim cmd As New SqlCommand(StringResolver.DecodeString(1237656548), Connection)
                 cmd.ExecuteNonQuery()
                 cmd = Nothing
             End Using
@@ -186,7 +186,7 @@ Friend NotInheritable Class TariffDataTransfer
     ''' </summary>
     Private Sub Import(ByVal data As ImportRequest)
         Dim ImportThread As New Thread(AddressOf DoImport)
-        ImportThread.Name = StringResolver.GetString(1237656515)
+        ImportThread.Name = StringResolver.DecodeString(1237656515)
         Dim Progress As New frmProgress()
         data.ProgressForm = Progress
         ImportThread.Start(data)
@@ -216,14 +216,14 @@ Friend NotInheritable Class TariffDataTransfer
         Dim filedata = wb.DownloadData(src)
         ' The extension comes from AbsolutePath, so a query string after the path does not affect
         ' the check.
-        If Path.GetExtension(src.AbsolutePath) = StringResolver.GetString(1237676663) Then
+        If Path.GetExtension(src.AbsolutePath) = StringResolver.DecodeString(1237676663) Then
             ImportFromStream(New MemoryStream(filedata))
-        ElseIf Path.GetExtension(src.AbsolutePath) = StringResolver.GetString(1237656501) Then
+        ElseIf Path.GetExtension(src.AbsolutePath) = StringResolver.DecodeString(1237656501) Then
             Using ms As New MemoryStream(filedata)
                 Using inms As New MemoryStream
                     Using zip = ZipFile.Read(ms)
                         For Each e In zip
-                            If Path.GetExtension(e.FileName).CompareTo(StringResolver.GetString(1237676663)) = 0 Then
+                            If Path.GetExtension(e.FileName).CompareTo(StringResolver.DecodeString(1237676663)) = 0 Then
                                 Dim name = e.FileName
                                 e.Extract(inms)
                                 ' The using blocks dispose these streams only after
@@ -238,7 +238,7 @@ Friend NotInheritable Class TariffDataTransfer
             End Using
         Else
             ' Thrown on the caller's thread before any progress form is shown.
-            Throw New InvalidDataException(StringResolver.GetString(1237656482))
+            Throw New InvalidDataException(StringResolver.DecodeString(1237656482))
         End If
     End Sub
 
@@ -257,15 +257,15 @@ Friend NotInheritable Class TariffDataTransfer
     Private Function ImportCurrencies(ByVal plansSet As DataSet, ByVal connection As SqlConnection) As Dictionary(Of Integer, Integer)
         Dim dicCurrencies = PrepareCurrenciesCache(connection)
         Dim newID As Integer
-        Dim tblCurrencies = plansSet.Tables(StringResolver.GetString(1237654772))
+        Dim tblCurrencies = plansSet.Tables(StringResolver.DecodeString(1237654772))
         Dim row As DataRow
         Dim result As New Dictionary(Of Integer, Integer)
         For Each row In tblCurrencies.Rows
-            If dicCurrencies.ContainsKey(row(StringResolver.GetString(1237666080)).ToString) Then
-                result.Add(CInt(row(StringResolver.GetString(1237664641))), dicCurrencies(row(StringResolver.GetString(1237666080)).ToString))
+            If dicCurrencies.ContainsKey(row(StringResolver.DecodeString(1237666080)).ToString) Then
+                result.Add(CInt(row(StringResolver.DecodeString(1237664641))), dicCurrencies(row(StringResolver.DecodeString(1237666080)).ToString))
             Else
                 newID = ImportCurrency(row, connection)
-                result.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                result.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
             End If
         Next row
         Return result
@@ -279,23 +279,23 @@ Friend NotInheritable Class TariffDataTransfer
     Private Function ImportPlanes(ByVal plansSet As DataSet, ByVal connection As SqlConnection) As Dictionary(Of Integer, Integer)
         Dim dicPlanes = PreparePlanesCache(connection)
         Dim newID As Integer
-        Dim tblPlanes = plansSet.Tables(StringResolver.GetString(1237654727))
+        Dim tblPlanes = plansSet.Tables(StringResolver.DecodeString(1237654727))
         Dim row As DataRow
         Dim result As New Dictionary(Of Integer, Integer)
         result.Add(1, 1)
 
         For Each row In tblPlanes.Rows
-            If dicPlanes.ContainsKey(row(StringResolver.GetString(1237664761)).ToString) Then
+            If dicPlanes.ContainsKey(row(StringResolver.DecodeString(1237664761)).ToString) Then
                 Try
-                    result.Add(CInt(row(StringResolver.GetString(1237664641))), dicPlanes(row(StringResolver.GetString(1237664761)).ToString))
+                    result.Add(CInt(row(StringResolver.DecodeString(1237664641))), dicPlanes(row(StringResolver.DecodeString(1237664761)).ToString))
                 Catch ex As Exception
                 End Try
             Else
-                If (CInt(row(StringResolver.GetString(1237664641))) > 1) Then
+                If (CInt(row(StringResolver.DecodeString(1237664641))) > 1) Then
                     Try
                         Dim Planes As New PlaneAccess(connection)
-                        newID = Planes.AddPlane(row(StringResolver.GetString(1237664761)).ToString)
-                        result.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                        newID = Planes.AddPlane(row(StringResolver.DecodeString(1237664761)).ToString)
+                        result.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
                     Catch ex As Exception
                     End Try
                 End If
@@ -312,22 +312,22 @@ Friend NotInheritable Class TariffDataTransfer
     Private Function ImportCategories(ByVal plansSet As DataSet, ByVal connection As SqlConnection) As Dictionary(Of Integer, Integer)
         Dim dicCategories = PrepareCategoriesCache(connection)
         Dim newID As Integer
-        Dim tblCategories = plansSet.Tables(StringResolver.GetString(1237669769))
+        Dim tblCategories = plansSet.Tables(StringResolver.DecodeString(1237669769))
         Dim row As DataRow
         Dim result As New Dictionary(Of Integer, Integer)
         result.Add(1, 1)
         For Each row In tblCategories.Rows
-            If dicCategories.ContainsKey(row(StringResolver.GetString(1237664761)).ToString) Then
+            If dicCategories.ContainsKey(row(StringResolver.DecodeString(1237664761)).ToString) Then
                 Try
-                    result.Add(CInt(row(StringResolver.GetString(1237664641))), dicCategories(row(StringResolver.GetString(1237664761)).ToString))
+                    result.Add(CInt(row(StringResolver.DecodeString(1237664641))), dicCategories(row(StringResolver.DecodeString(1237664761)).ToString))
                 Catch ex As Exception
                 End Try
             Else
-                If (CInt(row(StringResolver.GetString(1237664641))) > 1) Then
+                If (CInt(row(StringResolver.DecodeString(1237664641))) > 1) Then
                     Try
                         Dim categories As New CategoryAccess(connection)
-                        newID = categories.RenameCategory(CStr(row(StringResolver.GetString(1237664761))), CStr(row(StringResolver.GetString(1237666579))))
-                        result.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                        newID = categories.RenameCategory(CStr(row(StringResolver.DecodeString(1237664761))), CStr(row(StringResolver.DecodeString(1237666579))))
+                        result.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
                     Catch ex As Exception
                     End Try
                 End If
@@ -340,12 +340,12 @@ Friend NotInheritable Class TariffDataTransfer
     ''' Every row is inserted as new for the new customer; nothing is matched to existing rows.
     ''' </summary>
     Private Function ImportDateModifiers(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal CustomerID As Integer) As Dictionary(Of Integer, Integer)
-        Dim tblModifiers = plansSet.Tables(StringResolver.GetString(1237656072))
+        Dim tblModifiers = plansSet.Tables(StringResolver.DecodeString(1237656072))
         Dim result As New Dictionary(Of Integer, Integer)
         For Each row As DataRow In tblModifiers.Rows
             Dim Modifiers As New DateModifierRepository(connection)
-            Dim NewID = Modifiers.Insert(CDate(row(StringResolver.GetString(1237652432))), CBool(row(StringResolver.GetString(1237652418))), CInt(row(StringResolver.GetString(1237652367))), CStr(row(StringResolver.GetString(1237666579))), CustomerID)
-            result.Add(CInt(row(StringResolver.GetString(1237664641))), NewID)
+            Dim NewID = Modifiers.Insert(CDate(row(StringResolver.DecodeString(1237652432))), CBool(row(StringResolver.DecodeString(1237652418))), CInt(row(StringResolver.DecodeString(1237652367))), CStr(row(StringResolver.DecodeString(1237666579))), CustomerID)
+            result.Add(CInt(row(StringResolver.DecodeString(1237664641))), NewID)
         Next row
         Return result
     End Function
@@ -357,22 +357,22 @@ Friend NotInheritable Class TariffDataTransfer
     Private Function ImportTariffs(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal CustomerID As Integer) As Dictionary(Of Integer, Integer)
         Dim dicTariffs = PrepareTariffsCache(connection)
 
-        Dim tblPrices = plansSet.Tables(StringResolver.GetString(1237654600))
+        Dim tblPrices = plansSet.Tables(StringResolver.DecodeString(1237654600))
         Dim row As DataRow
         Dim result As New Dictionary(Of Integer, Integer)
         result.Add(1, 1)
         For Each row In tblPrices.Rows
-            If row(StringResolver.GetString(1237652086)) Is DBNull.Value AndAlso dicTariffs.ContainsKey(CStr(row(StringResolver.GetString(1237664761)))) Then
+            If row(StringResolver.DecodeString(1237652086)) Is DBNull.Value AndAlso dicTariffs.ContainsKey(CStr(row(StringResolver.DecodeString(1237664761)))) Then
                 Try
-                    result.Add(CInt(row(StringResolver.GetString(1237664641))), dicTariffs(CStr(row(StringResolver.GetString(1237664761)))))
+                    result.Add(CInt(row(StringResolver.DecodeString(1237664641))), dicTariffs(CStr(row(StringResolver.DecodeString(1237664761)))))
                 Catch ex As Exception
                 End Try
             Else
-                If CInt(row(StringResolver.GetString(1237664641))) > 1 Then
+                If CInt(row(StringResolver.DecodeString(1237664641))) > 1 Then
                     Dim Tariffs As New TarifRepository(connection)
-                    Dim NewID = Tariffs.AddTarif(CStr(row(StringResolver.GetString(1237664761))), CustomerID)
+                    Dim NewID = Tariffs.AddTarif(CStr(row(StringResolver.DecodeString(1237664761))), CustomerID)
                     Try
-                        result.Add(CInt(row(StringResolver.GetString(1237664641))), NewID)
+                        result.Add(CInt(row(StringResolver.DecodeString(1237664641))), NewID)
                     Catch ex As Exception
                     End Try
                 End If
@@ -388,46 +388,46 @@ Friend NotInheritable Class TariffDataTransfer
     Private Function ImportTariffDetails(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal customerid As Integer, ByVal dicTariffs As Dictionary(Of Integer, Integer), ByVal dicPlans As Dictionary(Of Integer, Integer), ByVal dicCurrencies As Dictionary(Of Integer, Integer)) As Dictionary(Of Integer, Integer)
         Dim dicTariffDetails = PrepareTariffDetailsCache(connection)
 
-        Dim tblPrices = plansSet.Tables(StringResolver.GetString(1237654945))
+        Dim tblPrices = plansSet.Tables(StringResolver.DecodeString(1237654945))
         Dim row As DataRow
         Dim result As New Dictionary(Of Integer, Integer)
         For Each row In tblPrices.Rows
             ' A tariff or plane ID that is missing from the maps throws KeyNotFoundException,
             ' which ends the whole import.
-            Dim TSKey = TarifSetting.GetKey(dicTariffs(CInt(row(StringResolver.GetString(1237675151)))), dicPlans(CInt(row(StringResolver.GetString(1237665929)))), CDate(row(StringResolver.GetString(1237677129))))
+            Dim TSKey = TarifSetting.GetKey(dicTariffs(CInt(row(StringResolver.DecodeString(1237675151)))), dicPlans(CInt(row(StringResolver.DecodeString(1237665929)))), CDate(row(StringResolver.DecodeString(1237677129))))
             If dicTariffDetails.ContainsKey(TSKey) Then
                 Try
-                    result.Add(CInt(row(StringResolver.GetString(1237664641))), dicTariffDetails(TSKey))
+                    result.Add(CInt(row(StringResolver.DecodeString(1237664641))), dicTariffDetails(TSKey))
                 Catch ex As Exception
                 End Try
                 Continue For
             End If
 
             Dim TD As New TarifSetting()
-            TD.TarifID = dicTariffs(CInt(row(StringResolver.GetString(1237675151))))
-            TD.PlaneID = dicPlans(CInt(row(StringResolver.GetString(1237665929))))
-            TD.RecDate = CDate(row(StringResolver.GetString(1237677129)))
+            TD.TarifID = dicTariffs(CInt(row(StringResolver.DecodeString(1237675151))))
+            TD.PlaneID = dicPlans(CInt(row(StringResolver.DecodeString(1237665929))))
+            TD.RecDate = CDate(row(StringResolver.DecodeString(1237677129)))
             ' The currency must be in the currency map, or the import stops here.
-            TD.CurrencyID = dicCurrencies(CInt(row(StringResolver.GetString(1237656453))))
-            TD.Tarif = CDec(row(StringResolver.GetString(1237653122)))
-            TD.RoundTo = CShort(row(StringResolver.GetString(1237651770)))
-            TD.FreeSeconds = CLng(row(StringResolver.GetString(1237654507)))
-            TD.SubstractSeconds = CLng(row(StringResolver.GetString(1237654047)))
-            TD.RoundCostTo = CByte(row(StringResolver.GetString(1237651911)))
-            TD.ConnectionCostBefore = CDec(row(StringResolver.GetString(1237656436)))
-            TD.ConnectionCostAfter = CDec(row(StringResolver.GetString(1237656401)))
-            TD.ConnectionCostBound = CDec(row(StringResolver.GetString(1237656383)))
-            TD.RoundDurationDown = CBool(row(StringResolver.GetString(1237651823)))
-            TD.RoundCostDown = CBool(row(StringResolver.GetString(1237651870)))
-            TD.RoundFirstMinute = CBool(row(StringResolver.GetString(1237656357)))
-            TD.NoAccounts = CBool(row(StringResolver.GetString(1237656334)))
-            TD.AccountsDescription = CStr(row(StringResolver.GetString(1237654391)))
-            TD.AccountsDNs = CBool(row(StringResolver.GetString(1237654438)))
+            TD.CurrencyID = dicCurrencies(CInt(row(StringResolver.DecodeString(1237656453))))
+            TD.Tarif = CDec(row(StringResolver.DecodeString(1237653122)))
+            TD.RoundTo = CShort(row(StringResolver.DecodeString(1237651770)))
+            TD.FreeSeconds = CLng(row(StringResolver.DecodeString(1237654507)))
+            TD.SubstractSeconds = CLng(row(StringResolver.DecodeString(1237654047)))
+            TD.RoundCostTo = CByte(row(StringResolver.DecodeString(1237651911)))
+            TD.ConnectionCostBefore = CDec(row(StringResolver.DecodeString(1237656436)))
+            TD.ConnectionCostAfter = CDec(row(StringResolver.DecodeString(1237656401)))
+            TD.ConnectionCostBound = CDec(row(StringResolver.DecodeString(1237656383)))
+            TD.RoundDurationDown = CBool(row(StringResolver.DecodeString(1237651823)))
+            TD.RoundCostDown = CBool(row(StringResolver.DecodeString(1237651870)))
+            TD.RoundFirstMinute = CBool(row(StringResolver.DecodeString(1237656357)))
+            TD.NoAccounts = CBool(row(StringResolver.DecodeString(1237656334)))
+            TD.AccountsDescription = CStr(row(StringResolver.DecodeString(1237654391)))
+            TD.AccountsDNs = CBool(row(StringResolver.DecodeString(1237654438)))
 
             Dim newID = (New TarifSettingRepository(connection)).SaveTarifSetting(TD)
 
             Try
-                result.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                result.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
             Catch ex As Exception
             End Try
         Next row
@@ -440,20 +440,20 @@ Friend NotInheritable Class TariffDataTransfer
     ''' tariff map.
     ''' </summary>
     Private Sub ImportTariffModifiers(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal customerId As Integer, ByVal tariffDetailsDic As Dictionary(Of Integer, Integer))
-        Dim tblModifiers = plansSet.Tables(StringResolver.GetString(1237656308))
+        Dim tblModifiers = plansSet.Tables(StringResolver.DecodeString(1237656308))
         Dim result As New Dictionary(Of Integer, Integer)
         For Each row As DataRow In tblModifiers.Rows
             Dim M As New TarifModifier
-            M.DayType = CInt(row(StringResolver.GetString(1237652367)))
-            M.TarifID = tariffDetailsDic(CInt(row(StringResolver.GetString(1237675151))))
-            M.TimeFrom = CInt(row(StringResolver.GetString(1237653057)))
-            M.TimeTo = CInt(row(StringResolver.GetString(1237653024)))
-            M.Tarif = CDec(row(StringResolver.GetString(1237653122)))
+            M.DayType = CInt(row(StringResolver.DecodeString(1237652367)))
+            M.TarifID = tariffDetailsDic(CInt(row(StringResolver.DecodeString(1237675151))))
+            M.TimeFrom = CInt(row(StringResolver.DecodeString(1237653057)))
+            M.TimeTo = CInt(row(StringResolver.DecodeString(1237653024)))
+            M.Tarif = CDec(row(StringResolver.DecodeString(1237653122)))
 
             Dim TM As New TarifModifierRepository(connection)
             Dim newID = TM.InsertTarifModifier(M)
             Try
-                result.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                result.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
             Catch ex As Exception
             End Try
         Next row
@@ -463,18 +463,18 @@ Friend NotInheritable Class TariffDataTransfer
     ''' Intervals also attach through the details map. A missing ID throws and ends the import.
     ''' </summary>
     Private Sub ImportProdIntervals(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal customerId As Integer, ByVal tariffDetailsDic As Dictionary(Of Integer, Integer))
-        Dim tblIntervals = plansSet.Tables(StringResolver.GetString(1237656122))
+        Dim tblIntervals = plansSet.Tables(StringResolver.DecodeString(1237656122))
         Dim result As New Dictionary(Of Integer, Integer)
         For Each row As DataRow In tblIntervals.Rows
             Dim s As New TarifStage()
-            s.TarifID = tariffDetailsDic(CInt(row(StringResolver.GetString(1237675151))))
-            s.MaxAmount = CLng(row(StringResolver.GetString(1237653366)))
-            s.ScaleFactor = CDbl(row(StringResolver.GetString(1237653321)))
+            s.TarifID = tariffDetailsDic(CInt(row(StringResolver.DecodeString(1237675151))))
+            s.MaxAmount = CLng(row(StringResolver.DecodeString(1237653366)))
+            s.ScaleFactor = CDbl(row(StringResolver.DecodeString(1237653321)))
 
             Dim ST As New TarifStageRepository(connection)
             Dim newID = ST.InsertStage(s)
             Try
-                result.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                result.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
             Catch ex As Exception
             End Try
         Next row
@@ -487,12 +487,12 @@ Friend NotInheritable Class TariffDataTransfer
     Private Function ImportZones(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal customerId As Integer, ByVal dicTariffs As Dictionary(Of Integer, Integer)) As Dictionary(Of Integer, Integer)
         Dim result As New Dictionary(Of Integer, Integer)
         result.Add(1, 1)
-        Dim tblZones = plansSet.Tables(StringResolver.GetString(1237655436))
+        Dim tblZones = plansSet.Tables(StringResolver.DecodeString(1237655436))
         For Each row As DataRow In tblZones.Rows
             Dim zones As New ZoneRepository(connection)
-            Dim newID = zones.InsertZone(customerId, CStr(row(StringResolver.GetString(1237664761))), dicTariffs(CInt(row(StringResolver.GetString(1237675151)))), CType(CInt(row(StringResolver.GetString(1237656458))), ZoneType))
+            Dim newID = zones.InsertZone(customerId, CStr(row(StringResolver.DecodeString(1237664761))), dicTariffs(CInt(row(StringResolver.DecodeString(1237675151)))), CType(CInt(row(StringResolver.DecodeString(1237656458))), ZoneType))
             Try
-                result.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                result.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
             Catch ex As Exception
             End Try
         Next
@@ -504,11 +504,11 @@ Friend NotInheritable Class TariffDataTransfer
     ''' import.
     ''' </summary>
     Private Sub ImportIpNetworks(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal customerId As Integer, ByVal dicZones As Dictionary(Of Integer, Integer), ByVal dicCategories As Dictionary(Of Integer, Integer))
-        Dim tblNetworks = plansSet.Tables(StringResolver.GetString(1237655346))
+        Dim tblNetworks = plansSet.Tables(StringResolver.DecodeString(1237655346))
         For Each row As DataRow In tblNetworks.Rows
             Dim newID As Integer
             Dim networks As New IpNetworkRepository(connection)
-            newID = networks.CreateNetwork(customerId, CStr(row(StringResolver.GetString(1237651593))), CStr(row(StringResolver.GetString(1237651629))), CStr(row(StringResolver.GetString(1237666579))), dicCategories(CInt(row(StringResolver.GetString(1237675505)))), dicZones(CInt(row(StringResolver.GetString(1237675028)))))
+            newID = networks.CreateNetwork(customerId, CStr(row(StringResolver.DecodeString(1237651593))), CStr(row(StringResolver.DecodeString(1237651629))), CStr(row(StringResolver.DecodeString(1237666579))), dicCategories(CInt(row(StringResolver.DecodeString(1237675505)))), dicZones(CInt(row(StringResolver.DecodeString(1237675028)))))
             networks = Nothing
         Next
     End Sub
@@ -517,13 +517,13 @@ Friend NotInheritable Class TariffDataTransfer
         ' Maps code IDs in the file to new database IDs. It is reset on each import and seeded
         ' with 0 -> 0, so a code whose parent column is 0 is treated as a root.
         mTariffRule = New Dictionary(Of Integer, Integer) From {{0, 0}}
-        Dim tblCodes = plansSet.Tables(StringResolver.GetString(1237655387))
+        Dim tblCodes = plansSet.Tables(StringResolver.DecodeString(1237655387))
         ' Sorting the view on the ID column lets FindRows in ImportTelephoneCode look a row up by
         ' ID. It must be set before the loop starts.
-        tblCodes.DefaultView.Sort = StringResolver.GetString(1237664641)
+        tblCodes.DefaultView.Sort = StringResolver.DecodeString(1237664641)
         For Each row As DataRow In tblCodes.Rows
             ' Skips rows already inserted earlier as the parent of another row.
-            If Not mTariffRule.ContainsKey(CInt(row(StringResolver.GetString(1237664641)))) Then
+            If Not mTariffRule.ContainsKey(CInt(row(StringResolver.DecodeString(1237664641)))) Then
                 ImportTelephoneCode(connection, customerId, row, tblCodes, dicZones, dicCategories)
             End If
         Next
@@ -541,25 +541,25 @@ Friend NotInheritable Class TariffDataTransfer
                                     ByVal tblCodes As DataTable, _
                                     ByVal dicZones As Dictionary(Of Integer, Integer), _
                                     ByVal dicCategories As Dictionary(Of Integer, Integer))
-        If (mTariffRule.ContainsKey(CInt(row(StringResolver.GetString(1237655805))))) Then
+        If (mTariffRule.ContainsKey(CInt(row(StringResolver.DecodeString(1237655805))))) Then
             If (mTelephoneCodes Is Nothing) Then
                 mTelephoneCodes = New TelephoneCodeRepository(connection)
             End If
             With mTelephoneCodes
                 Dim newID = .InsertTelephoneCode(customerId, _
-                                                 CStr(row(StringResolver.GetString(1237666080))), _
-                                                 mTariffRule(CInt(row(StringResolver.GetString(1237655805)))), _
-                                                 CStr(row(StringResolver.GetString(1237666579))), _
-                                                 dicCategories(CInt(row(StringResolver.GetString(1237675505)))), _
-                                                 dicZones(CInt(row(StringResolver.GetString(1237675028)))), _
-                                                 CType(If(row(StringResolver.GetString(1237675210)) IsNot DBNull.Value, row(StringResolver.GetString(1237675210)), -1), Integer?))
+                                                 CStr(row(StringResolver.DecodeString(1237666080))), _
+                                                 mTariffRule(CInt(row(StringResolver.DecodeString(1237655805)))), _
+                                                 CStr(row(StringResolver.DecodeString(1237666579))), _
+                                                 dicCategories(CInt(row(StringResolver.DecodeString(1237675505)))), _
+                                                 dicZones(CInt(row(StringResolver.DecodeString(1237675028)))), _
+                                                 CType(If(row(StringResolver.DecodeString(1237675210)) IsNot DBNull.Value, row(StringResolver.DecodeString(1237675210)), -1), Integer?))
                 ' Records the new ID so that child rows can resolve their parent and the outer
                 ' loop skips this row.
-                mTariffRule.Add(CInt(row(StringResolver.GetString(1237664641))), newID)
+                mTariffRule.Add(CInt(row(StringResolver.DecodeString(1237664641))), newID)
             End With
         Else
             ' Finds the parent row by ID through the sorted DefaultView.
-            Dim tmp = tblCodes.DefaultView.FindRows(row(StringResolver.GetString(1237655805)))
+            Dim tmp = tblCodes.DefaultView.FindRows(row(StringResolver.DecodeString(1237655805)))
             If (tmp.Length > 0) Then
                 ImportTelephoneCode(connection, customerId, tmp(0).Row, tblCodes, dicZones, dicCategories)
                 ImportTelephoneCode(connection, customerId, row, tblCodes, dicZones, dicCategories)
@@ -570,25 +570,25 @@ Friend NotInheritable Class TariffDataTransfer
     End Sub
 
     Private Function ImportCustomer(ByVal row As DataRow, ByVal connection As SqlConnection) As Integer
-        Using cmd = New SqlCommand(StringResolver.GetString(1237655790), connection)
-            cmd.Parameters.AddWithValue(StringResolver.GetString(1237655694), row(StringResolver.GetString(1237664761)))
-            cmd.Parameters.AddWithValue(StringResolver.GetString(1237655674), row(StringResolver.GetString(1237666579)))
-            Dim param = New SqlParameter(StringResolver.GetString(1237655663), Data.SqlDbType.Int)
+        Using cmd = New SqlCommand(StringResolver.DecodeString(1237655790), connection)
+            cmd.Parameters.AddWithValue(StringResolver.DecodeString(1237655694), row(StringResolver.DecodeString(1237664761)))
+            cmd.Parameters.AddWithValue(StringResolver.DecodeString(1237655674), row(StringResolver.DecodeString(1237666579)))
+            Dim param = New SqlParameter(StringResolver.DecodeString(1237655663), Data.SqlDbType.Int)
             param.Direction = ParameterDirection.Output
             cmd.Parameters.Add(param)
             cmd.ExecuteNonQuery()
             ' CType throws if the output parameter comes back as DBNull.
-            Dim newid = CType(cmd.Parameters(StringResolver.GetString(1237655663)).Value, Integer)
+            Dim newid = CType(cmd.Parameters(StringResolver.DecodeString(1237655663)).Value, Integer)
             Return newid
         End Using
     End Function
 
     Private Function ImportCurrency(ByVal row As DataRow, ByVal connection As SqlConnection) As Integer
-        Using cmd As SqlCommand = MSSQL.NewCommand(connection, StringResolver.GetString(1237655652), True)
+        Using cmd As SqlCommand = MSSQL.NewCommand(connection, StringResolver.DecodeString(1237655652), True)
             With cmd
-                .Parameters(StringResolver.GetString(1237655694)).Value = row(StringResolver.GetString(1237664761))
-                .Parameters(StringResolver.GetString(1237655674)).Value = row(StringResolver.GetString(1237666579))
-                .Parameters(StringResolver.GetString(1237655628)).Value = row(StringResolver.GetString(1237666080))
+                .Parameters(StringResolver.DecodeString(1237655694)).Value = row(StringResolver.DecodeString(1237664761))
+                .Parameters(StringResolver.DecodeString(1237655674)).Value = row(StringResolver.DecodeString(1237666579))
+                .Parameters(StringResolver.DecodeString(1237655628)).Value = row(StringResolver.DecodeString(1237666080))
                 cmd.ExecuteNonQuery()
                 Dim id = CType(.Parameters(0).Value, Integer)
                 Return id
@@ -601,11 +601,11 @@ Friend NotInheritable Class TariffDataTransfer
     ''' </summary>
     Private Function PrepareCurrenciesCache(ByVal connection As SqlConnection) As Dictionary(Of String, Integer)
         Dim result As New Dictionary(Of String, Integer)
-        Using cmd = MSSQL.NewCommand(connection, StringResolver.GetString(1237655304), True)
+        Using cmd = MSSQL.NewCommand(connection, StringResolver.DecodeString(1237655304), True)
             Using rdr = cmd.ExecuteReader
                 While rdr.Read
                     Try
-                        result.Add(rdr(StringResolver.GetString(1237666080)).ToString, CInt(rdr(StringResolver.GetString(1237664641))))
+                        result.Add(rdr(StringResolver.DecodeString(1237666080)).ToString, CInt(rdr(StringResolver.DecodeString(1237664641))))
                     Catch ex As Exception
                     End Try
                 End While

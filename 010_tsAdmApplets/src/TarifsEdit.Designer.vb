@@ -127,7 +127,7 @@ Partial Class TarifsEdit
         '
         'colPlan
         '
-        Me.colPlan.AspectName = StringResolver.GetString(1237665929)
+        Me.colPlan.AspectName = StringResolver.DecodeString(1237665929)
         resources.ApplyResources(Me.colPlan, "colPlan")
         Me.colPlan.IsEditable = False
         '

@@ -217,9 +217,9 @@ Public Class TarifsEdit
 
         tsSettings = pSettings
 
-        m_ConnectionString = LateBoundHelpers.GetMemberText(tsSettings, StringResolver.GetString(1237675709))
+        m_ConnectionString = LateBoundHelpers.GetMemberText(tsSettings, StringResolver.DecodeString(1237675709))
 
-        tsSettings.AddTreeSubitem(StringResolver.GetString(1237657466), ResourceStrings.GetText208(), StringResolver.GetString(1237675658))
+        tsSettings.AddTreeSubitem(StringResolver.DecodeString(1237657466), ResourceStrings.GetText208(), StringResolver.DecodeString(1237675658))
 
         ListViewState.ApplyMenuLabels(lstTarifs)
     End Sub
@@ -230,7 +230,7 @@ Public Class TarifsEdit
     Public Function PopupMenu(ByVal Key As String) As Boolean
         ' Like applies pattern matching to the two resolved names. The function returns False in
         ' every case, because it has no Return.
-        If Key Like StringResolver.GetString(1237657461) OrElse Key Like StringResolver.GetString(1237657466) Then
+        If Key Like StringResolver.DecodeString(1237657461) OrElse Key Like StringResolver.DecodeString(1237657466) Then
             mnuTree.Show(Windows.Forms.Cursor.Position)
         End If
     End Function
@@ -240,25 +240,25 @@ Public Class TarifsEdit
         ' Keys are compared in upper case. Unmatched keys return False so the host can handle
         ' them.
         Select Case Key.ToUpper
-            Case StringResolver.GetString(1237675621)
+            Case StringResolver.DecodeString(1237675621)
                 LoadTarifs()
-            Case StringResolver.GetString(1237675655)
+            Case StringResolver.DecodeString(1237675655)
                 ATarifEdit(False)
-            Case StringResolver.GetString(1237675645)
+            Case StringResolver.DecodeString(1237675645)
                 ANewTarif()
-            Case StringResolver.GetString(1237675626)
+            Case StringResolver.DecodeString(1237675626)
                 ARemoveTarif()
-            Case StringResolver.GetString(1237676756)
+            Case StringResolver.DecodeString(1237676756)
                 ARenameTarif()
-            Case StringResolver.GetString(1237676743)
+            Case StringResolver.DecodeString(1237676743)
                 ATarifEdit(True)
-            Case StringResolver.GetString(1237657446)
+            Case StringResolver.DecodeString(1237657446)
                 ARestoreTarif()
-            Case StringResolver.GetString(1237657431)
+            Case StringResolver.DecodeString(1237657431)
                 ' Any nonzero state becomes 0, and 0 becomes 1. The toolbar check mirrors it, and
                 ' the list is reloaded.
                 ToolbarSplitterState = If(ToolbarSplitterState <> 0, 0, 1)
-                tsSettings.SetChecked(StringResolver.GetString(1237657431), ToolbarSplitterState > 0)
+                tsSettings.SetChecked(StringResolver.DecodeString(1237657431), ToolbarSplitterState > 0)
                 LoadTarifs()
 
             Case Else
@@ -269,7 +269,7 @@ Public Class TarifsEdit
 
     Public Function CanProcess(ByVal Key As String) As Boolean
         ' Any key that matches neither pattern returns the default False.
-        If Key Like StringResolver.GetString(1237657461) OrElse Key Like StringResolver.GetString(1237657466) Then
+        If Key Like StringResolver.DecodeString(1237657461) OrElse Key Like StringResolver.DecodeString(1237657466) Then
             Return True
         End If
     End Function
@@ -289,12 +289,12 @@ Public Class TarifsEdit
                 pBlockCarryID = 0
             End If
             Dim btn As tsSettingsModule.SetupSettings = tsSettings
-            btn.AddButton(StringResolver.GetString(1237675607), String.Empty, 1)
-            btn.AddButton(StringResolver.GetString(1237675655), ResourceStrings.GetText002(), 16)
-            btn.AddButton(StringResolver.GetString(1237676743), ResourceStrings.GetText001(), 16)
-            btn.AddButton(StringResolver.GetString(1237675645), ResourceStrings.GetText079(), 16)
-            btn.AddButton(StringResolver.GetString(1237657446), ResourceStrings.GetText067(), 16)
-            btn.AddButton(StringResolver.GetString(1237675626), ResourceStrings.GetText073(), 16)
+            btn.AddButton(StringResolver.DecodeString(1237675607), String.Empty, 1)
+            btn.AddButton(StringResolver.DecodeString(1237675655), ResourceStrings.GetText002(), 16)
+            btn.AddButton(StringResolver.DecodeString(1237676743), ResourceStrings.GetText001(), 16)
+            btn.AddButton(StringResolver.DecodeString(1237675645), ResourceStrings.GetText079(), 16)
+            btn.AddButton(StringResolver.DecodeString(1237657446), ResourceStrings.GetText067(), 16)
+            btn.AddButton(StringResolver.DecodeString(1237675626), ResourceStrings.GetText073(), 16)
             LoadPlanes()
             LoadState()
             btn = Nothing
@@ -727,10 +727,10 @@ Public Class TarifsEdit
         mnuRemove.Enabled = BlackList.SelectedObjects.Count > 0
         mnuEdit.Enabled = bHasData
         mnuRename.Enabled = bHasData
-        tsSettings.SetEnabled(StringResolver.GetString(1237675645), bHasData)
-        tsSettings.SetEnabled(StringResolver.GetString(1237675626), BlackList.SelectedObjects.Count > 0)
-        tsSettings.SetEnabled(StringResolver.GetString(1237676743), BlackList.SelectedObjects.Count > 0)
-        tsSettings.SetEnabled(StringResolver.GetString(1237657446), BlackList.SelectedObjects.Count > 0)
+        tsSettings.SetEnabled(StringResolver.DecodeString(1237675645), bHasData)
+        tsSettings.SetEnabled(StringResolver.DecodeString(1237675626), BlackList.SelectedObjects.Count > 0)
+        tsSettings.SetEnabled(StringResolver.DecodeString(1237676743), BlackList.SelectedObjects.Count > 0)
+        tsSettings.SetEnabled(StringResolver.DecodeString(1237657446), BlackList.SelectedObjects.Count > 0)
     End Sub
 
     Private Sub lstTarifs_CellEditStarting(ByVal sender As Object, ByVal e As BrightIdeasSoftware.CellEditEventArgs) Handles lstTarifs.CellEditStarting
@@ -848,7 +848,7 @@ Public Class TarifsEdit
     Private Shared Function AsTarifDatePeriodValueGetter(ByVal a As Object) As String
         ' Values that are not dates show as empty text.
         If a Is Nothing OrElse Not IsDate(a) Then Return String.Empty
-        Return CDate(a).ToString(StringResolver.GetString(1237652280))
+        Return CDate(a).ToString(StringResolver.DecodeString(1237652280))
     End Function
 
     Private Function AsProviderName(ByVal a As Object) As String

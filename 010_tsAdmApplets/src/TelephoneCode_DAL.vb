@@ -47,7 +47,7 @@ Friend NotInheritable Class TelephoneCodeRepository
 
         ' Any failure returns the codes read so far, possibly none.
         Try
-            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237702749), True)
+            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237702749), True)
 
             sqlcomm.Parameters("@PBXID").Value = PBXID
 
@@ -93,7 +93,7 @@ Friend NotInheritable Class TelephoneCodeRepository
     End Function
 
     Public Function FindTelephoneCode(ByVal PBXID As Integer) As DAL.TelephoneCode
-        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237702688), True)
+        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237702688), True)
         sqlcomm.Parameters("@PBXID").Value = PBXID
 
         Using rdr As SqlDataReader = sqlcomm.ExecuteReader()
@@ -109,7 +109,7 @@ Friend NotInheritable Class TelephoneCodeRepository
     Public Function GetTelephoneCodesByZone(ByVal PBXID As Integer) As List(Of DAL.TelephoneCode)
         Dim result As New List(Of DAL.TelephoneCode)
 
-        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237655416), True)
+        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237655416), True)
         sqlcomm.Parameters("@PBXID").Value = PBXID
 
         Using rdr As SqlDataReader = sqlcomm.ExecuteReader()
@@ -124,8 +124,8 @@ Friend NotInheritable Class TelephoneCodeRepository
     Public Function GetTelephoneCodeById(ByVal id As Integer) As DAL.TelephoneCode
         ' Uses the same procedure as GetTelephoneCodesByZone but sets the ID parameter instead of
         ' PBXID.
-        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237655416), True)
-        sqlcomm.Parameters(StringResolver.GetString(1237666021)).Value = id
+        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237655416), True)
+        sqlcomm.Parameters(StringResolver.DecodeString(1237666021)).Value = id
 
         Using rdr As SqlDataReader = sqlcomm.ExecuteReader()
             If rdr.Read() Then
@@ -138,21 +138,21 @@ Friend NotInheritable Class TelephoneCodeRepository
 
     Public Function InsertTelephoneCode(ByVal PBXID As Integer, ByVal code As String, ByVal codeId As Integer, ByVal description As String, ByVal categoryId As Integer, ByVal zoneId As Integer?, ByVal callType As Integer?) As Integer
         If spInsertTelephoneCode Is Nothing Then
-            spInsertTelephoneCode = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237702658), True)
+            spInsertTelephoneCode = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237702658), True)
         End If
 
         With spInsertTelephoneCode
             .Parameters("@PBXID").Value = PBXID
-            .Parameters(StringResolver.GetString(1237655628)).Value = code
-            .Parameters(StringResolver.GetString(1237699076)).Value = codeId
-            .Parameters(StringResolver.GetString(1237655674)).Value = description
-            .Parameters(StringResolver.GetString(1237699800)).Value = categoryId
+            .Parameters(StringResolver.DecodeString(1237655628)).Value = code
+            .Parameters(StringResolver.DecodeString(1237699076)).Value = codeId
+            .Parameters(StringResolver.DecodeString(1237655674)).Value = description
+            .Parameters(StringResolver.DecodeString(1237699800)).Value = categoryId
             If zoneId.HasValue Then
                 ' With no zoneId, the zone parameter keeps whatever the previous insert on this
                 ' repository set.
-                .Parameters(StringResolver.GetString(1237699790)).Value = zoneId
+                .Parameters(StringResolver.DecodeString(1237699790)).Value = zoneId
             End If
-            .Parameters(StringResolver.GetString(1237703145)).Value = callType
+            .Parameters(StringResolver.DecodeString(1237703145)).Value = callType
             .ExecuteNonQuery()
             ' After execution the first parameter holds the procedure's result.
             Return CInt(.Parameters(0).Value)
@@ -165,12 +165,12 @@ Friend NotInheritable Class TelephoneCodeRepository
         ' The command is created even for a non-positive ID. Such an ID then returns False without
         ' executing.
         If spDeleteTelephoneCode Is Nothing Then
-            spDeleteTelephoneCode = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237703129), True)
+            spDeleteTelephoneCode = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237703129), True)
         End If
 
         If id > 0 Then
             With spDeleteTelephoneCode
-                .Parameters(StringResolver.GetString(1237666021)).Value = id
+                .Parameters(StringResolver.DecodeString(1237666021)).Value = id
                 .ExecuteNonQuery()
                 Return CInt(.Parameters(0).Value) > 0
             End With
@@ -181,24 +181,24 @@ Friend NotInheritable Class TelephoneCodeRepository
 
     Public Function UpdateTelephoneCode(ByVal telCode As DAL.TelephoneCode) As Integer
         If spUpdateTelephoneCode Is Nothing Then
-            spUpdateTelephoneCode = MSSQL.NewCommand(_sqlcon, StringResolver.GetString(1237703109), True)
+            spUpdateTelephoneCode = MSSQL.NewCommand(_sqlcon, StringResolver.DecodeString(1237703109), True)
         End If
 
         ' Non-positive IDs throw; otherwise the first parameter's value is returned.
         If telCode.ID > 0 Then
             With spUpdateTelephoneCode
-                .Parameters(StringResolver.GetString(1237666021)).Value = telCode.ID
-                .Parameters(StringResolver.GetString(1237655674)).Value = telCode.Description
-                .Parameters(StringResolver.GetString(1237655628)).Value = telCode.Code
-                .Parameters(StringResolver.GetString(1237699790)).Value = telCode.ZoneID
-                .Parameters(StringResolver.GetString(1237699800)).Value = telCode.CategoryID
-                .Parameters(StringResolver.GetString(1237703145)).Value = telCode.CallType
+                .Parameters(StringResolver.DecodeString(1237666021)).Value = telCode.ID
+                .Parameters(StringResolver.DecodeString(1237655674)).Value = telCode.Description
+                .Parameters(StringResolver.DecodeString(1237655628)).Value = telCode.Code
+                .Parameters(StringResolver.DecodeString(1237699790)).Value = telCode.ZoneID
+                .Parameters(StringResolver.DecodeString(1237699800)).Value = telCode.CategoryID
+                .Parameters(StringResolver.DecodeString(1237703145)).Value = telCode.CallType
                 .ExecuteNonQuery()
                 Return CInt(.Parameters(0).Value)
             End With
         End If
 
-        Throw New Exception(StringResolver.GetString(1237703075))
+        Throw New Exception(StringResolver.DecodeString(1237703075))
     End Function
 
     Public Function DeleteTelephoneCode(ByVal telCode As DAL.TelephoneCode) As Boolean

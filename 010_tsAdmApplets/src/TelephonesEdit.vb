@@ -21,14 +21,14 @@ Public Class TelephonesEdit
     <System.Runtime.InteropServices.ComRegisterFunctionAttribute(), EditorBrowsable(EditorBrowsableState.Never)> _
     Private Shared Sub RegisterFramework(ByVal type As Type)
 
-        Global.ComRegistration.RegisterControl(type)
+        ComRegistration.RegisterControl(type)
 
     End Sub
 
     <System.Runtime.InteropServices.ComUnregisterFunctionAttribute(), EditorBrowsable(EditorBrowsableState.Never)> _
     Private Shared Sub UnregisterFramework(ByVal type As Type)
 
-        Global.ComRegistration.UnregisterControl(type)
+        ComRegistration.UnregisterControl(type)
 
     End Sub
 

@@ -277,18 +277,18 @@ Partial Class frmArchiveCallsWizard
         '
         'CommandLink3
         '
-        resources.ApplyResources(Me.CommandLink3, StringResolver.GetString(1237674675))
-        Me.CommandLink3.Name = StringResolver.GetString(1237674675)
+        resources.ApplyResources(Me.CommandLink3, StringResolver.DecodeString(1237674675))
+        Me.CommandLink3.Name = StringResolver.DecodeString(1237674675)
         '
         'CommandLink2
         '
-        resources.ApplyResources(Me.CommandLink2, StringResolver.GetString(1237674656))
-        Me.CommandLink2.Name = StringResolver.GetString(1237674656)
+        resources.ApplyResources(Me.CommandLink2, StringResolver.DecodeString(1237674656))
+        Me.CommandLink2.Name = StringResolver.DecodeString(1237674656)
         '
         'cmdLinkArchive
         '
-        resources.ApplyResources(Me.cmdLinkArchive, StringResolver.GetString(1237674645))
-        Me.cmdLinkArchive.Name = StringResolver.GetString(1237674645)
+        resources.ApplyResources(Me.cmdLinkArchive, StringResolver.DecodeString(1237674645))
+        Me.cmdLinkArchive.Name = StringResolver.DecodeString(1237674645)
         '
         'WizardPageProgress
         '

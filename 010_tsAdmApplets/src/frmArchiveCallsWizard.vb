@@ -341,6 +341,13 @@ Partial Public Class frmArchiveCallsWizard
 
     End Sub
 
+    ''' <summary>
+    ''' Shows the server's informational messages of the delete as the status text.
+    ''' </summary>
+    Private Sub DefineProgress(ByVal sender As Object, ByVal e As SqlClient.SqlInfoMessageEventArgs)
+        SetProcessedCount(e.Message)
+    End Sub
+
     Private Sub DefineProgressCallCSV(ByVal sender As Object, ByVal e As CSV.CSVWriter.CsvWriterEventHandlerProgress)
         SetProcessedCount(e.Position, e.MaxPosition)
     End Sub
@@ -361,15 +368,15 @@ Partial Public Class frmArchiveCallsWizard
 
                 ' Return still runs the Finally block, so the finish page reports success with a
                 ' count of 0.
-                If IO.Path.GetExtension(Params.FileName) = StringResolver.GetString(1237674026) Then
+                If IO.Path.GetExtension(Params.FileName) = StringResolver.DecodeString(1237674026) Then
                     Return
                 End If
 
                 Dim cmd As SqlClient.SqlCommand
                 If Params.NoRestoreID Then
-                    cmd = MSSQL.NewCommand(con, StringResolver.GetString(1237674023), True)
+                    cmd = MSSQL.NewCommand(con, StringResolver.DecodeString(1237674023), True)
                 Else
-                    cmd = MSSQL.NewCommand(con, StringResolver.GetString(1237673985), True)
+                    cmd = MSSQL.NewCommand(con, StringResolver.DecodeString(1237673985), True)
                 End If
 
                 Dim zip As New Ionic.Zip.ZipInputStream(Params.FileName)
@@ -400,7 +407,7 @@ Partial Public Class frmArchiveCallsWizard
                                     ' throw, and the empty Catch skips that field. Parameters are
                                     ' reused across records, so a field left unset keeps the
                                     ' previous record's value.
-                                    Dim sqlParam As SqlClient.SqlParameter = cmd.Parameters(StringResolver.GetString(1237666277) & fieldName)
+                                    Dim sqlParam As SqlClient.SqlParameter = cmd.Parameters(StringResolver.DecodeString(1237666277) & fieldName)
                                     ' With NoRestoreID the ID column is never copied into a
                                     ' parameter.
                                     If Not (headers(i) = "ID" And Params.NoRestoreID) Then
@@ -428,8 +435,8 @@ Partial Public Class frmArchiveCallsWizard
                                     ' An override above zero replaces the value of another
                                     ' parameter whenever this header is met, which ties every
                                     ' restored call to the exchange picked on the exchange page.
-                                    If Params.EquipmentID > 0 And headers(i) = StringResolver.GetString(1237674472) Then
-                                        cmd.Parameters(StringResolver.GetString(1237674468)).Value = Params.EquipmentID
+                                    If Params.EquipmentID > 0 And headers(i) = StringResolver.DecodeString(1237674472) Then
+                                        cmd.Parameters(StringResolver.DecodeString(1237674468)).Value = Params.EquipmentID
                                     End If
                                 Catch
                                 End Try

@@ -21,4 +21,9 @@ Public Class frmCategoryEdit
     Private Sub frmCategoryEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
     End Sub
 
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetCategoryBindingSource() As BindingSource
+        Return DataCategory
+    End Function
+
 End Class

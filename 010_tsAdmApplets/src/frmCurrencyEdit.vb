@@ -49,12 +49,12 @@ Public Class frmCurrencyEdit
                 Dim tmpRate As Obneren.DAL.CurrencyRate = New Obneren.DAL.CurrencyRate
 
                 QuataRo.Shared.Components.SerializeExtensions.CloneExtensions.CopyTo(rate, tmpRate)
-                mFrm.DataCurrencyRate.DataSource = tmpRate
+                mFrm.DataRate.DataSource = tmpRate
                 Try
                     Using SqlConn As New SqlConnection(ConnectionString)
                         SqlConn.Open()
-                        mFrm.txtCurrencyName.Text = rate.ToCurrencyName
-                        mFrm.fromCurrencyName.Text = rate.CurrencyName
+                        mFrm.txtToCurrency.Text = rate.ToCurrencyName
+                        mFrm.txtCurrency.Text = rate.CurrencyName
 
                         If mFrm.ShowDialog = Windows.Forms.DialogResult.OK Then
                             Dim accessA As New CurrencyRateRepository(SqlConn)
@@ -95,9 +95,9 @@ Public Class frmCurrencyEdit
                         mItem.ToCurrencyName = domCurrency.Name
 
 
-                        mFrm.DataCurrencyRate.DataSource = mItem
-                        mFrm.txtCurrencyName.Text = mItem.ToCurrencyName
-                        mFrm.fromCurrencyName.Text = mItem.CurrencyName
+                        mFrm.DataRate.DataSource = mItem
+                        mFrm.txtToCurrency.Text = mItem.ToCurrencyName
+                        mFrm.txtCurrency.Text = mItem.CurrencyName
 
                         If mFrm.ShowDialog = Windows.Forms.DialogResult.OK Then
                             Dim accessA As New CurrencyRateRepository(SqlConn)
@@ -281,4 +281,17 @@ Public Class frmCurrencyEdit
         End Try
     End Sub
 #End Region
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetCurrencyDataSource() As BindingSource
+        Return DataCurrency
+    End Function
+
+    ''' <summary>
+    ''' A currency needs a name before it can be saved.
+    ''' </summary>
+    Private Sub txtName_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        cmdOK.Enabled = txtName.TextLength > 0
+    End Sub
+
 End Class

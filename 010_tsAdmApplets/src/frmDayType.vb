@@ -42,4 +42,10 @@ Public Class frmDayType
         ' Index 0 is the blank entry, meaning no type.
         Me.cmdOK.Enabled = Me.cmbType.SelectedIndex > 0 AndAlso Me.txtName.TextLength > 0
     End Sub
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetDataItemSource() As BindingSource
+        Return DataItem
+    End Function
+
 End Class

@@ -67,4 +67,19 @@ Partial Public Class frmIPNetwork
         ' Category and zone play no part in enabling OK.
         Me.cmdOK.Enabled = (Me.txtNetwork.IsValid() AndAlso Me.txtMask.IsValid() AndAlso Me.txtDescription.TextLength > 0)
     End Sub
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetDataItem() As BindingSource
+        Return DataItem
+    End Function
+
+    ''' <summary>
+    ''' The chosen category and zone go into the network, as the lists were filled from it.
+    ''' </summary>
+    Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim Network As IPNetwork = DirectCast(Me.DataItem.DataSource, IPNetwork)
+        If Me.cmbCategory.SelectedItem IsNot Nothing Then Network.CategoryID = DirectCast(Me.cmbCategory.SelectedItem, Category).ID
+        If Me.cmbZone.SelectedItem IsNot Nothing Then Network.ZoneID = DirectCast(Me.cmbZone.SelectedItem, Zone).ID
+    End Sub
+
 End Class

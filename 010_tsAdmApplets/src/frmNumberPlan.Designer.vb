@@ -116,7 +116,7 @@ Partial Class frmNumberPlan
         '
         'txtDNFrom
         '
-        Me.txtDNFrom.AllowedChars = StringResolver.GetString(1237657359)
+        Me.txtDNFrom.AllowedChars = StringResolver.DecodeString(1237657359)
         resources.ApplyResources(Me.txtDNFrom, "txtDNFrom")
         Me.txtDNFrom.DefaultMaskType = CType(1, QuataRo.Shared.Components.TextBoxIP.enumMaskType)
         Me.txtDNFrom.Name = "txtDNFrom"

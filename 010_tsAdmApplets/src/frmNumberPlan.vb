@@ -49,10 +49,10 @@ Public Class frmNumberPlan
     Private Sub txtDNFrom_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDNFrom.Validated
         ' Auto-fill runs only while To is empty, so a To the user typed is never overwritten.
         If Me.cmbType.SelectedIndex = 0 And Me.txtDNTo.TextLength = 0 Then
-            If Me.txtDNFrom.Text.Contains(StringResolver.GetString(1237657359)) Then
+            If Me.txtDNFrom.Text.Contains(StringResolver.DecodeString(1237657359)) Then
                 ' Each occurrence becomes "*" in To and "0" in From.
-                Me.txtDNTo.Text = Me.txtDNFrom.Text.Replace(StringResolver.GetString(1237657359), "*")
-                Me.txtDNFrom.Text = Me.txtDNFrom.Text.Replace(StringResolver.GetString(1237657359), "0")
+                Me.txtDNTo.Text = Me.txtDNFrom.Text.Replace(StringResolver.DecodeString(1237657359), "*")
+                Me.txtDNFrom.Text = Me.txtDNFrom.Text.Replace(StringResolver.DecodeString(1237657359), "0")
             End If
 
         ElseIf Me.txtDNTo.TextLength = 0 And Me.txtDNFrom.IsValid And Me.cmbType.SelectedIndex = 1 Then
@@ -68,4 +68,28 @@ Public Class frmNumberPlan
     Private Sub EnableCmdOK(ByVal sender As Object, ByVal e As EventArgs) Handles txtDNFrom.TextChanged, txtDNTo.TextChanged, txtName.TextChanged
         Me.cmdOK.Enabled = Me.txtDNFrom.IsValid AndAlso Me.txtDNTo.IsValid AndAlso Me.txtName.TextLength > 0 AndAlso Me.txtDNFrom.TextLength > 0 AndAlso Me.txtDNTo.TextLength > 0
     End Sub
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetDataItemSource() As BindingSource
+        Return DataItem
+    End Function
+
+    Friend Function GetNameTextBox() As TextBox
+        Return txtName
+    End Function
+
+    Friend Function GetFromIpTextBox() As QuataRo.Shared.Components.TextBoxIP
+        Return txtDNFrom
+    End Function
+
+    Friend Function GetToIpTextBox() As QuataRo.Shared.Components.TextBoxIP
+        Return txtDNTo
+    End Function
+
+    Friend ReadOnly Property cbType() As ComboBox
+        Get
+            Return cmbType
+        End Get
+    End Property
+
 End Class

@@ -257,4 +257,9 @@ Public Class frmPlanEdit
 
 #End Region
 
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetDataItemSource() As BindingSource
+        Return DataItem
+    End Function
+
 End Class

@@ -70,4 +70,38 @@ Public Class frmPrefix
     Private Sub chkEhld_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIsMask.CheckedChanged
         lnkEquipmentAdvice.Enabled = chkIsMask.Checked
     End Sub
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetDataItemSource() As BindingSource
+        Return DataItem
+    End Function
+
+    Friend Function GetNameTextBox() As TextBox
+        Return txtName
+    End Function
+
+    Friend Function GetCodeTextBox() As TextBox
+        Return txtCode
+    End Function
+
+    Friend Function GetReplaceToTextBox() As TextBox
+        Return txtReplaceTo
+    End Function
+
+    Friend Function GetProviderComboBox() As ComboBox
+        Return cmbProvider
+    End Function
+
+    Friend Function GetIsMaskCheckBox() As CheckBox
+        Return chkIsMask
+    End Function
+
+    Friend Function GetNumberLengthCheckBox() As CheckBox
+        Return chkNumberLength
+    End Function
+
+    Friend Function GetNumberLengthTextBox() As TextBox
+        Return txtNumberLength
+    End Function
+
 End Class

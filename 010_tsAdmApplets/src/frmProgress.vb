@@ -5,4 +5,9 @@ Imports QuataRo.Shared.Components.UI
 ''' </summary>
 Public Class frmProgress
 
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetMessageLabel() As Label
+        Return Message
+    End Function
+
 End Class

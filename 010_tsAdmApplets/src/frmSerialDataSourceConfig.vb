@@ -2,7 +2,10 @@ Imports System.IO.Ports
 Public Class frmSerialDataSourceConfig
     Private mDataSourceSettings As DataSourceSettings
 
-    Public ReadOnly Property Configuration() As String
+    ''' <summary>
+    ''' The port settings as text; setting it shows them in the lists (empty text: the defaults).
+    ''' </summary>
+    Public Property Configuration() As String
         Get
             mDataSourceSettings.PortName = cmbPort.Text
             mDataSourceSettings.BaudRate = CInt(cmbBaudRate.Text)
@@ -16,6 +19,15 @@ Public Class frmSerialDataSourceConfig
 
             Return mDataSourceSettings.ToString()
         End Get
+        Set(ByVal value As String)
+            mDataSourceSettings = If(String.IsNullOrEmpty(value), New DataSourceSettings(), DataSourceSettings.FromString(value))
+            cmbPort.Text = mDataSourceSettings.PortName
+            cmbBaudRate.Text = mDataSourceSettings.BaudRate.ToString()
+            cmbDataBits.Text = mDataSourceSettings.DataBits.ToString()
+            cmbParity.SelectedIndex = CInt(mDataSourceSettings.Parity)
+            cmbStopBits.SelectedIndex = CInt(mDataSourceSettings.StopBits) - 1
+            cmbFlowControl.SelectedIndex = CInt(mDataSourceSettings.Handshaking)
+        End Set
     End Property
 
     Private Sub lblBaudRate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblBaudRate.Click

@@ -542,7 +542,7 @@ Partial Class frmSubscribersImport
         '
         Me.wndState.AllowSaveMinimized = False
         Me.wndState.Parent = Me
-        Me.wndState.RegistryPath = StringResolver.GetString(1237665684)
+        Me.wndState.RegistryPath = StringResolver.DecodeString(1237665684)
         '
         'frmSubscribersImport
         '

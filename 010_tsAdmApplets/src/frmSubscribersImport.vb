@@ -15,8 +15,8 @@ Public Class frmSubscribersImport
 
             ' Runs before InitializeComponent so ApplyResources loads the chosen culture. A
             ' missing key or value throws and is ignored, leaving the current UI culture.
-            Dim strLocale As String = Registry.LocalMachine.OpenSubKey(StringResolver.GetString(1237667335), False).GetValue(String.Empty, StringResolver.GetString(1237667804), RegistryValueOptions.None).ToString
-            MyInstances.GetService().ChangeUICulture(strLocale)
+            Dim strLocale As String = Registry.LocalMachine.OpenSubKey(StringResolver.DecodeString(1237667335), False).GetValue(String.Empty, StringResolver.DecodeString(1237667804), RegistryValueOptions.None).ToString
+            My.Application.ChangeUICulture(strLocale)
         Catch ex As Exception
 
         End Try
@@ -62,18 +62,18 @@ Public Class frmSubscribersImport
         Dim fFilter As String = String.Empty
         ' These indexes follow the same order as enumImportType.
         Select Case cmbFileFormat.SelectedIndex
-            Case 0 : fFilter = StringResolver.GetString(1237665011)
-            Case 1 : fFilter = StringResolver.GetString(1237665007)
-            Case 2 : fFilter = StringResolver.GetString(1237665586)
-            Case 3 : fFilter = StringResolver.GetString(1237665582)
-            Case 4 : fFilter = StringResolver.GetString(1237665553)
-            Case 5 : fFilter = StringResolver.GetString(1237664988)
-            Case 6 : fFilter = StringResolver.GetString(1237665543)
-            Case 7 : fFilter = StringResolver.GetString(1237664962)
+            Case 0 : fFilter = StringResolver.DecodeString(1237665011)
+            Case 1 : fFilter = StringResolver.DecodeString(1237665007)
+            Case 2 : fFilter = StringResolver.DecodeString(1237665586)
+            Case 3 : fFilter = StringResolver.DecodeString(1237665582)
+            Case 4 : fFilter = StringResolver.DecodeString(1237665553)
+            Case 5 : fFilter = StringResolver.DecodeString(1237664988)
+            Case 6 : fFilter = StringResolver.DecodeString(1237665543)
+            Case 7 : fFilter = StringResolver.DecodeString(1237664962)
         End Select
 
         ' Set the filter
-        fDialog.Filter = String.Format(StringResolver.GetString(1237664945), cmbFileFormat.Text, fFilter)
+        fDialog.Filter = String.Format(StringResolver.DecodeString(1237664945), cmbFileFormat.Text, fFilter)
 
         ' Show the FileDialog
         If fDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -151,20 +151,20 @@ Public Class frmSubscribersImport
         Dim strCon As String
 
         Select Case type
-            Case enumImportType.Excel : strCon = StringResolver.GetString(1237664886)
-            Case enumImportType.Excel2007 : strCon = StringResolver.GetString(1237665259)
-            Case enumImportType.Access : strCon = StringResolver.GetString(1237665134)
-            Case enumImportType.Access2007 : strCon = StringResolver.GetString(1237665079)
+            Case enumImportType.Excel : strCon = StringResolver.DecodeString(1237664886)
+            Case enumImportType.Excel2007 : strCon = StringResolver.DecodeString(1237665259)
+            Case enumImportType.Access : strCon = StringResolver.DecodeString(1237665134)
+            Case enumImportType.Access2007 : strCon = StringResolver.DecodeString(1237665079)
             Case enumImportType.CSVText
-                strCon = StringResolver.GetString(1237666523)
+                strCon = StringResolver.DecodeString(1237666523)
                 ' For these formats the connection string gets the folder, and the file is then
                 ' read as a table of that folder.
                 filePath = Path.GetDirectoryName(filePath)
             Case enumImportType.DBF
-                strCon = StringResolver.GetString(1237666391)
+                strCon = StringResolver.DecodeString(1237666391)
                 filePath = Path.GetDirectoryName(filePath)
             Case enumImportType.Obneren28
-                strCon = StringResolver.GetString(1237666786)
+                strCon = StringResolver.DecodeString(1237666786)
             ' With an empty connection string, Open throws and the caller's handler reports it.
             Case Else
                 strCon = String.Empty
@@ -190,21 +190,19 @@ Public Class frmSubscribersImport
             Dim d As Date = Date.Now
 
             ' Open the connections
-            Dim conImport As OleDbConnection = OpenConnection(_ImportFileName, _ImportFormat)
-            Dim conObneren As New SqlConnection(ConnectionStringConverter.AdoToNet(ConnectionString))
-
-            Using conImport, conObneren
+            Using conImport As OleDbConnection = OpenConnection(_ImportFileName, _ImportFormat),
+                  conObneren As New SqlConnection(ConnectionStringConverter.AdoToNet(ConnectionString))
 
                 Dim totalAbonents, totalProcessedAbonents, nAddedCount, nUpdatedCount, totalProcessedDNs, totalProcessedPBX As Integer
 
                 conObneren.Open()
 
-                Dim strSelect As String = String.Format(StringResolver.GetString(1237666680), _ImportTableName)
+                Dim strSelect As String = String.Format(StringResolver.DecodeString(1237666680), _ImportTableName)
                 Dim daSource As New OleDbDataAdapter(strSelect, conImport)
                 Dim dsSource As New DataSet()
 
                 ' Load the data...
-                daSource.Fill(dsSource, StringResolver.GetString(1237666662))
+                daSource.Fill(dsSource, StringResolver.DecodeString(1237666662))
 
                 ' Create the commands used to save the data
                 Dim cmdDS As SqlCommand = AbonentRepository.CreateInsertCommand(conObneren)
@@ -333,15 +331,15 @@ Public Class frmSubscribersImport
 
                         ' SingleRow and None have no case here, so iID stays 0 and every source
                         ' row is inserted as a new subscriber.
-                        Case enumAbonentsPrimaryKey.LastName : iID = tarSub.AddRecord(_ImportNodeID, dstSubscriber(StringResolver.GetString(1237664500)))
+                        Case enumAbonentsPrimaryKey.LastName : iID = tarSub.AddRecord(_ImportNodeID, dstSubscriber(StringResolver.DecodeString(1237664500)))
 
-                        Case enumAbonentsPrimaryKey.FullName : iID = tarSub.AddRecordDetailed(_ImportNodeID, dstSubscriber(StringResolver.GetString(1237664500)), dstSubscriber(StringResolver.GetString(1237666645)), dstSubscriber(StringResolver.GetString(1237666628)))
+                        Case enumAbonentsPrimaryKey.FullName : iID = tarSub.AddRecordDetailed(_ImportNodeID, dstSubscriber(StringResolver.DecodeString(1237664500)), dstSubscriber(StringResolver.DecodeString(1237666645)), dstSubscriber(StringResolver.DecodeString(1237666628)))
 
-                        Case enumAbonentsPrimaryKey.DN : iID = tarSub.GetIdByName(_ImportNodeID, dstSubscriber(StringResolver.GetString(1237666612)))
+                        Case enumAbonentsPrimaryKey.DN : iID = tarSub.GetIdByName(_ImportNodeID, dstSubscriber(StringResolver.DecodeString(1237666612)))
 
-                        Case enumAbonentsPrimaryKey.TN : iID = tarSub.GetIdByCode(_ImportNodeID, dstSubscriber(StringResolver.GetString(1237666599)))
+                        Case enumAbonentsPrimaryKey.TN : iID = tarSub.GetIdByCode(_ImportNodeID, dstSubscriber(StringResolver.DecodeString(1237666599)))
 
-                        Case enumAbonentsPrimaryKey.Description : iID = tarSub.GetIdByTitle(_ImportNodeID, dstSubscriber(StringResolver.GetString(1237666579)))
+                        Case enumAbonentsPrimaryKey.Description : iID = tarSub.GetIdByTitle(_ImportNodeID, dstSubscriber(StringResolver.DecodeString(1237666579)))
 
                     End Select
 
@@ -355,9 +353,9 @@ Public Class frmSubscribersImport
                         Dim cmdSelectDN As SqlCommand = cmdDS.Clone
 
                         ' Add the department...
-                        cmdSelectDN.Parameters(StringResolver.GetString(1237666561)).Value = dstDepts(0).ID
+                        cmdSelectDN.Parameters(StringResolver.DecodeString(1237666561)).Value = dstDepts(0).ID
 
-                        cmdSelectDN.Parameters(StringResolver.GetString(1237666037)).Value = dstSubscriber(StringResolver.GetString(1237664500))
+                        cmdSelectDN.Parameters(StringResolver.DecodeString(1237666037)).Value = dstSubscriber(StringResolver.DecodeString(1237664500))
 
                         cmdSelectDN.ExecuteNonQuery()
 
@@ -381,8 +379,8 @@ Public Class frmSubscribersImport
                     Dim cmdSelectEXT As SqlCommand = cmdExt.Clone
                     Dim cmdSelectGC As SqlCommand = cmdGC.Clone
 
-                    cmdSelectCE.Parameters(StringResolver.GetString(1237666021)).Value = iID
-                    cmdSelectEXT.Parameters(StringResolver.GetString(1237666021)).Value = iID
+                    cmdSelectCE.Parameters(StringResolver.DecodeString(1237666021)).Value = iID
+                    cmdSelectEXT.Parameters(StringResolver.DecodeString(1237666021)).Value = iID
 
                     Dim blnCreateEq As Boolean = False
                     Dim blnCreateSb As Boolean = False
@@ -390,7 +388,7 @@ Public Class frmSubscribersImport
 
                     For Each diRecord As KeyValuePair(Of String, String) In dstSubscriber
 
-                        If diRecord.Key Like StringResolver.GetString(1237666003) And diRecord.Value.Length > 0 Then
+                        If diRecord.Key Like StringResolver.DecodeString(1237666003) And diRecord.Value.Length > 0 Then
 
                             Dim strDN As String = dstSubscriber(diRecord.Key)
 
@@ -405,12 +403,12 @@ Public Class frmSubscribersImport
 
                                 iCurrentImportPBXID = dftPBXID
 
-                                If dstSubscriber(StringResolver.GetString(1237665997)).Length > 0 Then
+                                If dstSubscriber(StringResolver.DecodeString(1237665997)).Length > 0 Then
                                     Try
 
                                         ' A PBX name not in the cache raises KeyNotFoundException,
                                         ' which is ignored, so the default PBX stays.
-                                        iCurrentImportPBXID = c_Pbxes(dstSubscriber(StringResolver.GetString(1237665997)).Trim)
+                                        iCurrentImportPBXID = c_Pbxes(dstSubscriber(StringResolver.DecodeString(1237665997)).Trim)
                                     Catch
 
                                     End Try
@@ -432,7 +430,7 @@ Public Class frmSubscribersImport
 
                                 Try
 
-                                    tarEq.Save(New DN(Nothing) With {.DirectoryNumber = strDN, .AbonentID = iID, .Description = dstSubscriber(StringResolver.GetString(1237665969)), .PBXID = iCurrentImportPBXID})
+                                    tarEq.Save(New DN(Nothing) With {.DirectoryNumber = strDN, .AbonentID = iID, .Description = dstSubscriber(StringResolver.DecodeString(1237665969)), .PBXID = iCurrentImportPBXID})
 
                                     totalProcessedDNs += 1
                                 Catch
@@ -441,7 +439,7 @@ Public Class frmSubscribersImport
 
                             End If
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237666599) And diRecord.Value.Length > 0 Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237666599) And diRecord.Value.Length > 0 Then
 
                             Dim pbxID As Integer = _ImportPBXID : If pbxID = 0 Then pbxID = dftPBXID
 
@@ -456,7 +454,7 @@ Public Class frmSubscribersImport
 
                                     Dim providerRecord As New ProviderRecord(Nothing)
                                     providerRecord.SetName(dstSubscriber(diRecord.Key))
-                                    providerRecord.SetDescription(dstSubscriber(StringResolver.GetString(1237665957)))
+                                    providerRecord.SetDescription(dstSubscriber(StringResolver.DecodeString(1237665957)))
                                     providerRecord.SetId2(iID)
                                     providerRecord.SetSortOrder(pbxID)
                                     tarCost.SaveRecord(providerRecord)
@@ -467,7 +465,7 @@ Public Class frmSubscribersImport
 
                             End If
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237665929) And Not IsNumeric(diRecord.Value) Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237665929) And Not IsNumeric(diRecord.Value) Then
 
                             ' This branch takes only non-numeric values. A numeric value for this
                             ' key fails the ElseIf test and falls through to the generic Else
@@ -475,18 +473,18 @@ Public Class frmSubscribersImport
                             Try
                                 ' Get the plane ID from the value, and assign it to the statement parameter
                                 If equipmentCache.ContainsKey(diRecord.Value) Then
-                                    cmdSelectCE.Parameters(StringResolver.GetString(1237665915)).Value = equipmentCache(diRecord.Value)
+                                    cmdSelectCE.Parameters(StringResolver.DecodeString(1237665915)).Value = equipmentCache(diRecord.Value)
                                     blnCreateEq = True
                                 End If
                             Catch
 
                             End Try
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237665997) Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237665997) Then
 
                             ' Already used above to find the PBX
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237665901) And diRecord.Value.Length > 0 Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237665901) And diRecord.Value.Length > 0 Then
 
                             ' Create the department if needed
 
@@ -510,8 +508,8 @@ Public Class frmSubscribersImport
                                 ' use.
                                 With cmdPBX
 
-                                    .Parameters(StringResolver.GetString(1237666021)).Value = iID
-                                    .Parameters(StringResolver.GetString(1237665884)).Value = dipartments(diRecord.Value).ID
+                                    .Parameters(StringResolver.DecodeString(1237666021)).Value = iID
+                                    .Parameters(StringResolver.DecodeString(1237665884)).Value = dipartments(diRecord.Value).ID
 
                                     .ExecuteNonQuery()
 
@@ -521,47 +519,47 @@ Public Class frmSubscribersImport
 
                             End Try
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237665859) AndAlso diRecord.Value.Length > 0 Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237665859) AndAlso diRecord.Value.Length > 0 Then
 
                             ' Only the presence of a value matters here; the flag parameter is set
                             ' to 1 and the text itself is not stored.
-                            cmdSelectCE.Parameters(StringResolver.GetString(1237665854)).Value = 1
+                            cmdSelectCE.Parameters(StringResolver.DecodeString(1237665854)).Value = 1
                             blnCreateEq = True
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237665827) AndAlso diRecord.Value.Length > 0 Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237665827) AndAlso diRecord.Value.Length > 0 Then
 
-                            cmdSelectCE.Parameters(StringResolver.GetString(1237665820)).Value = diRecord.Value
+                            cmdSelectCE.Parameters(StringResolver.DecodeString(1237665820)).Value = diRecord.Value
                             blnCreateEq = True
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237665804) OrElse diRecord.Key = StringResolver.GetString(1237666290) Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237665804) OrElse diRecord.Key = StringResolver.DecodeString(1237666290) Then
 
                             ' Both date keys fill the same command. A value Date.TryParse rejects
                             ' is skipped, and the command runs only if at least one date parsed.
-                            cmdSelectGC.Parameters(StringResolver.GetString(1237666021)).Value = iID
+                            cmdSelectGC.Parameters(StringResolver.DecodeString(1237666021)).Value = iID
 
                             Dim dtmValue As Date = Nothing
 
                             If Date.TryParse(diRecord.Value, dtmValue) Then
 
-                                cmdSelectGC.Parameters(StringResolver.GetString(1237666277) & diRecord.Key.ToLowerInvariant).Value = dtmValue
+                                cmdSelectGC.Parameters(StringResolver.DecodeString(1237666277) & diRecord.Key.ToLowerInvariant).Value = dtmValue
 
                                 blnCreateGC = True
 
                             End If
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237666269) AndAlso diRecord.Value.Length > 0 Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237666269) AndAlso diRecord.Value.Length > 0 Then
 
                             ' We call the method to save the record
 
-                            PlaneProcedures.InsertPlane(conObneren, iID, New Date(2000, 1, 1), CDec(diRecord.Value), StringResolver.GetString(1237666240), String.Empty, 0)
+                            PlaneProcedures.InsertPlane(conObneren, iID, New Date(2000, 1, 1), CDec(diRecord.Value), StringResolver.DecodeString(1237666240), String.Empty, 0)
 
-                        ElseIf diRecord.Key = StringResolver.GetString(1237666226) OrElse diRecord.Key = StringResolver.GetString(1237666208) OrElse diRecord.Value = StringResolver.GetString(1237666194) Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237666226) OrElse diRecord.Key = StringResolver.DecodeString(1237666208) OrElse diRecord.Value = StringResolver.DecodeString(1237666194) Then
 
                             If diRecord.Value.Length > 0 Then
 
                                 Try
 
-                                    cmdSelectEXT.Parameters(StringResolver.GetString(1237666277) & diRecord.Key.ToLowerInvariant).Value = diRecord.Value
+                                    cmdSelectEXT.Parameters(StringResolver.DecodeString(1237666277) & diRecord.Key.ToLowerInvariant).Value = diRecord.Value
                                     blnCreateSb = True
 
                                 Catch
@@ -580,7 +578,7 @@ Public Class frmSubscribersImport
                                     ' destination key. A generic field is stored only if the
                                     ' update command has a parameter with that exact name.
                                     ' Otherwise the exception is swallowed and the value dropped.
-                                    cmdSelectCE.Parameters(StringResolver.GetString(1237666277) & diRecord.Key.ToLowerInvariant).Value = diRecord.Value
+                                    cmdSelectCE.Parameters(StringResolver.DecodeString(1237666277) & diRecord.Key.ToLowerInvariant).Value = diRecord.Value
                                     blnCreateEq = True
 
                                 Catch
@@ -637,7 +635,7 @@ Public Class frmSubscribersImport
                         Me.Invoke(New UiCallback(Sub()
                                                      ImportProgress.Style = ProgressBarStyle.Continuous
                                                      ImportProgress.Value = totalProcessedAbonents
-                                                     lblStatus.Text = String.Format(ResourceStrings.GetText204(), dstSubscriber(StringResolver.GetString(1237664500)))
+                                                     lblStatus.Text = String.Format(ResourceStrings.GetText204(), dstSubscriber(StringResolver.DecodeString(1237664500)))
                                                      lblAddedCount.Text = nAddedCount.ToString
                                                      lblUpdatedCount.Text = nUpdatedCount.ToString
                                                      lblProcessedCount.Text = String.Format(ResourceStrings.GetText232(), totalProcessedAbonents, totalAbonents)
@@ -653,7 +651,7 @@ Public Class frmSubscribersImport
                                              ImportProgress.ShowInTaskbar = False
                                              WizardMain.NextEnabled = True
                                              WizardMain.Next()
-                                             lblFinishDescription.Text = String.Format(ResourceStrings.GetText129(), nAddedCount + nUpdatedCount, totalProcessedDNs, totalProcessedPBX, _ImportFileName, StringResolver.GetString(1237664485))
+                                             lblFinishDescription.Text = String.Format(ResourceStrings.GetText129(), nAddedCount + nUpdatedCount, totalProcessedDNs, totalProcessedPBX, _ImportFileName, StringResolver.DecodeString(1237664485))
                                          End Sub))
 
             End Using
@@ -727,50 +725,50 @@ Private Sub createTreeView(ByVal srcFields As List(Of String))
 
     Dim model As New QuataRo.Controls.Tree.TreeModel
 
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666612),
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666612),
          .DestinationDescription = ResourceStrings.GetText114(), .DestinationTable = FieldMatch.DestinationTableKind.DN})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665969),
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665969),
          .DestinationDescription = ResourceStrings.GetText117(), .DestinationTable = FieldMatch.DestinationTableKind.DN})
 
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237664500), .Synonym = StringResolver.GetString(1237666188), .DestinationDescription = ResourceStrings.GetText113()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666628), .Synonym = StringResolver.GetString(1237664761), .DestinationDescription = ResourceStrings.GetText106()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666645), .DestinationDescription = ResourceStrings.GetText120()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237664500), .Synonym = StringResolver.DecodeString(1237666188), .DestinationDescription = ResourceStrings.GetText113()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666628), .Synonym = StringResolver.DecodeString(1237664761), .DestinationDescription = ResourceStrings.GetText106()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666645), .DestinationDescription = ResourceStrings.GetText120()})
 
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666174), .DestinationDescription = ResourceStrings.GetText108()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666174), .DestinationDescription = ResourceStrings.GetText108()})
 
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665901), .DestinationDescription = ResourceStrings.GetText101(), .DestinationTable = FieldMatch.DestinationTableKind.Abonent})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665901), .DestinationDescription = ResourceStrings.GetText101(), .DestinationTable = FieldMatch.DestinationTableKind.Abonent})
 
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666159), .DestinationDescription = ResourceStrings.GetText114() & StringResolver.GetString(1237666137), .DestinationTable = FieldMatch.DestinationTableKind.DN})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666129), .DestinationDescription = ResourceStrings.GetText114() & StringResolver.GetString(1237666115), .DestinationTable = FieldMatch.DestinationTableKind.DN})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666159), .DestinationDescription = ResourceStrings.GetText114() & StringResolver.DecodeString(1237666137), .DestinationTable = FieldMatch.DestinationTableKind.DN})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666129), .DestinationDescription = ResourceStrings.GetText114() & StringResolver.DecodeString(1237666115), .DestinationTable = FieldMatch.DestinationTableKind.DN})
 
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665859), .DestinationDescription = ResourceStrings.GetText112(), .DestinationTable = FieldMatch.DestinationTableKind.Abonent})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666599), .Synonym = StringResolver.GetString(1237666107), .DestinationDescription = ResourceStrings.GetText093(), .DestinationTable = FieldMatch.DestinationTableKind.CostCenter})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665957), .DestinationDescription = ResourceStrings.GetText124(), .DestinationTable = FieldMatch.DestinationTableKind.CostCenter})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665997), .DestinationDescription = ResourceStrings.GetText083(), .DestinationTable = FieldMatch.DestinationTableKind.Abonent})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665859), .DestinationDescription = ResourceStrings.GetText112(), .DestinationTable = FieldMatch.DestinationTableKind.Abonent})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666599), .Synonym = StringResolver.DecodeString(1237666107), .DestinationDescription = ResourceStrings.GetText093(), .DestinationTable = FieldMatch.DestinationTableKind.CostCenter})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665957), .DestinationDescription = ResourceStrings.GetText124(), .DestinationTable = FieldMatch.DestinationTableKind.CostCenter})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665997), .DestinationDescription = ResourceStrings.GetText083(), .DestinationTable = FieldMatch.DestinationTableKind.Abonent})
 
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666579), .DestinationDescription = ResourceStrings.GetText102()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666098), .DestinationDescription = ResourceStrings.GetText110()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665827), .DestinationDescription = ResourceStrings.GetText105()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666080), .DestinationDescription = ResourceStrings.GetText097()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666077), .DestinationDescription = ResourceStrings.GetText118()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666194), .DestinationDescription = ResourceStrings.GetText123()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666226), .DestinationDescription = ResourceStrings.GetText094()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666208), .DestinationDescription = ResourceStrings.GetText095()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666050), .DestinationDescription = ResourceStrings.GetText100()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667569), .DestinationDescription = ResourceStrings.GetText099()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667558), .DestinationDescription = ResourceStrings.GetText119()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665804), .DestinationDescription = ResourceStrings.GetText098()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666290), .DestinationDescription = ResourceStrings.GetText103()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667529), .DestinationDescription = ResourceStrings.GetText096()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667526), .DestinationDescription = ResourceStrings.GetText091()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667507), .DestinationDescription = ResourceStrings.GetText121()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667502), .DestinationDescription = ResourceStrings.GetText109()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667482), .DestinationDescription = ResourceStrings.GetText107()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667479), .DestinationDescription = ResourceStrings.GetText125()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667457), .DestinationDescription = ResourceStrings.GetText104()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237667453), .DestinationDescription = ResourceStrings.GetText092()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237666269), .DestinationDescription = ResourceStrings.GetText111()})
-    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.GetString(1237665929), .DestinationDescription = ResourceStrings.GetText122()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666579), .DestinationDescription = ResourceStrings.GetText102()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666098), .DestinationDescription = ResourceStrings.GetText110()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665827), .DestinationDescription = ResourceStrings.GetText105()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666080), .DestinationDescription = ResourceStrings.GetText097()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666077), .DestinationDescription = ResourceStrings.GetText118()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666194), .DestinationDescription = ResourceStrings.GetText123()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666226), .DestinationDescription = ResourceStrings.GetText094()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666208), .DestinationDescription = ResourceStrings.GetText095()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666050), .DestinationDescription = ResourceStrings.GetText100()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667569), .DestinationDescription = ResourceStrings.GetText099()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667558), .DestinationDescription = ResourceStrings.GetText119()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665804), .DestinationDescription = ResourceStrings.GetText098()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666290), .DestinationDescription = ResourceStrings.GetText103()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667529), .DestinationDescription = ResourceStrings.GetText096()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667526), .DestinationDescription = ResourceStrings.GetText091()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667507), .DestinationDescription = ResourceStrings.GetText121()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667502), .DestinationDescription = ResourceStrings.GetText109()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667482), .DestinationDescription = ResourceStrings.GetText107()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667479), .DestinationDescription = ResourceStrings.GetText125()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667457), .DestinationDescription = ResourceStrings.GetText104()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237667453), .DestinationDescription = ResourceStrings.GetText092()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237666269), .DestinationDescription = ResourceStrings.GetText111()})
+    model.Nodes.Add(New FieldMatch() With {.DestinationField = StringResolver.DecodeString(1237665929), .DestinationDescription = ResourceStrings.GetText122()})
 
     ' Attempt to match the source columns
 
@@ -933,7 +931,7 @@ End Sub
 
                     ' Load the sample grid from the table
 
-                    Dim strSelect As String = String.Format(StringResolver.GetString(1237667438), lstTableNames.Text)
+                    Dim strSelect As String = String.Format(StringResolver.DecodeString(1237667438), lstTableNames.Text)
 
                     Dim daSource As OleDbDataAdapter = New OleDbDataAdapter(strSelect, conImport)
 
@@ -1053,8 +1051,8 @@ End Sub
         Try
 
             ' Remembers the skip-page choice; registry failures are ignored.
-            Dim stuf As RegistryKey = Registry.CurrentUser.CreateSubKey(StringResolver.GetString(1237667405), RegistryKeyPermissionCheck.ReadWriteSubTree)
-            stuf.SetValue(StringResolver.GetString(1237667345), chkSkipPage.Checked)
+            Dim stuf As RegistryKey = Registry.CurrentUser.CreateSubKey(StringResolver.DecodeString(1237667405), RegistryKeyPermissionCheck.ReadWriteSubTree)
+            stuf.SetValue(StringResolver.DecodeString(1237667345), chkSkipPage.Checked)
 
         Catch
 
@@ -1082,7 +1080,7 @@ End Sub
         Public Property DestinationTable As DestinationTableKind
 
         Public Overrides Function ToString() As String
-            Return SourceField & StringResolver.GetString(1237664511) & DestinationField
+            Return SourceField & StringResolver.DecodeString(1237664511) & DestinationField
         End Function
 
     End Class

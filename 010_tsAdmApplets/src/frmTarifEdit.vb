@@ -845,15 +845,15 @@ Partial Public Class frmTarifEdit
     Private Function colDayType_AspectGetter(rowObject As Object) As Object
         Dim rate As TarifModifier = DirectCast(rowObject, TarifModifier)
         Select Case rate.DayType
-            Case DateTypeEnum.Common
+            Case DateTypeEnum.Workday
                 Return ResourceStrings.GetText250()
             Case DateTypeEnum.Holiday
                 Return ResourceStrings.GetText221()
-            Case DateTypeEnum.SpecialHoliday
+            Case DateTypeEnum.Sunday
                 Return ResourceStrings.GetText240()
-            Case DateTypeEnum.WeekEnd
+            Case DateTypeEnum.Saturday
                 Return ResourceStrings.GetText128()
-            Case DateTypeEnum.None
+            Case DateTypeEnum.Unknown
             Case Else
                 Return ResourceStrings.GetText248()
         End Select
@@ -872,6 +872,11 @@ Partial Public Class frmTarifEdit
 
         End If
 
+    End Function
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetTarifBindingSource() As BindingSource
+        Return TarifItem
     End Function
 
 End Class

@@ -38,4 +38,9 @@ Public Class frmTarifSettingEdit
         End Try
     End Sub
 
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetTarifModifierBindingSource() As BindingSource
+        Return DataItem
+    End Function
+
 End Class

@@ -60,4 +60,18 @@ Public Class frmTelephone
 
 
     End Sub
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend Function GetDataItem() As BindingSource
+        Return DataItem
+    End Function
+
+    Friend Function GetCodeTextBox() As TextBox
+        Return txtCode
+    End Function
+
+    Friend Function GetValidationErrorProvider() As ErrorProvider
+        Return ErrorMessage
+    End Function
+
 End Class

@@ -419,7 +419,7 @@ Partial Class frmUserEdit
         '
         Me.wndPersist.AllowSaveMinimized = False
         Me.wndPersist.Parent = Me
-        Me.wndPersist.RegistryPath = StringResolver.GetString(1237705633)
+        Me.wndPersist.RegistryPath = StringResolver.DecodeString(1237705633)
         '
         'frmUserEdit
         '

@@ -26,7 +26,7 @@ Public Class frmUserEdit
             For Each RoleName As String In roleAccess.GetAllRoleNames
                 Dim newRole As String = RoleName
                 ' One role name is kept out of the list.
-                If newRole <> StringResolver.GetString(1237705562) Then
+                If newRole <> StringResolver.DecodeString(1237705562) Then
                     lstRoles.Items.Add(newRole)
                 End If
 
@@ -220,7 +220,7 @@ Public Class frmUserEdit
 
     Private Sub chkLoginDisabled_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkLoginDisabled.CheckedChanged
         If Not Me.IsUpdating Then
-            CallByName(sender, StringResolver.GetString(1237705539), CallType.Let, 1)
+            CallByName(sender, StringResolver.DecodeString(1237705539), CallType.Let, 1)
         End If
     End Sub
 
@@ -296,4 +296,18 @@ Public Class frmUserEdit
         End Try
 
     End Sub
+
+    ' Accessors the applets use to reach this form's data and controls.
+    Friend ReadOnly Property lstEquipment() As QuataRo.Controls.Tree.TreeViewAdv
+        Get
+            Return lstPBX
+        End Get
+    End Property
+
+    Friend ReadOnly Property chkLoginEnabled() As CheckBox
+        Get
+            Return chkLoginDisabled
+        End Get
+    End Property
+
 End Class

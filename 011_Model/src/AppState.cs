@@ -3,13 +3,24 @@
 /// </summary>
 public static class AppState {
 	/// <summary>
-	/// Текущие настройки программы.
+	/// Текущие настройки программы (the configuration loaded by Program and saved on close).
 	/// </summary>
-	public static ConfigurationProfile Profile;
-	public static ActiveSelection Source;
+	public static ConfigurationProfile Instance;
+	/// <summary>
+	/// Имя текущего профиля (configuration file name without extension); default "default".
+	/// </summary>
+	public static string Properties;
+	/// <summary>
+	/// The PBX of the last database load; its codes describe the database side of a compare.
+	/// </summary>
+	public static ActiveSelection LastPBX;
+	/// <summary>
+	/// Connection string of the last database load; the compare runs on it.
+	/// </summary>
+	public static string LastPBXconnection;
+	public static string LastCompareProfileName;
 	public static string Status;
 
-	private static string profileName;
 	/// <summary>
 	/// The static constructor gives sessionKey no value, so GetSessionKey returns null until
 	/// SetSessionKey runs.
@@ -17,11 +28,11 @@ public static class AppState {
 	private static string sessionKey;
 
 	static AppState() {
-		Profile = new ConfigurationProfile();
-		// Source stays null until a selection is assigned.
-		Source = null;
+		Instance = new ConfigurationProfile();
+		// LastPBX stays null until a selection is assigned.
+		LastPBX = null;
 		Status = "";
-		profileName = "default";
+		Properties = "default";
 	}
 
 	public static string GetSessionKey() {
@@ -30,19 +41,5 @@ public static class AppState {
 
 	public static void SetSessionKey(string value) {
 		sessionKey = value;
-	}
-
-	/// <summary>
-	/// Имя текущего профиля.
-	/// </summary>
-	/// <remarks>
-	/// Значение по умолчанию &quot;default&quot;.
-	/// </remarks>
-	public static string GetProfileName() {
-		return profileName;
-	}
-
-	public static void SetProfileName(string value) {
-		profileName = value;
 	}
 }

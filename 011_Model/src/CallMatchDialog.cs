@@ -10,6 +10,11 @@ using System.Data;
 /// </summary>
 public sealed class CallMatchDialog : Form
 {
+    public CallMatchDialog()
+    {
+        InitializeComponent();
+    }
+
     #region Event Handlers
 
     private void UpdateStatus(Object sender, EventArgs e)

@@ -5,7 +5,6 @@ using System.Data;
 using System.Drawing;
 using System.Threading;
 using System.Windows.Forms;
-using SourceGrid;
 
 /// <summary>
 /// DataGridVIew for one of "major" data sides
@@ -52,7 +51,7 @@ public sealed class CallsTableControl : UserControl
 		// The InitializeComponent() call is required for Windows Forms designer support.
 		//
 		InitializeComponent();
-		ControlLayout.lv(CallsGrid);
+		ControlLayout.SetDoubleBuffered(CallsGrid);
 	}
 	#endregion
 	
@@ -145,7 +144,7 @@ public sealed class CallsTableControl : UserControl
 		// mnuFilterBySample
 		// 
 		resources.ApplyResources(this.mnuFilterBySample, "mnuFilterBySample");
-		this.mnuFilterBySample.Image = Icons.xj();
+		this.mnuFilterBySample.Image = Icons.FilterBySampleIcon();
 		this.mnuFilterBySample.Name = "mnuFilterBySample";
 		this.mnuFilterBySample.Click += new System.EventHandler(this.FilterBySample_Click);
 		// 
@@ -158,21 +157,21 @@ public sealed class CallsTableControl : UserControl
 		// mnuCustomFilter
 		// 
 		resources.ApplyResources(this.mnuCustomFilter, "mnuCustomFilter");
-		this.mnuCustomFilter.Image = Icons.xk();
+		this.mnuCustomFilter.Image = Icons.FilterEditIcon();
 		this.mnuCustomFilter.Name = "mnuCustomFilter";
 		this.mnuCustomFilter.Click += new System.EventHandler(this.CustomFilter_Click);
 		// 
 		// mnuResetFilter
 		// 
 		resources.ApplyResources(this.mnuResetFilter, "mnuResetFilter");
-		this.mnuResetFilter.Image = Icons.xb();
+		this.mnuResetFilter.Image = Icons.ClearFilterIcon();
 		this.mnuResetFilter.Name = "mnuResetFilter";
 		this.mnuResetFilter.Click += new System.EventHandler(this.ResetFilter_Click);
 		// 
 		// mnuFind
 		// 
 		resources.ApplyResources(this.mnuFind, "mnuFind");
-		this.mnuFind.Image = Icons.xx();
+		this.mnuFind.Image = Icons.SearchIcon();
 		this.mnuFind.Name = "mnuFind";
 		this.mnuFind.Click += new System.EventHandler(this.Find_Click);
 		// 
@@ -299,20 +298,20 @@ public sealed class CallsTableControl : UserControl
 			ColumnInfos.Add(new ColumnDescriptor(column.ColumnName, column.Caption));
 		}
 
-		FilterDialog nvp = new FilterDialog(ColumnInfos, FilterDialog.FilterMode.Default);
+		FilterDialog nvp = new FilterDialog(ColumnInfos, FilterDialog.FilterMode.eAucun);
 
-		nvp.auh(vw.RowFilter);
+		nvp.SetQuery(vw.RowFilter);
 		if (nvp.ShowDialog() == DialogResult.OK)
 		{
 			try
 			{
 				// An expression the DataView cannot parse throws here; it is logged and the
 				// previous filter stays in place.
-				vw.RowFilter = nvp.aug();
+				vw.RowFilter = nvp.GetQuery();
 			}
 			catch (System.Exception ex)
 			{
-				ErrorLogger.lu(ex);
+				ErrorLogger.Report(ex);
 			}
 		}
 		

@@ -81,10 +81,7 @@ public class CompareProfile
 		set { this.m_NumberIncludeLongDistance = value; }
 	}
 
-	/// <summary>
-	/// Null unless set or deserialized; the constructor does not create the list.
-	/// </summary>
-	private List<NumberPrefix> m_prefixesList;
+	private List<NumberPrefix> m_prefixesList = new List<NumberPrefix>();
 	public List<NumberPrefix> PrefixesList {
 		get { return this.m_prefixesList; }
 		set { this.m_prefixesList = value; }
@@ -230,7 +227,7 @@ public class CompareProfile
   /// </summary>
   public CompareProfile Clone()
   {
-    return DeepCloner.Clone<CompareProfile>(this);
+    return ObjectCloner.DeepCopy<CompareProfile>(this);
   }
 
   public override string ToString()
@@ -248,14 +245,14 @@ public class CompareProfile
 
         profile.Name = "Obneren";
 
-        profile.RegionCode = AppState.theObneren.GetRegionCode();
-        profile.LongDistanceCode = AppState.theObneren.GetLongDistanceCode();
+        profile.RegionCode = AppState.LastPBX.GetRegionalCode();
+        profile.LongDistanceCode = AppState.LastPBX.GetLongDistanceCode();
         // The international prefix is the long-distance code followed by the country prefix code,
         // for example "8" and "10" give "810".
-        profile.InternationalCode = AppState.theObneren.GetLongDistanceCode() + AppState.theObneren.GetCountryPrefixCode();
-        profile.CountryCode = AppState.theObneren.GetCountryCode();
+        profile.InternationalCode = AppState.LastPBX.GetLongDistanceCode() + AppState.LastPBX.GetInternationalCode();
+        profile.CountryCode = AppState.LastPBX.GetCountryCode();
         // CityCode is filled from the region code as well, so both hold the same value.
-        profile.CityCode = AppState.theObneren.GetRegionCode();
+        profile.CityCode = AppState.LastPBX.GetRegionalCode();
         profile.OriginatorColumn = "NumberA";
         profile.NumberColumn = "NumberB";
         profile.NumberIncludeLongDistance = true;

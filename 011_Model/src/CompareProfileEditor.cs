@@ -407,7 +407,7 @@ public sealed class CompareProfileEditor : Form
 		// chBoxDateTimeWithoutDelimiters
 		// 
 		resources.ApplyResources(this.chBoxDateTimeWithoutDelimiters, "chBoxDateTimeWithoutDelimiters");
-		this.chBoxDateTimeWithoutDelimiters.DataBindings.Add(new Binding("CheckState", this.ProfileBindings, "DateTimeNoSeparators", true));
+		this.chBoxDateTimeWithoutDelimiters.DataBindings.Add(new Binding("Checked", this.ProfileBindings, "DateTimeNoSeparators", true));
 		this.chBoxDateTimeWithoutDelimiters.Name = "chBoxDateTimeWithoutDelimiters";
 		this.chBoxDateTimeWithoutDelimiters.UseVisualStyleBackColor = true;
 		// 
@@ -476,7 +476,7 @@ public sealed class CompareProfileEditor : Form
 		// chBoxNumInclude8
 		// 
 		resources.ApplyResources(this.chBoxNumInclude8, "chBoxNumInclude8");
-		this.chBoxNumInclude8.DataBindings.Add(new Binding("CheckState", this.ProfileBindings, "NumberIncludeLongDistance", true));
+		this.chBoxNumInclude8.DataBindings.Add(new Binding("Checked", this.ProfileBindings, "NumberIncludeLongDistance", true));
 		this.chBoxNumInclude8.Name = "chBoxNumInclude8";
 		this.chBoxNumInclude8.UseVisualStyleBackColor = true;
 		// 
@@ -749,12 +749,11 @@ public sealed class CompareProfileEditor : Form
 				fieldNames.Add(field.Name);
 		else
         {
-			var dataView = DataContext.CurrentApp.xlsxDataService.GetDataView();
-
 			// If reading the spreadsheet columns fails, the error is swallowed and the lists keep
 			// only the names gathered so far, at least the blank entry.
 			try
 			{
+				var dataView = System.Linq.Enumerable.First(System.Linq.Enumerable.OfType<MainWindow>(Application.OpenForms)).providerCallsTable.GetDataView();
 				foreach (System.Data.DataColumn column in dataView.Table.Columns)
 					fieldNames.Add(column.ColumnName);
 			}

@@ -14,13 +14,13 @@ using Model.FixedText;
 [Serializable()]
 public class ConfigurationProfile
 {
-	private List<FileFormat> m_FileFormats;
+	private List<FileFormat> m_FileFormats = new List<FileFormat>();
 	public List<FileFormat> FileFormats {
 		get { return this.m_FileFormats; }
 		set { this.m_FileFormats = value; }
 	}
 
-	private List<CompareProfile> m_CompareProfiles;
+	private List<CompareProfile> m_CompareProfiles = new List<CompareProfile>();
 	public List<CompareProfile> CompareProfiles {
 		get { return this.m_CompareProfiles; }
 		set { this.m_CompareProfiles = value; }

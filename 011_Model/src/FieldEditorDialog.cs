@@ -3,6 +3,11 @@ using System.Windows.Forms;
 
 public sealed class FieldEditorDialog : Form
 {
+	public FieldEditorDialog()
+	{
+		InitializeComponent();
+	}
+
 	private IContainer components;
 	private System.Windows.Forms.Button cmdOK;
 	private System.Windows.Forms.Button cmdCancel;
@@ -102,7 +107,7 @@ public sealed class FieldEditorDialog : Form
 		// 
 		// isOptionalCheckBox
 		// 
-		isOptionalCheckBox.DataBindings.Add(new System.Windows.Forms.Binding("CheckState", fieldBindingSource, "IsOptional", true));
+		isOptionalCheckBox.DataBindings.Add(new System.Windows.Forms.Binding("Checked", fieldBindingSource, "IsOptional", true));
 		resources.ApplyResources(isOptionalCheckBox, "isOptionalCheckBox");
 		isOptionalCheckBox.Name = "isOptionalCheckBox";
 		isOptionalCheckBox.UseVisualStyleBackColor = true;

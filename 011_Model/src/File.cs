@@ -298,9 +298,9 @@ public sealed class CompareTable
          row["SlaveDate"] = slaveRow["_CallDateTime"];
          row["MasterDuration"] = masterRow["_CallDuration"];
          row["SlaveDuration"] = slaveRow["_CallDuration"];
-         row["MasterDialnumber"] = au.abf(masterRow["_Dialnumber"]);
-         row["SlaveDialnumber"] = au.abf(slaveRow["_Dialnumber"]);
-         row["SlaveDialnumberOriginal"] = au.abf(slaveRow["_OriginalDialnumber"]);
+         row["MasterDialnumber"] = ValueConverter.ValueOrDash(masterRow["_Dialnumber"]);
+         row["SlaveDialnumber"] = ValueConverter.ValueOrDash(slaveRow["_Dialnumber"]);
+         row["SlaveDialnumberOriginal"] = ValueConverter.ValueOrDash(slaveRow["_OriginalDialnumber"]);
          row["MasterCost"] = masterRow["_Cost"];
          row["SlaveCost"] = slaveRow["_Cost"];
          ComputeDeltas(row);
@@ -325,9 +325,9 @@ public sealed class CompareTable
 
    internal static void ComputeDeltas(System.Data.DataRow row)
    {
-      row["DateDelta"] = au.aas(row["MasterDate"], row["SlaveDate"]);
-      row["DurationDelta"] = au.aau(row["MasterDuration"], row["SlaveDuration"]);
-      row["CostDelta"] = au.aat(row["MasterCost"], row["SlaveCost"]);
+      row["DateDelta"] = ValueConverter.SubtractDates(row["MasterDate"], row["SlaveDate"]);
+      row["DurationDelta"] = ValueConverter.DifferenceAsTimeSpan(row["MasterDuration"], row["SlaveDuration"]);
+      row["CostDelta"] = ValueConverter.SubtractDecimals(row["MasterCost"], row["SlaveCost"]);
    }
 
    public enum MarkState : int
@@ -562,16 +562,16 @@ internal sealed class CallsImporter
 
    private bool ImportDelimited(string path, char delimiter, bool previewOnly)
    {
-      using (DelimitedReader reader = new DelimitedReader(new System.IO.StreamReader(path, System.Text.Encoding.Default), Format.FirstRowContent == Model.FixedText.FileFormat.EnumFirstRowContent.ColumnHeaders, delimiter))
+      using (QuataRo.Framework.IO.Csv.CsvReader reader = new QuataRo.Framework.IO.Csv.CsvReader(new System.IO.StreamReader(path, System.Text.Encoding.Default), Format.FirstRowContent == Model.FixedText.FileFormat.EnumFirstRowContent.ColumnHeaders, delimiter))
       {
-         reader.jz(ReadErrorPolicy.AdvanceToNextLine);
-         reader.kb(EmptyValueMode.ReplaceByEmpty);
+         reader.DefaultParseErrorAction = QuataRo.Framework.IO.Csv.ReadErrorPolicy.AdvanceToNextLine;
+         reader.MissingFieldAction = QuataRo.Framework.IO.Csv.EmptyValueMode.ReplaceByEmpty;
          if (CallData.Tables["calls"] != null)
          {
             CallData.Tables.Remove("calls");
          }
          System.Data.DataTable calls = CallData.Tables.Add("calls");
-         string[] headers = reader.kg();
+         string[] headers = reader.GetFieldHeaders();
          if (headers.Length == 0)
          {
             headers = new string[reader.FieldCount];
@@ -598,13 +598,13 @@ internal sealed class CallsImporter
          }
          string[] values = new string[reader.FieldCount];
          long rowCount = 0L;
-         while (reader.kw())
+         while (reader.ReadNextRecord())
          {
             if (previewOnly && rowCount > 100L)
             {
                return true;
             }
-            reader.ko(values);
+            reader.CopyCurrentRecordTo(values);
             calls.Rows.Add((object[])values);
             rowCount++;
          }

@@ -50,7 +50,12 @@ public sealed class FileFormatEditorForm : Form
 
 	public FileFormatEditorForm()
 	{
+		this.refreshSampleTimer = new System.Timers.Timer(500) { AutoReset = false };
+		this.refreshSampleTimer.Elapsed += this.elapsedHandler;
 		this.InitializeComponent();
+		this.cmbFileReader.DataSource = Enum.GetValues(typeof(FileFormat.EnumFileFormat));
+		this.cmbEncoding.DataSource = Enum.GetValues(typeof(FileFormat.EnumEncodingType));
+		this.cmbFirstRowContent.DataSource = Enum.GetValues(typeof(FileFormat.EnumFirstRowContent));
 	}
 
 	protected override void Dispose(bool disposing)
@@ -287,7 +292,7 @@ public sealed class FileFormatEditorForm : Form
 		//tsbAddField
 		//
 		resources.ApplyResources(this.tsbAddField, "tsbAddField");
-		this.tsbAddField.Image = (System.Drawing.Image)(Icons.AddFieldImage());
+		this.tsbAddField.Image = (System.Drawing.Image)(Icons.AddIcon());
 		this.tsbAddField.Name = "tsbAddField";
 		this.tsbAddField.Click += new System.EventHandler(this.tsbAddField_Click);
 		//
@@ -295,7 +300,7 @@ public sealed class FileFormatEditorForm : Form
 		//
 		resources.ApplyResources(this.tsbEditField, "tsbEditField");
 		this.tsbEditField.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-		this.tsbEditField.Image = (System.Drawing.Image)(Icons.EditFieldImage());
+		this.tsbEditField.Image = (System.Drawing.Image)(Icons.EditIcon());
 		this.tsbEditField.Name = "tsbEditField";
 		this.tsbEditField.Click += new System.EventHandler(this.tsmEdit_Click);
 		//
@@ -303,7 +308,7 @@ public sealed class FileFormatEditorForm : Form
 		//
 		resources.ApplyResources(this.tsbDeleteField, "tsbDeleteField");
 		this.tsbDeleteField.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-		this.tsbDeleteField.Image = (System.Drawing.Image)(Icons.DeleteFieldImage());
+		this.tsbDeleteField.Image = (System.Drawing.Image)(Icons.RemoveIcon());
 		this.tsbDeleteField.Name = "tsbDeleteField";
 		this.tsbDeleteField.Click += new System.EventHandler(this.tsmRemove_Click);
 		//
@@ -459,7 +464,7 @@ public sealed class FileFormatEditorForm : Form
         // It is restarted only when the user confirms.
         this.refreshSampleTimer.Stop();
         using (var frm = new FieldEditorDialog()) {
-			frm.FieldBinding.DataSource = item;
+			frm.fieldBindingSource.DataSource = item;
 			if (frm.ShowDialog() == DialogResult.OK) {
 				m_Format.Fields.Add(item);
 				this.lvFields.AddObject(item);
@@ -479,7 +484,7 @@ public sealed class FileFormatEditorForm : Form
 		Field clone = item.Clone();
 		this.refreshSampleTimer.Stop();
 		using (var frm = new FieldEditorDialog()) {
-			frm.FieldBinding.DataSource = clone;
+			frm.fieldBindingSource.DataSource = clone;
 			if (frm.ShowDialog() == DialogResult.OK) {
 				this.m_Format.Fields[this.m_Format.Fields.IndexOf(item)] = clone;
 				int itemIndex = this.m_FieldsVO.Objects.IndexOf(item);
@@ -589,7 +594,7 @@ public sealed class FileFormatEditorForm : Form
                     fileText = LoadTestFileText();
                     var cFF = new CallsImporter();
 					cFF.Format = m_Format;
-					cFF.SourceType = FileKind.FT_CustomText;
+					cFF.SourceType = FileKind.FixedWidth;
 					// The Custom branch resets the calls table before importing and the CSV branch
 					// does not. Keep this difference in mind when changing either branch.
 					cFF.ResetCallsTable();
@@ -602,7 +607,7 @@ public sealed class FileFormatEditorForm : Form
                     fileText = LoadTestFileText();
                     var cFF = new CallsImporter();
 					cFF.Format = m_Format;
-					cFF.SourceType = FileKind.FT_CommaSeparated;
+					cFF.SourceType = FileKind.Delimited;
 					cFF.Import(testFile, true);
 					dt = cFF.CallData.Tables["calls"];
 				} catch {

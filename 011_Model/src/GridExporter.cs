@@ -61,6 +61,12 @@ public sealed class GridExporter
 
     #region Methodes Peublic
 
+    public GridExporter(string file, GridVirtual grid)
+    {
+        SetFilePath(file);
+        SetGrid(grid);
+    }
+
 
     public void AddProgressHandler(ProgressCallback add_m)
         {this.deleg_progress+=add_m;}

@@ -39,7 +39,7 @@ public sealed partial class MainWindow : Form
         catch
         { }
         settingsapply();
-        LayoutHelper.ApplySplitterState(this.splitContainer, AppState.Instance.MainSplitter);
+        LayoutHelper.ApplyLayout(this.splitContainer, AppState.Instance.MainSplitter);
         this.setMainWindowState(ViewState.IntroStep);            
     }
 
@@ -48,7 +48,7 @@ public sealed partial class MainWindow : Form
         // The chosen profile and splitter layout are written back to the configuration when the
         // form closes.
         AppState.LastCompareProfileName = tsComboProfiles.Text;
-        AppState.Instance.MainSplitter = LayoutHelper.GetSplitterState(splitContainer);
+        AppState.Instance.MainSplitter = LayoutHelper.GetLayoutString(splitContainer);
         AppState.Instance.ToConfiguration(AppState.Properties);
     }
 
@@ -56,7 +56,7 @@ public sealed partial class MainWindow : Form
     {
         // The dialog edits a deep copy. The live settings are replaced only on OK, so Cancel
         // leaves them untouched.
-        using (OptionsForm ConfForm = new OptionsForm(DeepCloner.Clone<ConfigurationProfile>(AppState.Instance)))
+        using (OptionsForm ConfForm = new OptionsForm(ObjectCloner.DeepCopy<ConfigurationProfile>(AppState.Instance)))
         {
             if (ConfForm.ShowDialog() == DialogResult.OK)
             {
@@ -99,7 +99,7 @@ public sealed partial class MainWindow : Form
     /// </summary>
     private void StopCompare()
     {
-        compareSession.Stop();
+        compareSession.StopCompare();
         compareSession = null;
         this.setMainWindowState(ViewState.CompareStep);
     }
@@ -122,9 +122,9 @@ public sealed partial class MainWindow : Form
             session.ConnectionString = AppState.LastPBXconnection;
             session.SlaveView = CallsTableTs.GetDataView();
             session.MasterView = providerCallsTable.GetDataView();
-            session.SlaveCompareProfile = CompareProfile.GetObnerenProfile();
-            session.MasterCompareProfile = (CompareProfile)tsComboProfiles.SelectedItem;
-            session.NowReversed = true;
+            session.SlaveProfile = CompareProfile.GetObnerenProfile();
+            session.MasterProfile = (CompareProfile)tsComboProfiles.SelectedItem;
+            session.UseMasterProfile = true;
             this.compareSession = session;
         }
         else
@@ -133,14 +133,14 @@ public sealed partial class MainWindow : Form
             session.ConnectionString = AppState.LastPBXconnection;
             session.MasterView = CallsTableTs.GetDataView();
             session.SlaveView = providerCallsTable.GetDataView();
-            session.MasterCompareProfile = CompareProfile.GetObnerenProfile();
-            session.SlaveCompareProfile = (CompareProfile)tsComboProfiles.SelectedItem;
-            session.NowReversed = false;
+            session.MasterProfile = CompareProfile.GetObnerenProfile();
+            session.SlaveProfile = (CompareProfile)tsComboProfiles.SelectedItem;
+            session.UseMasterProfile = false;
             this.compareSession = session;
         }
-        this.compareSession.AddStatusHandler(new CompareSession.CompareStatusHandler(ThreadStatus));
-        this.compareSession.AddProgressHandler(new CompareSession.CompareProgressHandler(ThreadComplete));
-        this.compareSession.RunAsync();
+        this.compareSession.AddProgressHandler(new CompareSession.CompareStatusHandler(ThreadStatus));
+        this.compareSession.AddCompletedHandler(new CompareSession.CompareProgressHandler(ThreadComplete));
+        this.compareSession.StartCompare();
     }
 
     /// <summary>
@@ -163,21 +163,21 @@ public sealed partial class MainWindow : Form
 
     private void ShowCompareResult(CompareSession.CompareProgressArgs args)
     {
-        switch (args.Kind)
+        switch (args.Result)
         {
-            case CompareSession.CompareProgressArgs.CompareProgressKind.Completed:
+            case CompareSession.CompareProgressArgs.CompareProgressKind.Success:
                 {
-                    ResultsForm logform = new ResultsForm(args.Result, args.MasterProfile, args.SlaveProfile);
+                    ResultsForm logform = new ResultsForm(args.Data, args.MasterProfile, args.SlaveProfile);
                     logform.Show();
                     break;
                 }
-            case CompareSession.CompareProgressArgs.CompareProgressKind.ProfileMismatch:
+            case CompareSession.CompareProgressArgs.CompareProgressKind.Error:
                 {
                     VDialog md = new VDialog()
                     {
                         Content = StringResources.CannotCompareCallsWithChosenProfile(),
                         WindowTitle = Application.ProductName,
-                        ExpandedInformation = args.Log,
+                        ExpandedInformation = args.ErrorMessage,
                         ExpandFooterArea = true,
                         ExpandedControlText = StringResources.HideDetails(),
                         CollapsedControlText = StringResources.ViewDetails(),
@@ -202,12 +202,12 @@ public sealed partial class MainWindow : Form
         if (this.InvokeRequired == true)
         {
             StatusUpdateHandler d = new StatusUpdateHandler(ThreadMessage);
-            object[] eventArgs = { args.Text, args.Percent };
+            object[] eventArgs = { args.GetMessage(), args.GetPercent() };
             this.Invoke(d, eventArgs);
         }
         else
         {
-            ThreadMessage(args.Text, args.Percent);
+            ThreadMessage(args.GetMessage(), args.GetPercent());
         }            
     }
 
@@ -231,15 +231,15 @@ public sealed partial class MainWindow : Form
         if (value >= 0)
         {
             pbMain.Visible = true;
-            pbMain.SetStyle(ProgressBarStyle.Continuous);
-            pbMain.setValue(value);
+            pbMain.SetProgressBarStyle(ProgressBarStyle.Continuous);
+            pbMain.SetProgressValue(value);
         }
         else
         {
             if (value < 0)
             {
                 pbMain.Visible = false;
-                pbMain.SetStyle(ProgressBarStyle.Marquee);
+                pbMain.SetProgressBarStyle(ProgressBarStyle.Marquee);
             }
         }            
     }
@@ -310,7 +310,7 @@ public sealed partial class MainWindow : Form
                             SelectPBX.lstEquipment.RestoreState(AppState.Instance.SelectPBXDialogOptions);
                         }
                         catch{}
-                        cmbObnerenFilter.DataSource = PbxRepository.GetDefaultValues(true);
+                        cmbObnerenFilter.DataSource = PbxRepository.LoadFilters(true);
                         cmbCallDirection.SelectedIndex = 0;
                         // The date, filter and direction panel is borrowed into the selection
                         // dialog while it is shown and moved back to this form afterwards. The
@@ -348,7 +348,7 @@ public sealed partial class MainWindow : Form
                             // open ends, so unchecked pickers select every date.
                             args.DateFrom = dtaFromDate.Checked ? dtaFromDate.Value.Date : new DateTime(1900,1,1);
                             args.DateTo = dtaToDate.Checked ? dtaToDate.Value.Date : new DateTime(3000,1,1);
-                            args.ExtraFilter = ((PbxRepository.PbxItem)cmbObnerenFilter.SelectedItem).GetValue();
+                            args.ExtraFilter = ((PbxRepository.PbxItem)cmbObnerenFilter.SelectedItem).GetContent();
                             args.CallTypes = servcondition;
                             
                             Cursor.Current = Cursors.AppStarting;
@@ -465,11 +465,11 @@ public sealed partial class MainWindow : Form
             switch (ff.FileType)
             { 
                 case FileFormat.EnumFileFormat.Excel:args.SourceType = FileKind.Excel; break;
-                case FileFormat.EnumFileFormat.CSV: args.SourceType = FileKind.CSV; break;
-                case FileFormat.EnumFileFormat.DBF: args.SourceType = FileKind.DBF; break;
+                case FileFormat.EnumFileFormat.CSV: args.SourceType = FileKind.Delimited; break;
+                case FileFormat.EnumFileFormat.DBF: args.SourceType = FileKind.DBase; break;
                 // For an unknown format the importer's table is reset, so the import starts from
                 // an empty table.
-                default: { args.SourceType = FileKind.Unknown; args.ResetCallsTable(); break; }
+                default: { args.SourceType = FileKind.FixedWidth; args.ResetCallsTable(); break; }
             }
 
             newthread.Start(new LoadArguments(ofdlg.FileNames, args, State));            
@@ -584,20 +584,20 @@ public sealed partial class MainWindow : Form
         tsCBoxCompareDirection.Enabled = !readyforCompare;
         tsComboProfiles.Enabled = !readyforCompare;           
         pnlProgress.Visible = readyforCompare;
-        pbMain.SetRunning(readyforCompare);
+        pbMain.SetTaskbarProgressEnabled(readyforCompare);
         if (!readyforCompare)
         {
             tsmStartCompare.Text   = StringResources.StartCompare(); 
-            tsmStartCompare.Image  = Icons.accept_16x16rgba;
+            tsmStartCompare.Image  = Icons.CompareIcon();
             tsbStartCompare.Text   = StringResources.StartCompare();
-            tsbStartCompare.Image = Icons.accept_16x16rgba;
+            tsbStartCompare.Image = Icons.CompareIcon();
         }
         else
         {                
             tsmStartCompare.Text  = StringResources.StopCompare();
-            tsmStartCompare.Image = Icons.delete_16x16rgba;
+            tsmStartCompare.Image = Icons.StopActionIcon();
             tsbStartCompare.Text  = StringResources.StopCompare();
-            tsbStartCompare.Image = Icons.delete_16x16rgba;
+            tsbStartCompare.Image = Icons.StopActionIcon();
         }
     }
 
@@ -616,7 +616,7 @@ public sealed partial class MainWindow : Form
         tsCBoxCompareDirection.Enabled = !busy;
         tsComboProfiles.Enabled = !busy;
         pnlProgress.Visible = busy;
-        pbMain.SetRunning(busy);
+        pbMain.SetTaskbarProgressEnabled(busy);
     }
 
     #endregion

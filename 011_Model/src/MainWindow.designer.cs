@@ -344,14 +344,14 @@ partial class MainWindow
         this.tmObnerenFilterReset,
         this.toolStripSeparator14,
         this.tmObnerenClose});
-        this.tmObneren.Image = Icons.tabpage_open_16x16rgba;
+        this.tmObneren.Image = Icons.DbConnectIcon();
         resources.ApplyResources(this.tmObneren, "tmObneren");
         this.tmObneren.Name = "tmObneren";
         this.tmObneren.ButtonClick += new System.EventHandler(this.ObnerenOpen_Click);
         // 
         // tmObnerenOpen
         // 
-        this.tmObnerenOpen.Image = Icons.tabpage_open_16x16rgba;
+        this.tmObnerenOpen.Image = Icons.DbConnectIcon();
         this.tmObnerenOpen.Name = "tmObnerenOpen";
         resources.ApplyResources(this.tmObnerenOpen, "tmObnerenOpen");
         this.tmObnerenOpen.Click += new System.EventHandler(this.ObnerenOpen_Click);
@@ -364,7 +364,7 @@ partial class MainWindow
         // tmObnerenRefresh
         // 
         resources.ApplyResources(this.tmObnerenRefresh, "tmObnerenRefresh");
-        this.tmObnerenRefresh.Image = Icons.refresh;
+        this.tmObnerenRefresh.Image = Icons.RefreshIcon();
         this.tmObnerenRefresh.Name = "tmObnerenRefresh";
         this.tmObnerenRefresh.Click += new System.EventHandler(this.ObnerenRefresh_Click);
         // 
@@ -376,14 +376,14 @@ partial class MainWindow
         // tmObnerenFilterConstructor
         // 
         resources.ApplyResources(this.tmObnerenFilterConstructor, "tmObnerenFilterConstructor");
-        this.tmObnerenFilterConstructor.Image = Icons.filter_16x16rgba;
+        this.tmObnerenFilterConstructor.Image = Icons.FilterIcon();
         this.tmObnerenFilterConstructor.Name = "tmObnerenFilterConstructor";
         this.tmObnerenFilterConstructor.Click += new System.EventHandler(this.ObnerenFilterConstructor_Click);
         // 
         // tmObnerenFilterReset
         // 
         resources.ApplyResources(this.tmObnerenFilterReset, "tmObnerenFilterReset");
-        this.tmObnerenFilterReset.Image = Icons.MessageBox_Error_16xp_rgb;
+        this.tmObnerenFilterReset.Image = Icons.ClearFilterIcon();
         this.tmObnerenFilterReset.Name = "tmObnerenFilterReset";
         this.tmObnerenFilterReset.Click += new System.EventHandler((object sender, System.EventArgs e) => { this.CallsTableTs.TriggerResetFilter(); });
         // 
@@ -395,7 +395,7 @@ partial class MainWindow
         // tmObnerenClose
         // 
         resources.ApplyResources(this.tmObnerenClose, "tmObnerenClose");
-        this.tmObnerenClose.Image = Icons.tabpage_close_16x16rgba;
+        this.tmObnerenClose.Image = Icons.DbCloseIcon();
         this.tmObnerenClose.Name = "tmObnerenClose";
         this.tmObnerenClose.Click += new System.EventHandler(this.ObnerenClose_Click);
         // 
@@ -412,14 +412,14 @@ partial class MainWindow
         this.tmProviderRecentDocs,
         this.toolStripSeparator3,
         this.tmProviderClose});
-        this.tmProvider.Image = Icons.file_yellow_open_rgba;
+        this.tmProvider.Image = Icons.OpenIcon();
         resources.ApplyResources(this.tmProvider, "tmProvider");
         this.tmProvider.Name = "tmProvider";
         this.tmProvider.ButtonClick += new System.EventHandler(this.ProviderOpen_Click);
         // 
         // tmProviderOpen
         // 
-        this.tmProviderOpen.Image = Icons.file_yellow_open_rgba;
+        this.tmProviderOpen.Image = Icons.OpenIcon();
         this.tmProviderOpen.Name = "tmProviderOpen";
         resources.ApplyResources(this.tmProviderOpen, "tmProviderOpen");
         this.tmProviderOpen.Click += new System.EventHandler(this.ProviderOpen_Click);
@@ -432,7 +432,7 @@ partial class MainWindow
         // tmProviderRefresh
         // 
         resources.ApplyResources(this.tmProviderRefresh, "tmProviderRefresh");
-        this.tmProviderRefresh.Image = Icons.refresh;
+        this.tmProviderRefresh.Image = Icons.RefreshIcon();
         this.tmProviderRefresh.Name = "tmProviderRefresh";
         // 
         // toolStripSeparator17
@@ -443,14 +443,14 @@ partial class MainWindow
         // tmProviderFilterConstructor
         // 
         resources.ApplyResources(this.tmProviderFilterConstructor, "tmProviderFilterConstructor");
-        this.tmProviderFilterConstructor.Image = Icons.filter_16x16rgba;
+        this.tmProviderFilterConstructor.Image = Icons.FilterIcon();
         this.tmProviderFilterConstructor.Name = "tmProviderFilterConstructor";
         this.tmProviderFilterConstructor.Click += new System.EventHandler(this.CProviderFilterConstructor_Click);
         // 
         // tmProviderFilterReset
         // 
         resources.ApplyResources(this.tmProviderFilterReset, "tmProviderFilterReset");
-        this.tmProviderFilterReset.Image = Icons.MessageBox_Error_16xp_rgb;
+        this.tmProviderFilterReset.Image = Icons.ClearFilterIcon();
         this.tmProviderFilterReset.Name = "tmProviderFilterReset";
         this.tmProviderFilterReset.Click += new System.EventHandler((object sender, System.EventArgs e) => { this.providerCallsTable.TriggerResetFilter(); });
         // 
@@ -472,7 +472,7 @@ partial class MainWindow
         // tmProviderClose
         // 
         resources.ApplyResources(this.tmProviderClose, "tmProviderClose");
-        this.tmProviderClose.Image = Icons.file_close_16x16rgba;
+        this.tmProviderClose.Image = Icons.CloseIcon();
         this.tmProviderClose.Name = "tmProviderClose";
         this.tmProviderClose.Click += new System.EventHandler(this.ProviderClose_Click);
         // 
@@ -506,14 +506,14 @@ partial class MainWindow
         // 
         // tsbStartCompare
         // 
-        this.tsbStartCompare.Image = Icons.accept_16x16rgba;
+        this.tsbStartCompare.Image = Icons.CompareIcon();
         resources.ApplyResources(this.tsbStartCompare, "tsbStartCompare");
         this.tsbStartCompare.Name = "tsbStartCompare";
         this.tsbStartCompare.Click += new System.EventHandler(this.StartCompare_Click);
         // 
         // tsButOptions
         // 
-        this.tsButOptions.Image = Icons.configure_16x16rgba;
+        this.tsButOptions.Image = Icons.SettingsIcon();
         resources.ApplyResources(this.tsButOptions, "tsButOptions");
         this.tsButOptions.Name = "tsButOptions";
         this.tsButOptions.Click += new System.EventHandler(this.Options_Click);
@@ -547,7 +547,7 @@ partial class MainWindow
         // 
         // mmObnerenOpen
         // 
-        this.mmObnerenOpen.Image = Icons.tabpage_open_16x16rgba;
+        this.mmObnerenOpen.Image = Icons.DbConnectIcon();
         this.mmObnerenOpen.Name = "mmObnerenOpen";
         resources.ApplyResources(this.mmObnerenOpen, "mmObnerenOpen");
         this.mmObnerenOpen.Click += new System.EventHandler(this.ObnerenOpen_Click);
@@ -555,14 +555,14 @@ partial class MainWindow
         // mmObnerenClose
         // 
         resources.ApplyResources(this.mmObnerenClose, "mmObnerenClose");
-        this.mmObnerenClose.Image = Icons.tabpage_close_16x16rgba;
+        this.mmObnerenClose.Image = Icons.DbCloseIcon();
         this.mmObnerenClose.Name = "mmObnerenClose";
         this.mmObnerenClose.Click += new System.EventHandler(this.ObnerenClose_Click);
         // 
         // mmObnerenRefresh
         // 
         resources.ApplyResources(this.mmObnerenRefresh, "mmObnerenRefresh");
-        this.mmObnerenRefresh.Image = Icons.refresh;
+        this.mmObnerenRefresh.Image = Icons.RefreshIcon();
         this.mmObnerenRefresh.Name = "mmObnerenRefresh";
         this.mmObnerenRefresh.Click += new System.EventHandler(this.ObnerenRefresh_Click);
         // 
@@ -578,7 +578,7 @@ partial class MainWindow
         // 
         // mmProviderOpen
         // 
-        this.mmProviderOpen.Image = Icons.file_yellow_open_rgba;
+        this.mmProviderOpen.Image = Icons.OpenIcon();
         this.mmProviderOpen.Name = "mmProviderOpen";
         resources.ApplyResources(this.mmProviderOpen, "mmProviderOpen");
         this.mmProviderOpen.Click += new System.EventHandler(this.ProviderOpen_Click);
@@ -586,14 +586,14 @@ partial class MainWindow
         // mmProviderClose
         // 
         resources.ApplyResources(this.mmProviderClose, "mmProviderClose");
-        this.mmProviderClose.Image = Icons.file_close_16x16rgba;
+        this.mmProviderClose.Image = Icons.CloseIcon();
         this.mmProviderClose.Name = "mmProviderClose";
         this.mmProviderClose.Click += new System.EventHandler(this.ProviderClose_Click);
         // 
         // mmProviderRefresh
         // 
         resources.ApplyResources(this.mmProviderRefresh, "mmProviderRefresh");
-        this.mmProviderRefresh.Image = Icons.refresh;
+        this.mmProviderRefresh.Image = Icons.RefreshIcon();
         this.mmProviderRefresh.Name = "mmProviderRefresh";
         // 
         // mmProviderRecentDocs
@@ -655,14 +655,14 @@ partial class MainWindow
         // 
         // tsmStartCompare
         // 
-        this.tsmStartCompare.Image = Icons.accept_16x16rgba;
+        this.tsmStartCompare.Image = Icons.CompareIcon();
         this.tsmStartCompare.Name = "tsmStartCompare";
         resources.ApplyResources(this.tsmStartCompare, "tsmStartCompare");
         this.tsmStartCompare.Click += new System.EventHandler(this.StartCompare_Click);
         // 
         // mmActionOptions
         // 
-        this.mmActionOptions.Image = Icons.configure_16x16rgba;
+        this.mmActionOptions.Image = Icons.SettingsIcon();
         this.mmActionOptions.Name = "mmActionOptions";
         resources.ApplyResources(this.mmActionOptions, "mmActionOptions");
         this.mmActionOptions.Click += new System.EventHandler(this.ActionOptions_Click);
@@ -674,7 +674,7 @@ partial class MainWindow
         // 
         // mmActionOpenSaved
         // 
-        this.mmActionOpenSaved.Image = Icons.file_yellow_open_rgba;
+        this.mmActionOpenSaved.Image = Icons.OpenIcon();
         this.mmActionOpenSaved.Name = "mmActionOpenSaved";
         resources.ApplyResources(this.mmActionOpenSaved, "mmActionOpenSaved");
         this.mmActionOpenSaved.Click += new System.EventHandler((object sender, System.EventArgs e) => {
@@ -691,8 +691,8 @@ partial class MainWindow
                     {
                         newdataset.ReadXml(reader, System.Data.XmlReadMode.ReadSchema);
                     }
-                    CompareProfile master = ProfileSerializer.Deserialize<CompareProfile>(newdataset.ExtendedProperties["Master"].ToString());
-                    CompareProfile slave = ProfileSerializer.Deserialize<CompareProfile>(newdataset.ExtendedProperties["Slave"].ToString());
+                    CompareProfile master = default(CompareProfile).LoadFromString(newdataset.ExtendedProperties["Master"].ToString());
+                    CompareProfile slave = default(CompareProfile).LoadFromString(newdataset.ExtendedProperties["Slave"].ToString());
                     ResultsForm frm2 = new ResultsForm(newdataset, master, slave);
                     frm2.Show();
                 }
@@ -754,7 +754,7 @@ partial class MainWindow
         // 
         // mmHelpText
         // 
-        this.mmHelpText.Image = Icons.help3_16x16rgba;
+        this.mmHelpText.Image = Icons.HelpIcon();
         this.mmHelpText.Name = "mmHelpText";
         resources.ApplyResources(this.mmHelpText, "mmHelpText");
         this.mmHelpText.Click += new System.EventHandler(this.WebHelp_Click);
@@ -807,7 +807,7 @@ partial class MainWindow
         // 
         // pbMain
         // 
-        this.pbMain.SetWindow(this);
+        this.pbMain.SetContainerControl(this);
         resources.ApplyResources(this.pbMain, "pbMain");
         this.pbMain.Name = "pbMain";
         // 
@@ -818,7 +818,7 @@ partial class MainWindow
         // 
         // picProgress
         // 
-        this.picProgress.Image = Icons.tips;
+        this.picProgress.Image = Icons.InfoIcon();
         resources.ApplyResources(this.picProgress, "picProgress");
         this.picProgress.Name = "picProgress";
         this.picProgress.TabStop = false;

@@ -4,6 +4,11 @@ using System.Windows.Forms;
 
 public sealed class MenuComboItem : UserControl
 {
+    public MenuComboItem()
+    {
+        InitializeComponent();
+    }
+
     /// <summary> 
     /// Required designer variable.
     /// </summary>

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using Model.Compare;
 using BrightIdeasSoftware;
 using Model.FixedText;
 
@@ -502,22 +501,22 @@ internal sealed class OptionsForm : Form
 		mnuProfilesContext.Name = "mnuFieldContext";
 		resources.ApplyResources(mnuProfilesContext, "mnuProfilesContext");
 		// tsmAddProfile
-		tsmAddProfile.Image = (Image)Icons.Add();
+		tsmAddProfile.Image = (Image)Icons.AddIcon();
 		tsmAddProfile.Name = "tsmAddProfile";
 		resources.ApplyResources(tsmAddProfile, "tsmAddProfile");
 		tsmAddProfile.Click += new EventHandler(AddCompareProfile);
 		// tsmEditProfile
-		tsmEditProfile.Image = (Image)Icons.Edit();
+		tsmEditProfile.Image = (Image)Icons.EditIcon();
 		tsmEditProfile.Name = "tsmEditProfile";
 		resources.ApplyResources(tsmEditProfile, "tsmEditProfile");
 		tsmEditProfile.Click += new EventHandler(EditCompareProfile);
 		// tsmRenameProfile
-		tsmRenameProfile.Image = (Image)Icons.Rename();
+		tsmRenameProfile.Image = (Image)Icons.TextFieldRenameIcon();
 		tsmRenameProfile.Name = "tsmRenameProfile";
 		resources.ApplyResources(tsmRenameProfile, "tsmRenameProfile");
 		tsmRenameProfile.Click += new EventHandler(RenameCompareProfile);
 		// tsmRemoveProfile
-		tsmRemoveProfile.Image = (Image)Icons.Delete();
+		tsmRemoveProfile.Image = (Image)Icons.RemoveIcon();
 		tsmRemoveProfile.Name = "tsmRemoveProfile";
 		resources.ApplyResources(tsmRemoveProfile, "tsmRemoveProfile");
 		tsmRemoveProfile.Click += new EventHandler(RemoveCompareProfile);
@@ -526,19 +525,19 @@ internal sealed class OptionsForm : Form
 		tsCompareProfiles.Items.AddRange(new ToolStripItem[] { tsbAddProfile, tsbEditProfile, tsbRename, tsbDeleteProfile });
 		tsCompareProfiles.Name = "tsCompareProfiles";
 		// tsbAddProfile
-		tsbAddProfile.Image = (Image)Icons.Add();
+		tsbAddProfile.Image = (Image)Icons.AddIcon();
 		resources.ApplyResources(tsbAddProfile, "tsbAddProfile");
 		tsbAddProfile.Name = "tsbAddProfile";
 		tsbAddProfile.Click += new EventHandler(AddCompareProfile);
 		// tsbEditProfile
 		tsbEditProfile.DisplayStyle = ToolStripItemDisplayStyle.Image;
-		tsbEditProfile.Image = (Image)Icons.Edit();
+		tsbEditProfile.Image = (Image)Icons.EditIcon();
 		resources.ApplyResources(tsbEditProfile, "tsbEditProfile");
 		tsbEditProfile.Name = "tsbEditProfile";
 		tsbEditProfile.Click += new EventHandler(EditCompareProfile);
 		// tsbDeleteProfile
 		tsbDeleteProfile.DisplayStyle = ToolStripItemDisplayStyle.Image;
-		tsbDeleteProfile.Image = (Image)Icons.Delete();
+		tsbDeleteProfile.Image = (Image)Icons.RemoveIcon();
 		resources.ApplyResources(tsbDeleteProfile, "tsbDeleteProfile");
 		tsbDeleteProfile.Name = "tsbDeleteProfile";
 		tsbDeleteProfile.Click += new EventHandler(RemoveCompareProfile);
@@ -591,22 +590,22 @@ internal sealed class OptionsForm : Form
 		mnuFieldContext.Name = "mnuFieldContext";
 		resources.ApplyResources(mnuFieldContext, "mnuFieldContext");
 		// tsmAdd
-		tsmAdd.Image = (Image)Icons.Add();
+		tsmAdd.Image = (Image)Icons.AddIcon();
 		tsmAdd.Name = "tsmAdd";
 		resources.ApplyResources(tsmAdd, "tsmAdd");
 		tsmAdd.Click += new EventHandler(AddFileFormat);
 		// tsmEdit
-		tsmEdit.Image = (Image)Icons.Edit();
+		tsmEdit.Image = (Image)Icons.EditIcon();
 		tsmEdit.Name = "tsmEdit";
 		resources.ApplyResources(tsmEdit, "tsmEdit");
 		tsmEdit.Click += new EventHandler(EditFileFormat);
 		// tsmRename
-		tsmRename.Image = (Image)Icons.Rename();
+		tsmRename.Image = (Image)Icons.TextFieldRenameIcon();
 		tsmRename.Name = "tsmRename";
 		resources.ApplyResources(tsmRename, "tsmRename");
 		tsmRename.Click += new EventHandler(RenameFileFormat);
 		// tsmRemove
-		tsmRemove.Image = (Image)Icons.Delete();
+		tsmRemove.Image = (Image)Icons.RemoveIcon();
 		tsmRemove.Name = "tsmRemove";
 		resources.ApplyResources(tsmRemove, "tsmRemove");
 		tsmRemove.Click += new EventHandler(RemoveFileFormats);
@@ -615,25 +614,25 @@ internal sealed class OptionsForm : Form
 		tsFileFormats.Items.AddRange(new ToolStripItem[] { tsbTxtAdd, tsbTxtEdit, tsbTxtDelete, tsbAddStandardFormats });
 		tsFileFormats.Name = "tsFileFormats";
 		// tsbTxtAdd
-		tsbTxtAdd.Image = (Image)Icons.Add();
+		tsbTxtAdd.Image = (Image)Icons.AddIcon();
 		resources.ApplyResources(tsbTxtAdd, "tsbTxtAdd");
 		tsbTxtAdd.Name = "tsbTxtAdd";
 		tsbTxtAdd.Click += new EventHandler(AddFileFormat);
 		// tsbTxtEdit
 		tsbTxtEdit.DisplayStyle = ToolStripItemDisplayStyle.Image;
-		tsbTxtEdit.Image = (Image)Icons.Edit();
+		tsbTxtEdit.Image = (Image)Icons.EditIcon();
 		resources.ApplyResources(tsbTxtEdit, "tsbTxtEdit");
 		tsbTxtEdit.Name = "tsbTxtEdit";
 		tsbTxtEdit.Click += new EventHandler(EditFileFormat);
 		// tsbTxtDelete
 		tsbTxtDelete.DisplayStyle = ToolStripItemDisplayStyle.Image;
-		tsbTxtDelete.Image = (Image)Icons.Delete();
+		tsbTxtDelete.Image = (Image)Icons.RemoveIcon();
 		resources.ApplyResources(tsbTxtDelete, "tsbTxtDelete");
 		tsbTxtDelete.Name = "tsbTxtDelete";
 		tsbTxtDelete.Click += new EventHandler(RemoveFileFormats);
 		// tsbAddStandardFormats
 		tsbAddStandardFormats.DisplayStyle = ToolStripItemDisplayStyle.Image;
-		tsbAddStandardFormats.Image = (Image)Icons.StandardFormats();
+		tsbAddStandardFormats.Image = (Image)Icons.ThruDocsIcon();
 		resources.ApplyResources(tsbAddStandardFormats, "tsbAddStandardFormats");
 		tsbAddStandardFormats.Name = "tsbAddStandardFormats";
 		tsbAddStandardFormats.Click += new EventHandler(AddStandardFormats);
@@ -686,7 +685,7 @@ internal sealed class OptionsForm : Form
 		configurationBindingSource.DataSource = typeof(ConfigurationProfile);
 		// tsbRename
 		tsbRename.DisplayStyle = ToolStripItemDisplayStyle.Image;
-		tsbRename.Image = (Image)Icons.Rename();
+		tsbRename.Image = (Image)Icons.TextFieldRenameIcon();
 		resources.ApplyResources(tsbRename, "tsbRename");
 		tsbRename.Name = "tsbRename";
 		tsbRename.Click += new EventHandler(RenameCompareProfile);

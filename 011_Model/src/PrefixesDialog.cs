@@ -1,5 +1,9 @@
 public sealed class PrefixesDialog : System.Windows.Forms.Form {
     
+    public PrefixesDialog() {
+        this.InitializeComponent();
+    }
+    
     /// <summary>
     /// Must be set before the form is shown. Load reads it, and each add or remove changes this
     /// same list in place.

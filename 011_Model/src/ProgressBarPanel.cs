@@ -153,7 +153,7 @@ public sealed class ProgressBarPanel : ProgressBar
 		{
 			SetProgressBarStyle(ProgressBarStyle.Blocks);
 		}
-		Windows7Taskbar.azg(Handle, 1040, (int)state, 0);
+		Windows7Taskbar.SendMessage(Handle, 1040, (int)state, 0);
 		if (flag)
 		{
 			UpdateValue();

@@ -72,6 +72,24 @@ public sealed class ResultsForm : Form
 	SourceGrid.Conditions.ConditionView bc_cost;
 	frmFind frmFind;
 	
+	public ResultsForm(DataSet dataSet, CompareProfile masterProfile, CompareProfile slaveProfile)
+	{
+		_dataSet = dataSet;
+		_primaryTable = dataSet.Tables["results"];
+		_masterProfile = masterProfile;
+		_slaveProfile = slaveProfile;
+		InitializeComponents();
+		// One colour per SERVICE state, applied to every data column by LoadGrid.
+		bc_fontir = new SourceGrid.Conditions.ConditionView(Color.MistyRose, Color.Empty, filterNotFound);
+		bc_calldt = new SourceGrid.Conditions.ConditionView(Color.Empty, Color.Empty, filterFound);
+		bc_dialnr = new SourceGrid.Conditions.ConditionView(Color.LightYellow, Color.Empty, filterMarked);
+		bc_duratsec = new SourceGrid.Conditions.ConditionView(Color.Honeydew, Color.Empty, filterMatched);
+		bc_cost = new SourceGrid.Conditions.ConditionView(Color.AliceBlue, Color.Empty, filterChanged);
+		BuildViews();
+		LoadGrid(_extViewAll);
+		LayoutHelper.ApplyLayout(splitterMain, AppState.Instance.ResultSplitter);
+	}
+	
 	protected override void Dispose(bool disposing)
     {
         if (disposing) {
@@ -199,14 +217,14 @@ public sealed class ResultsForm : Form
 		// 
 		// tsMenuShowNotFound
 		// 
-		this.tsMenuShowNotFound.Image = Icons.Delete();
+		this.tsMenuShowNotFound.Image = Icons.RemoveIcon();
 		this.tsMenuShowNotFound.Name = "tsMenuShowNotFound";
 		resources.ApplyResources(this.tsMenuShowNotFound, "tsMenuShowNotFound");
 		this.tsMenuShowNotFound.Click += new System.EventHandler(this.tsMenuShowNotFound_Click);
 		// 
 		// tsMenuShowFound
 		// 
-		this.tsMenuShowFound.Image = Icons.Accept();
+		this.tsMenuShowFound.Image = Icons.CompareIcon();
 		this.tsMenuShowFound.Name = "tsMenuShowFound";
 		resources.ApplyResources(this.tsMenuShowFound, "tsMenuShowFound");
 		this.tsMenuShowFound.Click += new System.EventHandler(this.tsMenuShowFound_Click);
@@ -218,7 +236,7 @@ public sealed class ResultsForm : Form
 		// 
 		// tsMenuFind
 		// 
-		this.tsMenuFind.Image = Icons.Magnifier();
+		this.tsMenuFind.Image = Icons.SearchIcon();
 		this.tsMenuFind.Name = "tsMenuFind";
 		resources.ApplyResources(this.tsMenuFind, "tsMenuFind");
 		this.tsMenuFind.Click += new System.EventHandler(this.mnuFind_Click);
@@ -230,7 +248,7 @@ public sealed class ResultsForm : Form
 		// 
 		// tsMenuMarkAsFound
 		// 
-		this.tsMenuMarkAsFound.Image = Icons.ControlFastForward();
+		this.tsMenuMarkAsFound.Image = Icons.PlayIcon();
 		this.tsMenuMarkAsFound.Name = "tsMenuMarkAsFound";
 		resources.ApplyResources(this.tsMenuMarkAsFound, "tsMenuMarkAsFound");
 		this.tsMenuMarkAsFound.Click += new System.EventHandler(this.tsMenuMarkAsFound_Click);
@@ -253,7 +271,7 @@ public sealed class ResultsForm : Form
 		// 
 		// tsMenuCopy
 		// 
-		this.tsMenuCopy.Image = Icons.PageCopy();
+		this.tsMenuCopy.Image = Icons.CopyIcon();
 		this.tsMenuCopy.Name = "tsMenuCopy";
 		resources.ApplyResources(this.tsMenuCopy, "tsMenuCopy");
 		this.tsMenuCopy.Click += new System.EventHandler(this.mnuOptions_Click);
@@ -294,14 +312,14 @@ public sealed class ResultsForm : Form
 		// 
 		// tsbSave
 		// 
-		this.tsbSave.Image = Icons.Disk();
+		this.tsbSave.Image = Icons.SaveIcon();
 		this.tsbSave.Name = "tsbSave";
 		resources.ApplyResources(this.tsbSave, "tsbSave");
 		this.tsbSave.Click += new System.EventHandler(this.tsbSave_Click);
 		// 
 		// tsbExport
 		// 
-		this.tsbExport.Image = Icons.Export();
+		this.tsbExport.Image = Icons.SaveAsIcon();
 		this.tsbExport.Name = "tsbExport";
 		resources.ApplyResources(this.tsbExport, "tsbExport");
 		this.tsbExport.Click += new System.EventHandler(this.mnuExport_Click);
@@ -309,7 +327,7 @@ public sealed class ResultsForm : Form
 		// mnuFind
 		// 
 		this.mnuFind.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-		this.mnuFind.Image = Icons.Magnifier();
+		this.mnuFind.Image = Icons.SearchIcon();
 		this.mnuFind.Name = "mnuFind";
 		resources.ApplyResources(this.mnuFind, "mnuFind");
 		this.mnuFind.Click += new System.EventHandler(this.mnuFind_Click);
@@ -317,7 +335,7 @@ public sealed class ResultsForm : Form
 		// mmOptionsCopy
 		// 
 		this.mmOptionsCopy.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-		this.mmOptionsCopy.Image = Icons.PageCopy();
+		this.mmOptionsCopy.Image = Icons.CopyIcon();
 		this.mmOptionsCopy.Name = "mmOptionsCopy";
 		resources.ApplyResources(this.mmOptionsCopy, "mmOptionsCopy");
 		this.mmOptionsCopy.Click += new System.EventHandler(this.mnuOptions_Click);
@@ -335,7 +353,7 @@ public sealed class ResultsForm : Form
         this.mmViewShowFound,
         this.toolStripSeparator7,
         this.mmViewShowFullNumber});
-		this.tsbView.Image = Icons.Palette();
+		this.tsbView.Image = Icons.FilterFastIcon();
 		resources.ApplyResources(this.tsbView, "tsbView");
 		this.tsbView.Name = "tsbView";
 		// 
@@ -347,14 +365,14 @@ public sealed class ResultsForm : Form
 		// 
 		// mmViewShowNotFound
 		// 
-		this.mmViewShowNotFound.Image = Icons.Delete();
+		this.mmViewShowNotFound.Image = Icons.RemoveIcon();
 		this.mmViewShowNotFound.Name = "mmViewShowNotFound";
 		resources.ApplyResources(this.mmViewShowNotFound, "mmViewShowNotFound");
 		this.mmViewShowNotFound.Click += new System.EventHandler(this.tsMenuShowNotFound_Click);
 		// 
 		// mmViewShowFound
 		// 
-		this.mmViewShowFound.Image = Icons.Accept();
+		this.mmViewShowFound.Image = Icons.CompareIcon();
 		this.mmViewShowFound.Name = "mmViewShowFound";
 		resources.ApplyResources(this.mmViewShowFound, "mmViewShowFound");
 		this.mmViewShowFound.Click += new System.EventHandler(this.tsMenuShowFound_Click);
@@ -378,7 +396,7 @@ public sealed class ResultsForm : Form
 		// tsmShowPrepared
 		// 
 		this.tsmShowPrepared.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-		this.tsmShowPrepared.Image = Icons.Clock();
+		this.tsmShowPrepared.Image = Icons.CalendarMoveIcon();
 		resources.ApplyResources(this.tsmShowPrepared, "tsmShowPrepared");
 		this.tsmShowPrepared.Name = "tsmShowPrepared";
 		
@@ -390,8 +408,8 @@ public sealed class ResultsForm : Form
 			ComparisonReportForm f = new ComparisonReportForm();
 			// The report form binds to the DefaultView of the master and slave tables, so it sees
 			// any sort or filter already set on those views.
-			f.grdCallTimers.setDataSource(_dataSet.Tables["master"].DefaultView);
-			f.grdCallsCompareSlave.setDataSource(_dataSet.Tables["slave"].DefaultView);
+			f.grdCallTimers.BindData(_dataSet.Tables["master"].DefaultView);
+			f.grdCallsCompareSlave.BindData(_dataSet.Tables["slave"].DefaultView);
 			f.txtCallTimersName.Text = _masterProfile.Name;
 			f.txtCallsCompareSlave.Text = _slaveProfile.Name;
 			f.Show();
@@ -403,7 +421,7 @@ public sealed class ResultsForm : Form
 		// tsbShowTotals
 		// 
 		this.tsbShowTotals.CheckOnClick = true;
-		this.tsbShowTotals.Image = Icons.ChartBar();
+		this.tsbShowTotals.Image = Icons.TotalsIcon();
 		this.tsbShowTotals.Name = "tsbShowTotals";
 		resources.ApplyResources(this.tsbShowTotals, "tsbShowTotals");
 		this.tsbShowTotals.Click += new System.EventHandler(this.tsbShowTotals_Click);
@@ -415,7 +433,7 @@ public sealed class ResultsForm : Form
 		// 
 		// mnuExit
 		// 
-		this.mnuExit.Image = Icons.DoorOut();
+		this.mnuExit.Image = Icons.CloseIcon();
 		this.mnuExit.Name = "mnuExit";
 		resources.ApplyResources(this.mnuExit, "mnuExit");
 		this.mnuExit.Click += new System.EventHandler(delegate{Close();});
@@ -438,9 +456,9 @@ public sealed class ResultsForm : Form
 		// 
 		// windowGeometryMainForm
 		// 
-		this.windowGeometryMainForm.Attach(this);
+		this.windowGeometryMainForm.SetWindow(this);
 		// The window position and size are kept per user in the registry.
-		this.windowGeometryMainForm.SetRegistryKey("HKEY_CURRENT_USER\\Software\\QuataRo\\Obneren\\Compare\\WindowResults");
+		this.windowGeometryMainForm.SetKey("HKEY_CURRENT_USER\\Software\\QuataRo\\Obneren\\Compare\\WindowResults");
 		// 
 		// frmResults
 		// 
@@ -478,10 +496,10 @@ public sealed class ResultsForm : Form
 	
 	void WindowResults_FormClosing(object sender, FormClosingEventArgs e)
 	{
-		ConfigurationProfile appProfile = AppState.Profile;
+		ConfigurationProfile appProfile = AppState.Instance;
 		
 		// The splitter position is saved into the application profile before the form is disposed.
-		appProfile.ResultSplitter = LayoutHelper.SerializeSplitter(splitterMain);
+		appProfile.ResultSplitter = LayoutHelper.GetLayoutString(splitterMain);
 		
 		Dispose();
 	}
@@ -594,8 +612,8 @@ public sealed class ResultsForm : Form
 		// PropertyCollection.Add throws on a duplicate key, so the profiles are stored only on the
 		// first save. Later saves reuse the stored text.
 		if (_dataSet.ExtendedProperties.ContainsKey("Master")==false) {
-			_dataSet.ExtendedProperties.Add("Master",ProfileSerializer.Serialize<CompareProfile>( _masterProfile ));
-			_dataSet.ExtendedProperties.Add("Slave",ProfileSerializer.Serialize<CompareProfile>( _slaveProfile ));
+			_dataSet.ExtendedProperties.Add("Master",_masterProfile.SerializeToString());
+			_dataSet.ExtendedProperties.Add("Slave",_slaveProfile.SerializeToString());
 		}
 		if (dialog.ShowDialog(this) == DialogResult.OK) {
 			// The schema is written with the data so that column types survive reloading.
@@ -851,10 +869,10 @@ public sealed class ResultsForm : Form
 			findSlaveView.RowFilter = String.Format(CultureInfo.InvariantCulture.DateTimeFormat, "{0} > #{1}# AND {0}< #{2}# AND {3} LIKE '{4}'", "_CallDateTime", scanRangeLow, scanRangeHigh, "_Dialnumber", scanDialnumber);
 			
 			CallMatchDialog frmSelectCall = new CallMatchDialog();
-			frmSelectCall.GridCalls.setDataSource(findSlaveView);
-			frmSelectCall.lblSelectFrom.Text = string.Format(StringResources.MatchRowInformation(), _slaveProfile.Name, scanDateTime, scanSeconds, origScanDialnumber);
-			frmSelectCall.GridCalls.GridView.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
-			frmSelectCall.GridCalls.GridView.MultiSelect = false;
+			frmSelectCall.callsTable.BindData(findSlaveView);
+			frmSelectCall.rowToFindLabel.Text = string.Format(StringResources.MatchRowInformation(), _slaveProfile.Name, scanDateTime, scanSeconds, origScanDialnumber);
+			frmSelectCall.callsTable.CallsGrid.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+			frmSelectCall.callsTable.CallsGrid.MultiSelect = false;
 			if (frmSelectCall.ShowDialog() == DialogResult.OK) {
 				int slaveTableDateColumn = slaveTable.Columns.IndexOf(slaveTable.Columns["_CallDateTime"]);
 				int slaveTableSecColumn = slaveTable.Columns.IndexOf(slaveTable.Columns["_CallDuration"]);
@@ -863,7 +881,7 @@ public sealed class ResultsForm : Form
 				
 				// MultiSelect is off, so the dialog yields exactly one selected slave row when it
 				// returns OK.
-				DataRowView slaveDataRow = (DataRowView)frmSelectCall.GridCalls.GridView.SelectedRows[0].DataBoundItem;
+				DataRowView slaveDataRow = (DataRowView)frmSelectCall.callsTable.CallsGrid.SelectedRows[0].DataBoundItem;
 				
 				// The slave fields are copied by the slave table's own column positions into the
 				// compare row's Slave* positions. The two tables have different layouts, so every

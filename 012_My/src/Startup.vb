@@ -3,7 +3,6 @@ Imports Microsoft.Win32
 Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic
-Imports QuataRo.Dialogs.SQLConnect.SQLConnectDialog
 
 Module Startup
 

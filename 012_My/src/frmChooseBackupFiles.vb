@@ -268,28 +268,28 @@ Public Class frmChooseBackupFiles
                 _ownerForm.lblProgress2.Text = String.Empty
             End If
             If ShouldDropExisting() Then
-                _command.CommandText = String.Format(StringTable.cq(348961787), _databaseName)
+                _command.CommandText = String.Format(StringResolver.DecodeString(348961787), _databaseName)
                 Try
                     _command.ExecuteNonQuery()
                 Catch ex As Exception
                 End Try
-                _command.CommandText = String.Format(StringTable.cq(348961669), _databaseName)
+                _command.CommandText = String.Format(StringResolver.DecodeString(348961669), _databaseName)
                 Try
                     _command.ExecuteNonQuery()
                 Catch ex As Exception
                 End Try
             End If
             _command.CommandTimeout = 0
-            _command.CommandText = String.Format(StringTable.cq(348961350), _
+            _command.CommandText = String.Format(StringResolver.DecodeString(348961350), _
                 sFileName, _
                 _databaseName, _
-                If(_currentIndex < _backupFiles.Count - 1, StringTable.cq(348961340), String.Empty), _
+                If(_currentIndex < _backupFiles.Count - 1, StringResolver.DecodeString(348961340), String.Empty), _
                 If(GetBackupFolder().Length > 0, _
-                   String.Format(StringTable.cq(348961326), _
+                   String.Format(StringResolver.DecodeString(348961326), _
                                  GetDataPartition(), _
-                                 IO.Path.Combine(GetBackupFolder(), _databaseName & StringTable.cq(348961508)), _
+                                 IO.Path.Combine(GetBackupFolder(), _databaseName & StringResolver.DecodeString(348961508)), _
                                  GetLogPartition(), _
-                                 IO.Path.Combine(GetBackupFolder(), _databaseName & StringTable.cq(348961425))), _
+                                 IO.Path.Combine(GetBackupFolder(), _databaseName & StringResolver.DecodeString(348961425))), _
                    String.Empty))
             _command.BeginExecuteReader(New AsyncCallback(AddressOf OnRestoreCompleted), Me)
         End Sub
@@ -318,20 +318,20 @@ Public Class frmChooseBackupFiles
             _currentIndex += 1
             If _currentIndex >= _backupFiles.Count Then
                 Try
-                    cmdTemp = New SqlCommand(String.Format(StringTable.cq(348961438), _databaseName), _command.Connection)
+                    cmdTemp = New SqlCommand(String.Format(StringResolver.DecodeString(348961438), _databaseName), _command.Connection)
                     cmdTemp.ExecuteNonQuery()
                 Catch ex As Exception
                 End Try
                 _ownerForm.Invoke(New UiCallback(Sub()
-                                                     Dim sProcName As String = StringTable.cq(348961422)
+                                                     Dim sProcName As String = StringResolver.DecodeString(348961422)
                                                      Dim cmdLog As New SqlCommand(sProcName, _command.Connection) With {.CommandType = CommandType.StoredProcedure}
                                                      SqlCommandBuilder.DeriveParameters(cmdLog)
                                                      With cmdLog
-                                                         .Parameters(StringTable.cq(348961444)).Value = Now.ToString()
-                                                         .Parameters(StringTable.cq(348961109)).Value = 3
-                                                         .Parameters(StringTable.cq(348961089)).Value = String.Format(ResourceStrings.GetLocalizedText5(), _backupFiles.Count)
-                                                         .Parameters(StringTable.cq(348961138)).Value = _backupFiles(0)
-                                                         .Parameters(StringTable.cq(348961122)).Value = 0
+                                                         .Parameters(StringResolver.DecodeString(348961444)).Value = Now.ToString()
+                                                         .Parameters(StringResolver.DecodeString(348961109)).Value = 3
+                                                         .Parameters(StringResolver.DecodeString(348961089)).Value = String.Format(ResourceStrings.GetLocalizedText5(), _backupFiles.Count)
+                                                         .Parameters(StringResolver.DecodeString(348961138)).Value = _backupFiles(0)
+                                                         .Parameters(StringResolver.DecodeString(348961122)).Value = 0
                                                          .ExecuteScalar()
                                                      End With
                                                      MsgBox(ResourceStrings.GetLocalizedText4(), MsgBoxStyle.Information)

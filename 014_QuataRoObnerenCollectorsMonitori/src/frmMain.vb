@@ -224,8 +224,8 @@ Friend Class frmMain
     End Sub
     Sub AddLog(ByVal Text As String)
 
-        On Error Resume Next
         Dim newText As String = String.Format("{0}: {1}" & vbNewLine, Now, Text)
+        Try
         Me.Invoke(Sub()
 
                       Threading.Monitor.Enter(txtLog)
@@ -241,9 +241,14 @@ Friend Class frmMain
                       txtLog.AppendText(newText)
                       Threading.Monitor.Exit(txtLog)
                   End Sub)
+        Catch
+        End Try
+        Try
         Dim TargetDir As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "QuataRo\Obneren\Logs\")
         If Not IO.Directory.Exists(TargetDir) Then IO.Directory.CreateDirectory(TargetDir)
         IO.File.AppendAllText(IO.Path.Combine(TargetDir, "CollectorsMonitor.log"), newText)
+        Catch
+        End Try
     End Sub
 
 

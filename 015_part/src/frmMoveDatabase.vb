@@ -130,8 +130,8 @@ Public Class frmMoveDatabase
             sqlReader.NextResult()
             While sqlReader.Read()
                 Dim newListViewItem As ListViewItem
-                newListViewItem = Me.lstFilenamesUsed.Items.Add(sqlReader.Item("name").Name)
-                newListViewItem.SubItems.Add(sqlReader.Item("physical_name").Name)
+                newListViewItem = Me.lstFilenamesUsed.Items.Add(sqlReader.Item("name"))
+                newListViewItem.SubItems.Add(sqlReader.Item("physical_name"))
             End While
         End Using
     End Sub
@@ -220,7 +220,7 @@ Public Class frmMoveDatabase
                     Using sqlReader As SqlDataReader = .ExecuteReader
                         sqlReader.NextResult()
                         While sqlReader.Read()
-                            listOfFiles.Add(CStr(sqlReader.Item("name").Name))
+                            listOfFiles.Add(CStr(sqlReader.Item("physical_name")))
                         End While
                     End Using
 

@@ -105,7 +105,7 @@ public sealed class CollectorService : ServiceBase
                 Logger.LogStatusFormat<string>(ErrorResources.GetErrorText03(),
                     m_Config.Filter.IsEmpty() ? ErrorResources.GetErrorText08() : ErrorResources.GetErrorText09());
                 Logger.LogStatusFormat<string>(ErrorResources.GetErrorText10(), m_Config.TextLogPath);
-                Logger.LogStatus(m_Config.AggregateType == FlowCollectorConfig.AggregatorTypeEnum.FenbelixDatabase
+                Logger.LogStatus(m_Config.AggregateType == FlowCollectorConfig.AggregatorTypeEnum.FlansysDatabase
                     ? string.Format(ErrorResources.GetErrorText22(), (object)m_Config.MaxRecordsInBuffer)
                     : ErrorResources.GetErrorText12());
             }
@@ -248,7 +248,7 @@ public sealed class CollectorService : ServiceBase
         m_Writer.SetUseExtensions(m_Config.RespectTimeZone);
         m_Writer.SetFlowFilter(m_Config.Filter);
         // The writer is enabled only for the database aggregator type.
-        m_Writer.SetEnabled(m_Config.AggregateType == FlowCollectorConfig.AggregatorTypeEnum.FenbelixDatabase);
+        m_Writer.SetEnabled(m_Config.AggregateType == FlowCollectorConfig.AggregatorTypeEnum.FlansysDatabase);
     }
 
     private void ApplyProcessorSettings()

@@ -3,6 +3,34 @@ using System.Runtime.InteropServices;
 
 internal static class FieldReader
 {
+    /// <summary>
+    /// Reads one v9 data record laid out by the template's fields, in template order
+    /// </summary>
+    internal static SessionRecord NetFlowPacket9(IntPtr p, FlowTemplate template)
+    {
+        SessionRecord record = new SessionRecord();
+        foreach (NFStructures.V9TemplateField field in template.GetFields())
+        {
+            ReadField(p, record, (FieldType)field.Type, field.Length);
+            p = MarshalExtensions.Offset(p, field.Length);
+        }
+        return record;
+    }
+
+    /// <summary>
+    /// Reads one IPFIX data record laid out by the template's entries, in template order
+    /// </summary>
+    internal static SessionRecord NetFlowPacket10(IntPtr p, Batch template)
+    {
+        SessionRecord record = new SessionRecord();
+        foreach (TaggedSizeBlock entry in template.GetEntries())
+        {
+            ReadField(p, record, entry.Tag, entry.Size);
+            p = MarshalExtensions.Offset(p, entry.Size);
+        }
+        return record;
+    }
+
     static void ReadField(IntPtr p, SessionRecord record, FieldType field, ushort len)
     {
         switch (field)

@@ -114,6 +114,29 @@ public sealed class InputParser
                 singlesOut.Add(Int64.Parse(str));
         }
     }
+    // single entries as numbers
+    public static List<long> ListPortsByStr(List<string> inputList)
+    {
+        List<long> list = new List<long>();
+        foreach (string str in inputList)
+            list.Add(long.Parse(str));
+        return list;
+    }
+
+    // ranges as (from, to) numbers; an end in dotted form is an IPv4 address, any other a plain number
+    public static List<KeyValuePair<long, long>> ListCIDRsByIPRanges(List<KeyValuePair<string, string>> ranges)
+    {
+        List<KeyValuePair<long, long>> list = new List<KeyValuePair<long, long>>();
+        foreach (KeyValuePair<string, string> range in ranges)
+            list.Add(new KeyValuePair<long, long>(ParseBound(range.Key), ParseBound(range.Value)));
+        return list;
+    }
+
+    private static long ParseBound(string value)
+    {
+        return value.Contains(".") ? IpAddressHelper.ParseIpv4(value) : long.Parse(value);
+    }
+
     /// <summary>
     /// Checks for illegal UNC Characters
     /// </summary>

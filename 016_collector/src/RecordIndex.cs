@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Net.NetworkInformation;
+using System.Data;
+using System.Data.SqlClient;
 
 
 public sealed class RecordIndex
@@ -10,6 +12,44 @@ public sealed class RecordIndex
     SortedList<int, string> names = new SortedList<int, string>();
 
 
+    /// <summary>
+    /// Loads the flow messages per location and the server names by message id; returns 0 on
+    /// success and 1 on any error, like the other loaders.
+    /// </summary>
+    public int LoadRecords(SqlConnection connection)
+    {
+        SqlDataReader reader = null;
+        List<TransactionRecord> list = null;
+        try
+        {
+            records.Clear();
+            names.Clear();
+            SqlCommand cmd = new SqlCommand("sp_ts_flow_collector_get_messages", connection);
+            cmd.CommandType = CommandType.StoredProcedure;
+            reader = cmd.ExecuteReader();
+            while (reader.Read())
+            {
+                TransactionRecord record = new TransactionRecord(reader.GetInt32(0), reader.GetInt32(1), reader.GetInt32(2), reader.GetDateTime(3),
+                    reader.GetInt32(4), reader.GetDecimal(5), reader.GetString(6), reader.GetBoolean(7));
+                if (!records.TryGetValue(record.GetQuantity(), out list))
+                {
+                    list = new List<TransactionRecord>();
+                    records.Add(record.GetQuantity(), list);
+                }
+                list.Add(record);
+                names[record.GetOrderId()] = record.GetCustomerName();
+            }
+            reader.Close();
+            return 0;
+        }
+        catch
+        {
+            if (reader != null)
+                reader.Close();
+            return 1;
+        }
+    }
+    // -----------------------/
     #region Accessors
     public int FindLatestSlot(int databaseLocation, int proto)
     {

@@ -254,6 +254,64 @@ public sealed partial class SyncManager
         }
     }
 
+    /// <summary>
+    /// Adds one flow as a RawNetFlows row; both addresses are registered first, and a record whose
+    /// address cannot be registered is dropped. A full batch is handed to the bulk copy at once.
+    /// </summary>
+    public void AddRecord(SessionRecord record)
+    {
+        if (!this.EnsureIpRegistered(record.ClientAddress) || !this.EnsureIpRegistered(record.ServerAddress))
+            return;
+
+        int proto = record.GetDirection();
+        uint appPort = record.GetRemotePort();
+        bool knownApp = !this.IsAppPortLimitReached(proto, appPort);
+        if (knownApp)
+            this.EnsureAppPort(proto, appPort);
+
+        uint duration = record.CalculateDuration();
+        lock (this)
+        {
+            DataRow row = this.table.NewRow();
+            row["Id"] = new SqlGuid(Guid.NewGuid());
+            row["IP"] = record.GetServerName();
+            row["Od"] = record.GetTimestamp();
+            row["Do"] = record.GetTimestamp().AddSeconds(duration);
+            row["Delta"] = duration;
+            row["SrcPort"] = record.GetLocalPort();
+            row["DstPort"] = record.GetRemotePort();
+            row["SrcIP"] = this.ipIds[record.ClientAddress];
+            row["DstIP"] = this.ipIds[record.ServerAddress];
+            row["SrcOctet"] = new SqlInt64((long)record.SentBytes);
+            row["DstOctet"] = new SqlInt64((long)record.ReceivedBytes);
+            row["SrcPkt"] = record.Reserved;
+            row["DstPkt"] = record.ProtocolNumber;
+            if (knownApp)
+                row["Application"] = appPort;
+            row["IsPreCalc"] = SqlBoolean.False;
+            row["FlowSize"] = new SqlInt32((int)(record.SentBytes + record.ReceivedBytes));
+            row["Proto"] = new SqlInt32(proto);
+            this.table.Rows.Add(row);
+
+            if (this.table.Rows.Count >= this.GetBatchSize())
+                this.FlushBuffer();
+        }
+    }
+
+    /// <summary>
+    /// Swaps in an empty table and bulk-copies the filled one on a pool thread.
+    /// </summary>
+    public void FlushBuffer()
+    {
+        DataTable filled;
+        lock (this)
+        {
+            filled = this.table;
+            this.InitializeTable();
+        }
+        ThreadPool.QueueUserWorkItem(new WaitCallback(this.BulkCopyTable), filled);
+    }
+
     private bool IsAppPortLimitReached(int portType, uint port)
     {
         IndexedCountBlock key = new IndexedCountBlock();

@@ -371,6 +371,100 @@ public sealed partial class UsageRecorder
         }
     }
     // -----------------------/
+    /// <summary>
+    /// Opens the shared connection when it is not open; false when the database cannot be reached.
+    /// </summary>
+    private bool IsConnectionOpen()
+    {
+        try
+        {
+            if (dbConnection.State != ConnectionState.Open)
+            {
+                dbConnection.Close();
+                dbConnection.Open();
+            }
+            return true;
+        }
+        catch (System.Exception ex)
+        {
+            Logger.LogException("Opening database connection failed.", ex);
+            return false;
+        }
+    }
+    // -----------------------/
+    /// <summary>
+    /// Writes every non-zero charge of the list (keys "loc|inst|from|to|kind|ip") to the hour log.
+    /// </summary>
+    private void WriteCharges(object charges)
+    {
+        SortedList<string, decimal> list = (SortedList<string, decimal>)charges;
+        List<KeyValuePair<string, decimal>> items;
+        lock (list)
+        {
+            items = new List<KeyValuePair<string, decimal>>(list);
+        }
+        foreach (KeyValuePair<string, decimal> item in items)
+            if (item.Value != 0)
+                WriteHourLog(item.Key, item.Value);
+    }
+    // -----------------------/
+    /// <summary>
+    /// Writes the bytes counted since the last write that no charge carried, with a zero charge.
+    /// </summary>
+    private void WriteStatistics(object state)
+    {
+        List<string> keys;
+        lock (transferStats)
+        {
+            keys = new List<string>();
+            foreach (KeyValuePair<string, TransferStats> item in transferStats)
+                if (item.Value.GetPendingBytes() > 0)
+                    keys.Add(item.Key);
+        }
+        foreach (string key in keys)
+            WriteHourLog(key, 0);
+    }
+    // -----------------------/
+    /// <summary>
+    /// One fc_createAuHourLog call for the current hour: location, instance, kind, address, hour,
+    /// the key's pending bytes and the charge. The pending bytes are cleared once written.
+    /// </summary>
+    private void WriteHourLog(string key, decimal charge)
+    {
+        string[] parts = key.Split('|');
+        DateTime now = DateTime.Now;
+        try
+        {
+            lock (syncRoot)
+            {
+                TransferStats stats = null;
+                lock (transferStats)
+                {
+                    transferStats.TryGetValue(key, out stats);
+                }
+                hourLogCommand.Parameters["@1"].Value = int.Parse(parts[0]);
+                hourLogCommand.Parameters["@2"].Value = int.Parse(parts[1]);
+                hourLogCommand.Parameters["@3"].Value = int.Parse(parts[4]);
+                hourLogCommand.Parameters["@4"].Value = parts[5];
+                hourLogCommand.Parameters["@5"].Value = new DateTime(now.Year, now.Month, now.Day, now.Hour, 0, 0);
+                hourLogCommand.Parameters["@6"].Value = stats == null ? 0L : (long)stats.GetPendingBytes();
+                hourLogCommand.Parameters["@7"].Value = charge;
+                hourLogCommand.ExecuteNonQuery();
+                if (stats != null)
+                {
+                    lock (transferStats)
+                    {
+                        stats.ResetPendingBytes();
+                    }
+                }
+            }
+        }
+        catch (System.Exception ex)
+        {
+            Logger.LogException("Writing hour log failed: " + key, ex);
+        }
+    }
+    // -----------------------/
     private void ReloadCaches(SqlConnection rootConnection2)
     {
         System.Diagnostics.Debug.WriteLine("Init database | " + System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"));

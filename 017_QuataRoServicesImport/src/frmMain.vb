@@ -116,7 +116,7 @@ Friend Class frmMain
             Using dlg As New frmSelectActivePBX
                 dlg.LastSelectedItem = My.MySettings.Default.LastSelectedPBX
                 dlg.SelectCheckboxes = False
-                Dim id As List(Of Integer) = dlg.GetItems(modMain.ServicesProcessor.ConnectionString, frmSelectActivePBX.EnumSQLConnectionType.SQLConn_Import)
+                Dim id As List(Of Integer) = dlg.GetItems(modMain.ServicesProcessor.ConnectionString, frmSelectActivePBX.EnumSQLConnectionType.ADONET)
                 ' A cancelled choice returns before processing mode is set, so the form stays
                 ' idle.
                 If id.Count = 0 Then Return

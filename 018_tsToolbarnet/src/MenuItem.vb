@@ -249,6 +249,7 @@ Public Class MenuItem
    Public Sub Show()
       Dim ct As ContextMenuStrip = Me.StripOwner.MenuContext
       ct.Items.AddRange(CType(Me.itm, ToolStripMenuItem).DropDownItems)
+      ct.Show(Cursor.Position)
 
       ct = Nothing
    End Sub

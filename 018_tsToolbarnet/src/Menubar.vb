@@ -63,19 +63,19 @@ Public Class Menubar
     ''' </summary>
     Public Property ForegroundColor() As Integer
         Get
-            Return ActiveXControlHelpers.GetOleColorFromColor(MyBase.ForeColor)
+            Return AxFocusHost.OleColorFromColor(MyBase.ForeColor)
         End Get
         Set(ByVal Value As Integer)
-            MyBase.ForeColor = ActiveXControlHelpers.GetColorFromOleColor(Value)
+            MyBase.ForeColor = AxFocusHost.ColorFromOleColor(Value)
         End Set
     End Property
     'Defining BackColor to give VB Users design/runtime access to it
     Public Property BackgroundColor() As Integer
         Get
-            Return ActiveXControlHelpers.GetOleColorFromColor(MyBase.BackColor)
+            Return AxFocusHost.OleColorFromColor(MyBase.BackColor)
         End Get
         Set(ByVal Value As Integer)
-            MyBase.BackColor = ActiveXControlHelpers.GetColorFromOleColor(Value)
+            MyBase.BackColor = AxFocusHost.ColorFromOleColor(Value)
         End Set
     End Property
 
@@ -101,7 +101,7 @@ Public Class Menubar
     Private Sub UserControl_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
 
         'This code will mark the control as clean  if needed
-        ActiveXControlHelpers.HandleFocus(Me)
+        AxFocusHost.FocusFirstControl(Me)
 
     End Sub
 
@@ -150,7 +150,7 @@ Public Class Menubar
     End Sub
 
     Private Sub InteropUserControl_ControlAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs) Handles Me.ControlAdded
-        ActiveXControlHelpers.WireUpHandlers(e.Control, AddressOf ValidationHandler)
+        AxFocusHost.HookFocusEvents(e.Control, AddressOf ValidationHandler)
     End Sub
 
     Friend Sub ValidationHandler(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -349,6 +349,30 @@ Public Class Menubar
         RaiseEvent SelectedIndexChanged(Item.Name)
         If (Not pEventHandler Is Nothing) Then
             pEventHandler.SelectedIndexChanged(Item.Name)
+        End If
+    End Sub
+    ''' <summary>
+    ''' Items reach the bar through Items (and a menu item's DropDownItems); each one is joined to
+    ''' the Item_* handlers above as it is added.
+    ''' </summary>
+    Private Sub tsMenu_ItemAdded(ByVal sender As Object, ByVal e As ToolStripItemEventArgs) Handles tsMenu.ItemAdded
+        JoinItem(e.Item)
+    End Sub
+    Private Sub JoinItem(ByVal Item As ToolStripItem)
+        AddHandler Item.Click, AddressOf Item_Click
+        If TypeOf Item Is ToolStripMenuItem Then
+            Dim mi As ToolStripMenuItem = DirectCast(Item, ToolStripMenuItem)
+            AddHandler mi.CheckedChanged, AddressOf Item_CheckChanged
+            AddHandler mi.DropDownOpened, AddressOf Item_DropDown
+            AddHandler mi.DropDown.ItemAdded, AddressOf tsMenu_ItemAdded
+            For Each child As ToolStripItem In mi.DropDownItems
+                JoinItem(child)
+            Next
+        ElseIf TypeOf Item Is ToolStripButton Then
+            AddHandler DirectCast(Item, ToolStripButton).CheckedChanged, AddressOf Item_CheckChanged
+        ElseIf TypeOf Item Is ToolStripComboBox Then
+            AddHandler DirectCast(Item, ToolStripComboBox).DropDown, AddressOf Item_DropDown
+            AddHandler DirectCast(Item, ToolStripComboBox).SelectedIndexChanged, AddressOf Item_SelectedIndexChanged
         End If
     End Sub
     Public Sub ActivateMenu()

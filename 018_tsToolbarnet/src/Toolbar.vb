@@ -59,18 +59,18 @@ Public Class Toolbar
     End Property
     Public Overloads Property ForegroundColor() As Integer
         Get
-            Return ActiveXControlHelpers.GetOleColorFromColor(MyBase.ForeColor)
+            Return AxFocusHost.OleColorFromColor(MyBase.ForeColor)
         End Get
         Set(ByVal value As Integer)
-            MyBase.ForeColor = ActiveXControlHelpers.GetColorFromOleColor(value)
+            MyBase.ForeColor = AxFocusHost.ColorFromOleColor(value)
         End Set
     End Property
     Public Overloads Property BackgroundColor() As Integer
         Get
-            Return ActiveXControlHelpers.GetOleColorFromColor(MyBase.BackColor)
+            Return AxFocusHost.OleColorFromColor(MyBase.BackColor)
         End Get
         Set(ByVal value As Integer)
-            MyBase.BackColor = ActiveXControlHelpers.GetColorFromOleColor(value)
+            MyBase.BackColor = AxFocusHost.ColorFromOleColor(value)
         End Set
     End Property
 
@@ -96,7 +96,7 @@ Public Class Toolbar
 
     'VB6 Tab Stop emulation
     Private Sub UserControl_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
-        ActiveXControlHelpers.HandleFocus(Me)
+        AxFocusHost.FocusFirstControl(Me)
     End Sub
 
     Public Sub New()
@@ -139,7 +139,7 @@ Public Class Toolbar
     End Sub
 
     Private Sub Toolbar_ControlAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs) Handles Me.ControlAdded
-        ActiveXControlHelpers.WireUpHandlers(e.Control, AddressOf ValidationHandler)
+        AxFocusHost.HookFocusEvents(e.Control, AddressOf ValidationHandler)
     End Sub
 
     ''' <summary>

@@ -436,6 +436,13 @@ public struct SignedPairBlock
 	public uint Id;
 	public int First;
 	public int Second;
+
+	public SignedPairBlock(uint id, int first, int second)
+	{
+		Id = id;
+		First = first;
+		Second = second;
+	}
 }
 
 [StructLayout(LayoutKind.Sequential, Pack = 1)]
@@ -444,6 +451,12 @@ public struct TaggedSizeBlock
 	public FieldType Tag;
 	public ushort Size;
 	public uint Offset;
+
+	// IPFIX (RFC 7011): the top bit of the element id marks an enterprise-specific element.
+	public bool IsEnterprise()
+	{
+		return ((ushort)Tag & 0x8000) != 0;
+	}
 }
 
 [StructLayout(LayoutKind.Sequential, Pack = 1)]

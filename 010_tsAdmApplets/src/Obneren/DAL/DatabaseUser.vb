@@ -21,7 +21,7 @@ Namespace Obneren.DAL
         Public ReadOnly Property RolesList() As String
             Get
                 ' Roles must not be Nothing here, or ToArray throws.
-                Return String.Join(StringResolver.GetString(1237677010), Roles.ToArray())
+                Return String.Join(StringResolver.DecodeString(1237677010), Roles.ToArray())
             End Get
         End Property
 

@@ -19,9 +19,9 @@ Public Class DbProperty
     ''' </summary>
     Public Sub New(ByVal rs As SqlDataReader)
         With rs
-            Key = .Item(StringResolver.GetString(1237678285)).ToString()
-            Value = .Item(StringResolver.GetString(1237678251)).ToString()
-            Description = .Item(StringResolver.GetString(1237666579)).ToString()
+            Key = .Item(StringResolver.DecodeString(1237678285)).ToString()
+            Value = .Item(StringResolver.DecodeString(1237678251)).ToString()
+            Description = .Item(StringResolver.DecodeString(1237666579)).ToString()
         End With
     End Sub
 

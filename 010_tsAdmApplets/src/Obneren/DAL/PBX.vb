@@ -32,30 +32,30 @@ Namespace Obneren.DAL
         Public Sub New(ByVal rs As SqlDataReader)
             MyBase.New(rs)
             With rs
-                Name = .Item(StringResolver.GetString(1237664761)).ToString
+                Name = .Item(StringResolver.DecodeString(1237664761)).ToString
                 ' NodeID goes through text, so a null column becomes an empty string and CInt
                 ' throws.
-                NodeID = CInt(.Item(StringResolver.GetString(1237698433)).ToString)
-                PBXType = .Item(StringResolver.GetString(1237673389)).ToString
-                Address = .Item(StringResolver.GetString(1237673347)).ToString
-                Contact = .Item(StringResolver.GetString(1237647373)).ToString
-                Telephone = .Item(StringResolver.GetString(1237647854)).ToString
-                Email = .Item(StringResolver.GetString(1237667457)).ToString
-                RegionalCode = .Item(StringResolver.GetString(1237701294)).ToString
-                CountryCode = .Item(StringResolver.GetString(1237701267)).ToString
-                LongDistanceCode = .Item(StringResolver.GetString(1237701249)).ToString
-                InternationalCode = .Item(StringResolver.GetString(1237701226)).ToString
+                NodeID = CInt(.Item(StringResolver.DecodeString(1237698433)).ToString)
+                PBXType = .Item(StringResolver.DecodeString(1237673389)).ToString
+                Address = .Item(StringResolver.DecodeString(1237673347)).ToString
+                Contact = .Item(StringResolver.DecodeString(1237647373)).ToString
+                Telephone = .Item(StringResolver.DecodeString(1237647854)).ToString
+                Email = .Item(StringResolver.DecodeString(1237667457)).ToString
+                RegionalCode = .Item(StringResolver.DecodeString(1237701294)).ToString
+                CountryCode = .Item(StringResolver.DecodeString(1237701267)).ToString
+                LongDistanceCode = .Item(StringResolver.DecodeString(1237701249)).ToString
+                InternationalCode = .Item(StringResolver.DecodeString(1237701226)).ToString
                 ' CBool throws on a DBNull value, so these columns must not be null.
-                CompleteToE164 = CBool(.Item(StringResolver.GetString(1237701202)))
-                AutoCreateAbonents = CBool(.Item(StringResolver.GetString(1237701189)))
+                CompleteToE164 = CBool(.Item(StringResolver.DecodeString(1237701202)))
+                AutoCreateAbonents = CBool(.Item(StringResolver.DecodeString(1237701189)))
                 ' Any failure reading the plane ID, such as a null value, leaves AutoPlaneID at 0.
                 Try
-                    AutoPlaneID = CInt(.Item(StringResolver.GetString(1237701164)))
+                    AutoPlaneID = CInt(.Item(StringResolver.DecodeString(1237701164)))
                 Catch ex As Exception
                 End Try
 
                 ' Unlike AutoPlaneID, a failure here propagates and stops construction.
-                InternalTarifID = CInt(.Item(StringResolver.GetString(1237701138)))
+                InternalTarifID = CInt(.Item(StringResolver.DecodeString(1237701138)))
             End With
         End Sub
 

@@ -1,44 +1,9 @@
-Imports System.Drawing
-
 Namespace Obneren.DAL
     Partial Friend Class PBXNodePresenter
 
-        ''' <summary>
-        ''' Starts with zero ID and empty strings rather than Nothing; NodeType = Nothing gives the
-        ''' enum's zero value.
-        ''' </summary>
-        Public Sub New()
-            NodeType = Nothing
-            _id = 0
-            _name = String.Empty
-            _type = String.Empty
-            _address = String.Empty
-        End Sub
-
-        Public Property NodeType() As NodeKind
-
-        Public ReadOnly Property Image() As Image
-            Get
-                Select Case NodeType
-                    Case NodeKind.Shelf
-                        Return Nothing
-                    Case NodeKind.PBX
-                        Return Nothing
-                    Case Else
-                        Return Nothing
-                End Select
-            End Get
-        End Property
-
-        Public Property IsChecked As Boolean
-
-        Public Property ID As Integer
-
-        Public Property Name As String
-
-        Public Property Type As String
-
-        Public Property Address As String
+        ' The presenter itself (kind, image, check state, ID, name, type, address, text) is 009's, the
+        ' one the PBX picker shows; this adds the factories from 010's data-access entities.
+        Inherits Global.PBXNodePresenter
 
 #Region "factories"
 
@@ -76,13 +41,6 @@ Namespace Obneren.DAL
         End Function
 
 #End Region
-
-        ''' <summary>
-        ''' The entry is shown by its Name.
-        ''' </summary>
-        Public Overrides Function ToString() As String
-            Return Name
-        End Function
 
     End Class
 End Namespace

@@ -53,14 +53,14 @@ Friend Class Route
                 If String.IsNullOrEmpty(Gateway) Then
                     Return ResourceStrings.GetText005()
                 Else
-                    Return ResourceStrings.GetText127() & StringResolver.GetString(1237676253) & Gateway
+                    Return ResourceStrings.GetText127() & StringResolver.DecodeString(1237676253) & Gateway
                 End If
             Else
                 ' Trunk -1 shows the route number; any other trunk shows the trunk value instead.
                 If Me.Trunk = -1 Then
-                    Return ResourceStrings.GetText219() & StringResolver.GetString(1237676253) & CStr(Me.RouteNumber)
+                    Return ResourceStrings.GetText219() & StringResolver.DecodeString(1237676253) & CStr(Me.RouteNumber)
                 Else
-                    Return ResourceStrings.GetText247() & StringResolver.GetString(1237676253) & CStr(Me.Trunk)
+                    Return ResourceStrings.GetText247() & StringResolver.DecodeString(1237676253) & CStr(Me.Trunk)
                 End If
             End If
         End Get
@@ -76,6 +76,24 @@ Friend Class Route
         ODT = 3
         ODTDNo = 4
         Terminal = 5
+        ' The same kinds under the names the route editor, the routes list and the repository use
+        ' (other versions of this enum): parent kinds 1 to 3 take children, a wildcard is a route by
+        ' number (ODT), a universal wildcard a route on a given trunk (ODTDNo), a single route a
+        ' terminal by gateway.
+        Trunk = 1
+        GatewayGroup = 2
+        WildCard = 3
+        UniversalWildCard = 4
+        SingleRoute = 5
+        route_add = 1
+        route_cat = 2
+        contract_add = 3
+        PBX = 1
+        Pool = 2
+        Group = 6
+        Route = 3
+        Line = 4
+        InnLine = 5
     End Enum
 
     Public ReadOnly Property ItemTypeDescription() As String

@@ -12,6 +12,16 @@ End Enum
 
 
 ''' <summary>
+''' The type of a calendar day as the day types page keeps it (DateModifier.DayType).
+''' </summary>
+Public Enum DayTypeType As Integer
+   Work = 1
+   FederalHolyday = 2
+   NationalHoliday = 3
+   [Short] = 4
+End Enum
+
+''' <summary>
 ''' Unknown is 0, so an unset or default value reads as Unknown.
 ''' </summary>
 Public Enum DateTypeEnum As Integer
@@ -67,12 +77,3 @@ End Enum
 
 End Namespace
 
-''' <summary>
-''' The leading zeros do nothing; these are plain 0, 1 and 2.
-''' </summary>
-Public Enum enumSMTPAuthentication
-   None = 00
-   Basic = 01
-   SSL = 02
-
-End Enum

@@ -22,12 +22,12 @@ Friend Class TarifModifier
     ''' </summary>
     Public Sub New(ByVal rs As SqlDataReader)
         With rs
-            Me.ID = CInt(.Item(StringResolver.GetString(1237664641)))
-            Me.TarifID = CInt(.Item(StringResolver.GetString(1237675151)))
-            Me.DayType = CInt(.Item(StringResolver.GetString(1237652367)))
-            Me.TimeFrom = CInt(.Item(StringResolver.GetString(1237653057)))
-            Me.TimeTo = CInt(.Item(StringResolver.GetString(1237653024)))
-            Me.Tarif = CDec(.Item(StringResolver.GetString(1237653122)))
+            Me.ID = CInt(.Item(StringResolver.DecodeString(1237664641)))
+            Me.TarifID = CInt(.Item(StringResolver.DecodeString(1237675151)))
+            Me.DayType = CInt(.Item(StringResolver.DecodeString(1237652367)))
+            Me.TimeFrom = CInt(.Item(StringResolver.DecodeString(1237653057)))
+            Me.TimeTo = CInt(.Item(StringResolver.DecodeString(1237653024)))
+            Me.Tarif = CDec(.Item(StringResolver.DecodeString(1237653122)))
         End With
     End Sub
 

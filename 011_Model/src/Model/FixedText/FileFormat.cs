@@ -64,7 +64,7 @@ namespace Model.FixedText
 			set { this.m_FileExtensions = value; }
 		}
 
-		private List<Field> m_Fields;
+		private List<Field> m_Fields = new List<Field>();
 		public List<Field> Fields {
 			get { return this.m_Fields; }
 			set { this.m_Fields = value; }
@@ -117,9 +117,6 @@ namespace Model.FixedText
 			set { this.m_ColumnDelimiter = value; }
 		}
 
-		/// <summary>
-		/// Throws if Fields has not been set, because the list is not created by default.
-		/// </summary>
 		public int FieldsCount {
 			get { return this.m_Fields.Count; }
 		}
@@ -131,7 +128,7 @@ namespace Model.FixedText
 
 		public FileFormat Clone()
 		{
-			return DeepCloner.Clone<FileFormat>(this);
+			return ObjectCloner.DeepCopy<FileFormat>(this);
 		}
 
 		/// <summary>

@@ -96,7 +96,7 @@ Namespace QuataRo.Dialogs.Obneren
         '
         'cName
         '
-        Me.cName.AspectName = "Caption"
+        Me.cName.AspectName = "Name"
         Me.cName.AutoCompleteEditor = False
         Me.cName.FillsFreeSpace = True
         resources.ApplyResources(Me.cName, "cName")
@@ -104,7 +104,7 @@ Namespace QuataRo.Dialogs.Obneren
         '
         'colEquipmentType
         '
-        Me.colEquipmentType.AspectName = "EquipmentType"
+        Me.colEquipmentType.AspectName = "Type"
         resources.ApplyResources(Me.colEquipmentType, "colEquipmentType")
         '
         'cAddress

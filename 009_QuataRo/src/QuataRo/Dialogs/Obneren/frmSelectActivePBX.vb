@@ -63,7 +63,7 @@ Public Class frmSelectActivePBX
         treeView.CheckStateGetter = AddressOf GetCheckStateEvent
         treeView.CheckStatePutter = AddressOf SetCheckStateEvent
         ' The keys returned here must match the image keys added below.
-        treeView.GetColumn(0).ImageGetter = Function(f) If(f.NodeType = PBXNodePresenter.NodeKind.NODETYPE_FOLDER, "PBXFolder", "PBX")
+        treeView.GetColumn(0).ImageGetter = Function(f) If(f.NodeType = PBXNodePresenter.NodeKind.GROUP, "PBXFolder", "PBX")
         ' Cleared first so that calling GetItems again does not add a second image under the same
         ' key.
         Me.imlIcons.Images.Clear()
@@ -127,9 +127,9 @@ Public Class frmSelectActivePBX
         ' Other node kinds are dropped.
         If Me.SelectCheckboxes Then
             For Each item As PBXNodePresenter In treeView.CheckedObjects
-                If (item.NodeType = PBXNodePresenter.NodeKind.NODETYPE_FOLDER And Me.NodesOnly) Then
+                If (item.NodeType = PBXNodePresenter.NodeKind.GROUP And Me.NodesOnly) Then
                     ItemsList.Add(item.ID)
-                ElseIf (item.NodeType = PBXNodePresenter.NodeKind.NODETYPE_DEVICE And (Not Me.NodesOnly)) Then
+                ElseIf (item.NodeType = PBXNodePresenter.NodeKind.PBX And (Not Me.NodesOnly)) Then
                     ItemsList.Add(item.ID)
                 End If
             Next
@@ -148,7 +148,7 @@ Public Class frmSelectActivePBX
                                                                                                                       lstEquipment.SelectionChanged
         ' OK needs a selection. A folder counts only with NodesOnly or in checkbox mode, and
         ' checkbox mode also needs at least one checked item.
-        If lstEquipment.SelectedObject IsNot Nothing AndAlso Not (treeView.SelectedObject.NodeType = PBXNodePresenter.NodeKind.NODETYPE_FOLDER AndAlso Not Me.NodesOnly AndAlso Not SelectCheckboxes) AndAlso Not (SelectCheckboxes And treeView.CheckedObjects.Count = 0) Then
+        If lstEquipment.SelectedObject IsNot Nothing AndAlso Not (treeView.SelectedObject.NodeType = PBXNodePresenter.NodeKind.GROUP AndAlso Not Me.NodesOnly AndAlso Not SelectCheckboxes) AndAlso Not (SelectCheckboxes And treeView.CheckedObjects.Count = 0) Then
 
             Me.cmdOK.Enabled = True
         Else
@@ -236,7 +236,7 @@ Public Class frmSelectActivePBX
 
         ' With NodesOnly nothing expands, so the list shows only root nodes.
         If Not Me.NodesOnly Then
-            Return CType(robject, PBXNodePresenter).NodeType = PBXNodePresenter.NodeKind.NODETYPE_FOLDER
+            Return CType(robject, PBXNodePresenter).NodeType = PBXNodePresenter.NodeKind.GROUP
         Else
             Return False
         End If
@@ -254,7 +254,7 @@ Public Class frmSelectActivePBX
     Private Function SetCheckStateEvent(ByVal robject As PBXNodePresenter, ByVal newState As CheckState) As CheckState
         robject.IsChecked = (newState = CheckState.Checked)
 
-        If robject.NodeType = PBXNodePresenter.NodeKind.NODETYPE_FOLDER Then
+        If robject.NodeType = PBXNodePresenter.NodeKind.GROUP Then
             Dim children As IEnumerable = lstEquipment.GetChildren(robject)
             For Each child As PBXNodePresenter In children
                 child.IsChecked = robject.IsChecked

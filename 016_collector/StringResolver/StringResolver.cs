@@ -9,7 +9,7 @@ using System.Text;
 /// <summary>
 /// Resolves stored strings from the string table embedded in the assembly
 /// </summary>
-internal static class StringResolver
+public static class StringResolver
 {
     private static BinaryReader reader;
     private static byte[] sharedKey;
@@ -24,7 +24,7 @@ internal static class StringResolver
     /// <param name="id">id of the stored string</param>
     /// <returns>the stored string</returns>
     [MethodImpl(MethodImplOptions.NoInlining)]
-    internal static string DecodeString(int id)
+    public static string DecodeString(int id)
     {
         // One lock covers the cache and the shared reader, so lookups and reads never interleave
         // between threads.

@@ -1,0 +1,47 @@
+using System.Collections.Generic;
+using System.Xml;
+using collector.Filters;
+using Xunit;
+
+// The filter rules, set from their XML settings through the input parsers.
+public class FilterTests
+{
+    static FlowFilter Filter(string xml)
+    {
+        var doc = new XmlDocument();
+        doc.LoadXml(xml);
+        var filter = new FlowFilter();
+        filter.ParseSettings(doc.DocumentElement);
+        return filter;
+    }
+
+    static SessionRecord Flow(byte protocol, ushort srcPort, ushort dstPort)
+    {
+        var r = new SessionRecord();
+        r.SetDirection(protocol);
+        r.SetLocalPort(srcPort);
+        r.SetRemotePort(dstPort);
+        return r;
+    }
+
+    [Fact]
+    public void PortAndProtocolRulesPassOnlyMatchingFlows()
+    {
+        FlowFilter filter = Filter("<Filter><Ports><Dst>80</Dst></Ports><Protocols>6</Protocols></Filter>");
+
+        Assert.True(filter.TestPacket(Flow(6, 40000, 80)));
+        Assert.False(filter.TestPacket(Flow(6, 40000, 443)));
+        Assert.False(filter.TestPacket(Flow(17, 40000, 80)));
+    }
+
+    [Fact]
+    public void DottedRangeEndsAreReadAsAddresses()
+    {
+        var ranges = InputParser.ListCIDRsByIPRanges(new List<KeyValuePair<string, string>>
+        {
+            new KeyValuePair<string, string>("10.0.0.1", "10.0.0.255"),
+        });
+
+        Assert.Equal(new KeyValuePair<long, long>(0x0A000001L, 0x0A0000FFL), ranges[0]);
+    }
+}

@@ -1,0 +1,98 @@
+Imports QuataRo.Dialogs.Obneren
+
+''' <summary>
+''' 009's PBX picker against Obneren on the SQL Server stand-in (127.0.0.1,1433, or OBNEREN_SQL_SERVER): the
+''' nodes and their PBXs it loads, and the PBX it hands back. A missing database is made from the schema steps.
+''' </summary>
+Public Class PickerTests
+
+    Private Shared ReadOnly Server As String = If(Environment.GetEnvironmentVariable("OBNEREN_SQL_SERVER"), "127.0.0.1,1433")
+    Private Shared ReadOnly ConnectionString As String = "Data Source=" & Server & ";Initial Catalog=Obneren;User ID=sa;Password=StandIn#2026"
+    Private Shared ReadOnly RepoRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
+
+    ''' <summary>
+    ''' Makes Obneren if it is missing and applies the schema steps it lacks, recording each as the upgrade does.
+    ''' </summary>
+    Friend Shared Sub EnsureDatabase()
+        Using cn As New SqlConnection("Data Source=" & Server & ";Initial Catalog=master;User ID=sa;Password=StandIn#2026")
+            cn.Open()
+            If IsDBNull(New SqlCommand("SELECT DB_ID('Obneren')", cn).ExecuteScalar()) Then
+                Call New SqlCommand("CREATE DATABASE Obneren", cn).ExecuteNonQuery()
+            End If
+            cn.ChangeDatabase("Obneren")
+            Dim version As Integer = 0
+            Try
+                Dim v As Object = New SqlCommand("SELECT MAX(Version) FROM DatabaseVersion", cn).ExecuteScalar()
+                If Not IsDBNull(v) Then version = CInt(v)
+            Catch ex As SqlException
+            End Try
+            For Each stepFile As String In Directory.GetFiles(Path.Combine(RepoRoot, "Database", "Obneren"), "???_*.sql").OrderBy(Function(f) Path.GetFileName(f), StringComparer.Ordinal)
+                Dim stepNo As Integer = CInt(Path.GetFileName(stepFile).Substring(0, 3))
+                If stepNo <= version Then Continue For
+                For Each batch As String In Text.RegularExpressions.Regex.Split(File.ReadAllText(stepFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    If batch.Trim.Length > 0 Then Call New SqlCommand(batch, cn).ExecuteNonQuery()
+                Next
+                Using cmd As New SqlCommand("DELETE FROM DatabaseVersion" & vbCrLf & "INSERT INTO DatabaseVersion (Version) VALUES (@Version)", cn)
+                    cmd.Parameters.AddWithValue("@Version", stepNo)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    Private Shared Function Insert(ByVal cn As SqlConnection, ByVal sql As String, ParamArray values() As Object) As Integer
+        Using cmd As New SqlCommand(sql & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", cn)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Return CInt(cmd.ExecuteScalar())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub GetItems_ShowsTheNodesWithTheirPbxs_AndReturnsThePbxChosen()
+        EnsureDatabase()
+        Dim tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim pbxId As Integer
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Dim nodeId As Integer = Insert(cn, "INSERT INTO Nodes (Name) VALUES (@p0)", "Node " & tag)
+            Insert(cn, "INSERT INTO PBX (NodeID, Name, PBXType) VALUES (@p0, @p1, @p2)", nodeId, "Alpha " & tag, "Dnepr")
+            pbxId = Insert(cn, "INSERT INTO PBX (NodeID, Name, PBXType) VALUES (@p0, @p1, @p2)", nodeId, "Beta " & tag, "Dnepr")
+        End Using
+
+        Dim rows As New List(Of String)
+        Dim result As List(Of Integer) = Nothing
+        Dim failure As Exception = Nothing
+        Dim ui As New Threading.Thread(
+            Sub()
+                Try
+                    Using dlg As New frmSelectActivePBX
+                        AddHandler dlg.Shown,
+                            Sub()
+                                ' The user's part: pick the second PBX of the node and press OK.
+                                For Each item As BrightIdeasSoftware.OLVListItem In dlg.lstEquipment.Items
+                                    rows.Add(String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text.Trim())))
+                                    If item.RowObject.ID = pbxId AndAlso item.Text.Contains("Beta") Then dlg.lstEquipment.SelectObject(item.RowObject)
+                                Next
+                                dlg.cmdOK.PerformClick()
+                                If dlg.Visible Then dlg.Close()
+                            End Sub
+                        result = dlg.GetItems(ConnectionString, frmSelectActivePBX.EnumSQLConnectionType.ADONET)
+                    End Using
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub)
+        ui.SetApartmentState(Threading.ApartmentState.STA)
+        ui.Start()
+        Assert.True(ui.Join(60000), "the picker did not close")
+        If failure IsNot Nothing Then Throw New Exception("picker failed", failure)
+
+        Dim nodeRow As Integer = rows.FindIndex(Function(r) r.Contains("Node " & tag))
+        Assert.True(nodeRow >= 0, "node missing: " & String.Join(", ", rows))
+        Assert.Contains("Alpha " & tag & "|Dnepr", rows(nodeRow + 1))
+        Assert.Contains("Beta " & tag & "|Dnepr", rows(nodeRow + 2))
+        Assert.Equal(New List(Of Integer) From {pbxId}, result)
+    End Sub
+End Class

@@ -1,0 +1,151 @@
+Imports QuataRo.ServicesImport
+
+''' <summary>
+''' 017's import by script against Obneren on the SQL Server stand-in. The job runs the program itself (under the
+''' runner's X display; xdotool picks the PBX in 009's picker), since the program compiles its scripts against its own
+''' exe. The program's database is its ConnectionString setting, whose default is the stand-in on 127.0.0.1,1433, so
+''' the tests use that instance. The compile-error path runs the processor here. A missing database is made from the
+''' schema steps.
+''' </summary>
+Public Class ImportTests
+
+    Private Const Server As String = "127.0.0.1,1433"
+    Private Const ConnectionString As String = "Data Source=" & Server & ";Initial Catalog=Obneren;User ID=sa;Password=StandIn#2026"
+    Private Shared ReadOnly RepoRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
+    Private Shared ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory
+
+    ''' <summary>
+    ''' Makes Obneren if it is missing and applies the schema steps it lacks, recording each as the upgrade does.
+    ''' </summary>
+    Private Shared Sub EnsureDatabase()
+        Using cn As New SqlConnection("Data Source=" & Server & ";Initial Catalog=master;User ID=sa;Password=StandIn#2026")
+            cn.Open()
+            If IsDBNull(New SqlCommand("SELECT DB_ID('Obneren')", cn).ExecuteScalar()) Then
+                Call New SqlCommand("CREATE DATABASE Obneren", cn).ExecuteNonQuery()
+            End If
+            cn.ChangeDatabase("Obneren")
+            Dim version As Integer = 0
+            Try
+                Dim v As Object = New SqlCommand("SELECT MAX(Version) FROM DatabaseVersion", cn).ExecuteScalar()
+                If Not IsDBNull(v) Then version = CInt(v)
+            Catch ex As SqlException
+            End Try
+            For Each stepFile As String In Directory.GetFiles(Path.Combine(RepoRoot, "Database", "Obneren"), "???_*.sql").OrderBy(Function(f) Path.GetFileName(f), StringComparer.Ordinal)
+                Dim stepNo As Integer = CInt(Path.GetFileName(stepFile).Substring(0, 3))
+                If stepNo <= version Then Continue For
+                For Each batch As String In Text.RegularExpressions.Regex.Split(File.ReadAllText(stepFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    If batch.Trim.Length > 0 Then Call New SqlCommand(batch, cn).ExecuteNonQuery()
+                Next
+                Using cmd As New SqlCommand("DELETE FROM DatabaseVersion" & vbCrLf & "INSERT INTO DatabaseVersion (Version) VALUES (@Version)", cn)
+                    cmd.Parameters.AddWithValue("@Version", stepNo)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    Private Shared Function Scalar(ByVal sql As String, ParamArray values() As Object) As Object
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Using cmd As New SqlCommand(sql, cn)
+                For i As Integer = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, values(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Shared Function Run(ByVal file As String, ByVal args As String, Optional ByVal wait As Integer = 30000) As String
+        Using p As Process = Process.Start(New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit(wait)
+            Return output.Trim()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ImportingCallFiles_StoresEveryCallThroughTheChosenPbx()
+        EnsureDatabase()
+        Dim tag As String = "imp" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim nodeId As Integer = CInt(Scalar("INSERT INTO Nodes (Name) VALUES (@p0)" & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", "Node " & tag))
+        Dim pbxId As Integer = CInt(Scalar("INSERT INTO PBX (NodeID, Name) VALUES (@p0, @p1)" & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", nodeId, "PBX " & tag))
+
+        ' The program in a folder of its own, with its example script.
+        Dim appDir As String = Path.Combine(Path.GetTempPath(), tag)
+        Directory.CreateDirectory(Path.Combine(appDir, "ImportServices"))
+        For Each f As String In Directory.GetFiles(BinDir).Where(Function(n) n.EndsWith(".dll") OrElse n.EndsWith(".exe"))
+            File.Copy(f, Path.Combine(appDir, Path.GetFileName(f)))
+        Next
+        File.Copy(Path.Combine(BinDir, "ImportServices", "Calls.vb"), Path.Combine(appDir, "ImportServices", "Calls.vb"))
+        Dim file1 As String = Path.Combine(appDir, "day1.csv"), file2 As String = Path.Combine(appDir, "day2.csv")
+        Const Header As String = "Date,Time,Duration,Originator,Terminator,Dialnumber,RecType"
+        File.WriteAllLines(file1, {Header, "2026-12-01,09:15:00,125,5550101,101,5550101,2", "2026-12-01,10:00:30,60,5550102,102,5550102,2", "2026-12-01,23:59:59,3600,5550103,103,5550103,2"})
+        File.WriteAllLines(file2, {Header, "2026-12-02,08:00:00,5,5550104,104,5550104,2", "2026-12-02,12:30:00,90061,5550105,105,5550105,2"})
+
+        Dim app As Process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" ""{2}""", Path.Combine(appDir, "QuataRoServicesImport.exe"), file1, file2)) With {.UseShellExecute = False})
+        Try
+            ' The files on the command line start the import as the form loads; the picker asks for the PBX.
+            ' Typing filters the picker's list to this test's PBX and selects it; Enter presses OK.
+            Dim picker As String = Run("timeout", "60 xdotool search --sync --onlyvisible --name ""^Select PBX$""", 65000)
+            Assert.False(picker = "", "the PBX picker did not open")
+            Run("xdotool", "windowfocus --sync " & picker.Split({vbLf}, StringSplitOptions.None)(0))
+            Run("xdotool", "type --delay 100 " & tag)
+            Threading.Thread.Sleep(1000)
+            Run("xdotool", "key Return")
+
+            Dim deadline As Date = Date.Now.AddSeconds(60)
+            While CInt(Scalar("SELECT COUNT(*) FROM Calls WHERE PBXID = @p0", pbxId)) < 5 AndAlso Date.Now < deadline
+                Threading.Thread.Sleep(500)
+            End While
+            Assert.Equal(5, CInt(Scalar("SELECT COUNT(*) FROM Calls WHERE PBXID = @p0", pbxId)))
+            Assert.Equal(125 + 60 + 3600 + 5 + 90061, CInt(Scalar("SELECT SUM(CallSeconds) FROM Calls WHERE PBXID = @p0", pbxId)))
+            Assert.Equal(New Date(2026, 12, 1, 23, 59, 59), CDate(Scalar("SELECT CallDateTime FROM Calls WHERE PBXID = @p0 AND Originator = '5550103'", pbxId)))
+            Assert.Equal("105|5550105", CStr(Scalar("SELECT Terminator + '|' + Dialnumber FROM Calls WHERE PBXID = @p0 AND Originator = '5550105'", pbxId)))
+        Finally
+            If Not app.HasExited Then app.Kill()
+            app.WaitForExit(10000)
+            Directory.Delete(appDir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AScriptThatDoesNotCompile_IsReported_AndWritesNothing()
+        EnsureDatabase()
+        Dim pbxId As Integer = New Random().Next(100000, 999999)
+        Dim script As String = "Broken" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        ' The processor reads its scripts from the ImportServices folder beside the program's assembly.
+        Dim scriptDir As String = Path.Combine(Path.GetDirectoryName(GetType(ServicesProcessor).Assembly.Location), "ImportServices")
+        Directory.CreateDirectory(scriptDir)
+        Dim scriptFile As String = Path.Combine(scriptDir, script & ".vb")
+        File.WriteAllText(scriptFile, "Public Class Broken" & vbLf & "    Public Sub Run()" & vbLf & "        UndefinedThing()" & vbLf & "    End Sub" & vbLf & "End Class" & vbLf)
+        Dim dataFile As String = Path.GetTempFileName()
+        File.WriteAllLines(dataFile, {"Date,Time,Duration,Originator,Terminator,Dialnumber,RecType", "2026-12-01,09:15:00,125,5550101,101,5550101,2"})
+
+        Dim errors As New List(Of Exception)
+        Dim success As Boolean = True
+        Dim done As New Threading.ManualResetEvent(False)
+        ' Joined as modMain joins it: errors reported, the end of the run signalled.
+        Dim processor As New ServicesProcessor With {.ConnectionString = ConnectionString, .PBXID = pbxId, .ScriptName = script}
+        processor.Files.Add(dataFile)
+        AddHandler processor.ProcessError, Sub(ex) errors.Add(ex)
+        AddHandler processor.ProcessComplete, Sub(ok)
+                                                  success = ok
+                                                  done.Set()
+                                              End Sub
+        Try
+            processor.Start()
+            Assert.True(done.WaitOne(60000), "the run did not end")
+        Finally
+            File.Delete(scriptFile)
+            File.Delete(dataFile)
+        End Try
+
+        Assert.False(success)
+        Assert.False(processor.IsProcessing)
+        Dim compileError As ScriptCompileException = Assert.IsType(Of ScriptCompileException)(Assert.Single(errors))
+        Assert.Contains("'UndefinedThing' is not declared", compileError.ToString())
+        Assert.Contains("in line: 3", compileError.ToString())
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM Calls WHERE PBXID = @p0", pbxId)))
+    End Sub
+End Class
