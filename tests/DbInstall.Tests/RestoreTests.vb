@@ -25,6 +25,10 @@ Public Class RestoreTests
         Dim settings As New SqlConnectionStringBuilder(cn.ConnectionString) With {.InitialCatalog = database}
         Dim folder As String = Path.Combine(Path.GetTempPath(), "dbinstall-tests")
         Directory.CreateDirectory(folder)
+        ' Files left by an earlier run belong to no database and would block the restore.
+        For Each stale In Directory.GetFiles(folder, database & "*")
+            File.Delete(stale)
+        Next
         UiDriver.Run(Sub()
                          form = New frmRestoreStatus With {.ActiveConnection = cn, .ConnectionSettings = settings, .DataPartitionName = database,
                                                            .LogPartitionName = String.Concat(database, "_log"), .DirectoryName = folder}
