@@ -3,7 +3,7 @@ Imports System.Text
 ''' <summary>
 ''' Must match the keys used when the stored password was encrypted.
 ''' </summary>
-Friend NotInheritable Class EncryptionKeys
+Public NotInheritable Class EncryptionKeys
     Public Shared Salt As Byte() = Encoding.ASCII.GetBytes("SALT_PLACEHOLDER")
     Public Shared Passphrase As String = "PASSPHRASE_PLACEHOLDER"
 End Class

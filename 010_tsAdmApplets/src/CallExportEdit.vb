@@ -195,7 +195,7 @@ Public Class CallExportEdit
             ' Failures are ignored, so the panel still opens. In that case tsSetup may stay
             ' Nothing for later calls.
             Me.mConnectionString = tsSetup.GetOption(COMPATIBLE_CONNECTION_STRING).ToString()
-            tsSetup.AddTreeSubitem(SECTION_KEY_ADVANCED, SECTION_KEY_CALL_EXPORT, CALL_EXPORT_DESCRIPTION)
+            tsSetup.AddTreeSubitem(SECTION_KEY_CALL_EXPORT, CALL_EXPORT_DESCRIPTION, SECTION_KEY_ADVANCED)
         Catch ex As Exception
 
         End Try

@@ -63,7 +63,8 @@ Imports System.Xml.Serialization
 
         Dim L_READ_SERIALIZER As XmlSerializer
 
-        ' A missing file throws here because the open is outside the Try.
+        ' A missing file (the first run) gives the default settings.
+        If Not File.Exists(L_FILEPATH) Then Return New CallExportSettings With {.Items = New List(Of CallItem)}
         Using L_STREAM As FileStream = New FileStream(L_FILEPATH, FileMode.Open)
             Dim L_ACN As CallExportSettings
             Try

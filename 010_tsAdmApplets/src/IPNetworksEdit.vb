@@ -199,9 +199,9 @@ Imports BrightIdeasSoftware
 
     Public Function PopupMenu(ByVal Key As String) As Boolean
 
-        ' Like with no wildcard characters is an exact match here. The function always returns
-        ' False.
-        If Key Like "FAVORITOS" Then
+        ' Only this applet's keys ("FAVORITOS|<provider ID>") open the menu. The function always
+        ' returns False.
+        If Key Like "FAVORITOS*" Then
             mnuTree.Show(Cursor.Position)
         End If
 
@@ -234,8 +234,8 @@ Imports BrightIdeasSoftware
 
     Public Function CanProcess(ByVal Key As String) As Boolean
 
-        ' Only "FAVORITOS" returns True. Every other key falls through to False.
-        If Key Like "FAVORITOS" Then
+        ' Only keys starting with "FAVORITOS" return True. Every other key falls through to False.
+        If Key Like "FAVORITOS*" Then
             Return True
         End If
 

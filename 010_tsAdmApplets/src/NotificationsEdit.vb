@@ -386,10 +386,10 @@ Public Class NotificationsEdit
         Try
             ' A missing or unreadable file is replaced by default settings, which are also written
             ' back to disk.
-            mAddressBook = MailerConfiguration.FromFile("AC2Settings\Addressbook.xml")
+            mAddressBook = MailerConfiguration.FromFile("mailer")
         Catch
             mAddressBook = New MailerConfiguration()
-            mAddressBook.ToFile("AC2Settings\Addressbook.xml")
+            mAddressBook.ToFile("mailer")
         End Try
 
         txtServerName.Text = mAddressBook.SmtpServer
@@ -426,10 +426,10 @@ Public Class NotificationsEdit
         Dim mAddressBook As MailerConfiguration
 
         Try
-            mAddressBook = MailerConfiguration.FromFile("AC2Settings\Addressbook.xml")
+            mAddressBook = MailerConfiguration.FromFile("mailer")
         Catch
             mAddressBook = New MailerConfiguration()
-            mAddressBook.ToFile("AC2Settings\Addressbook.xml")
+            mAddressBook.ToFile("mailer")
         End Try
 
         mAddressBook.SmtpServer = txtServerName.Text
@@ -459,7 +459,7 @@ Public Class NotificationsEdit
                 ' Key and IV come from the same derivation in sequence: first KeySize/8 bytes,
                 ' then BlockSize/8 bytes. With the defaults that is 32 and then 16. Decryption
                 ' must draw them in the same order and sizes.
-                Dim kgen As New Security.Cryptography.Rfc2898DeriveBytes(ConstantValues.TextValue, ConstantValues.AsciiBytes)
+                Dim kgen As New Security.Cryptography.Rfc2898DeriveBytes(EncryptionKeys.Passphrase, EncryptionKeys.Salt)
                 Dim encryptor As New Security.Cryptography.CryptoStream(stream, _
                                                                         Aes.CreateEncryptor( _
                                                                         kgen.GetBytes(CInt(Aes.KeySize / 8)), _
@@ -483,7 +483,7 @@ Public Class NotificationsEdit
         mAddressBook.MessageTemplate = txtMessage.Text
 
 
-        mAddressBook.ToFile("AC2Settings\Addressbook.xml")
+        mAddressBook.ToFile("mailer")
 
         m_DirtyData = False
     End Sub

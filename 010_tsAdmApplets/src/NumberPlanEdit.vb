@@ -187,9 +187,9 @@ Public Class NumberPlanEdit
 
 
     Public Function PopupMenu(ByVal Key As String) As Boolean
-        ' Like with no wildcards is an exact match here. Only this key opens the menu, and the
-        ' function always returns False.
-        If Key Like "NumberPlanEdit" Then
+        ' Only this applet's keys ("NumberPlanEdit-<PBX ID>") open the menu, and the function always
+        ' returns False.
+        If Key Like "NumberPlanEdit*" Then
             mnuTree.Show(Cursor.Position)
         End If
     End Function
@@ -224,7 +224,7 @@ Public Class NumberPlanEdit
 
     Public Function CanProcess(ByVal Key As String) As Boolean
         ' Any other key falls through to the default return of False.
-        If Key Like "NumberPlanEdit" Then
+        If Key Like "NumberPlanEdit*" Then
             Return True
         End If
     End Function

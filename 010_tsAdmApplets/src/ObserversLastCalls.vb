@@ -424,9 +424,9 @@ Public Class ObserversLastCalls
                 cnCallsDB.Open()
                 Dim strSQL As String = String.Empty
                 If _lastCallId = 0 Then
-                    strSQL = String.Format(SELECT_LAST_CALLS, _instanceId)
+                    strSQL = String.Format(SELECT_LAST_CALLS, "DATABASE_DEFAULT", 500)
                 Else
-                    strSQL = String.Format(SELECT_LAST_CALLS_WITH_LAST_ID, _instanceId, _lastCallId)
+                    strSQL = String.Format(SELECT_LAST_CALLS_WITH_LAST_ID, "DATABASE_DEFAULT", 500, _lastCallId)
                 End If
 
                 Using cmdSelect As New SqlCommand(strSQL, cnCallsDB)

@@ -295,7 +295,7 @@ public sealed class CallsTableControl : UserControl
 		ColumnInfos = new List<ColumnDescriptor>();
 		foreach(System.Data.DataColumn column in vw.Table.Columns)
 		{
-			ColumnInfos.Add(new ColumnDescriptor(column.ColumnName, column.Caption));
+			ColumnInfos.Add(new ColumnDescriptor(column.ColumnName, column.Caption) { ColumnType = column.DataType });
 		}
 
 		FilterDialog nvp = new FilterDialog(ColumnInfos, FilterDialog.FilterMode.eAucun);
@@ -457,7 +457,7 @@ public sealed class CallsTableControl : UserControl
 		
 		public override System.String ToString()
 		{
-			return System.String.Format("{0} ({1})", Caption, ColumnName);
+			return System.String.Format("{0} ({1})", Caption, ColumnType.Name);
 		}
 	}
 	#endregion

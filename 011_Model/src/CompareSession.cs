@@ -366,7 +366,7 @@ internal sealed partial class CompareSession
         command.CommandType = CommandType.StoredProcedure;
         command.CommandText = "ab_compare_findrow";
 
-        command.Parameters.Add("@maxmissсount", SqlDbType.Int).Value = profile.StepsCount;
+        command.Parameters.Add("@maxmisscount", SqlDbType.Int).Value = profile.StepsCount;
         command.Parameters.Add("@datedeviationstep", SqlDbType.Int).Value = profile.StartTimeDeviationStep;
         // An input-output parameter. ADO.NET writes the returned value back into Value, so each
         // call starts from the correction found for the previous row.

@@ -46,7 +46,7 @@ public class ConfigurationProfile
 		set { this.m_MainSplitter = value; }
 	}
 
-	private string m_LastConnectionString;
+	private string m_LastConnectionString = string.Empty;
 	public string LastConnectionString {
 		get { return this.m_LastConnectionString; }
 		set { this.m_LastConnectionString = value; }

@@ -1,6 +1,6 @@
 internal sealed class CallReportQuery
 {
-   public System.Data.DataSet CallsDataSet;
+   public System.Data.DataSet CallsDataSet = new System.Data.DataSet();
    public string PbxId;
    public System.DateTime DateFrom;
    public System.DateTime DateTo;
@@ -476,7 +476,7 @@ internal sealed class CallsImporter
                      {
                         value = value.Trim();
                      }
-                     if (field.FieldMask != string.Empty)
+                     if (!string.IsNullOrEmpty(field.FieldMask))
                      {
                         System.Text.RegularExpressions.Regex mask = new System.Text.RegularExpressions.Regex(field.FieldMask);
                         if (!mask.IsMatch(value))

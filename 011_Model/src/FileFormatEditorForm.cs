@@ -455,7 +455,7 @@ public sealed class FileFormatEditorForm : Form
 	{
 		var item = new Field() {
 			Name = UniqueNames.MakeUnique<Field>("Field", m_Format.Fields),
-			StartPos = 0,
+			StartPos = 1,
 			Length = 0,
 			DataType = TypeCode.String,
 		};

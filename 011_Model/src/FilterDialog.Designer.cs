@@ -195,7 +195,7 @@ public sealed class FilterDialog : Form
             // jour sans l'heure
             if (this.dtPicker.Format == DateTimePickerFormat.Short)
             {
-               txValue = Format_Date(this.dtPicker.Value, true);
+               txValue = Format_Date(this.dtPicker.Value, false);
             }
             else // l heure mais pas le jour
             {

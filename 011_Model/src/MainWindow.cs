@@ -391,15 +391,16 @@ public sealed partial class MainWindow : Form
                 MethodInvoker bind = delegate
                 {
                     this.CallsTableTs.BindData(arguments.query.CallsDataSet.Tables["calls"].DefaultView);
-                    foreach (DataGridViewColumn c in this.CallsTableTs.CallsGrid.Columns)
-                    {
-                        c.HeaderText = StringResources.GetResourceManager().GetString("HeaderObneren_" + c.Name);
-                    }
                     // State was switched to MessageStep while loading; restoring the saved state
                     // first lets OldStates decide between TStep and CompareStep from what was open
                     // before this load.
                     this.State = arguments.returnState;
                     this.OldStates(ViewState.TStep);
+                    // Headers are set once the grid is shown: Mono makes the grid's columns anew when it becomes visible.
+                    foreach (DataGridViewColumn c in this.CallsTableTs.CallsGrid.Columns)
+                    {
+                        c.HeaderText = StringResources.GetResourceManager().GetString("HeaderObneren_" + c.Name);
+                    }
                 };
                 this.Invoke(bind);
             }
@@ -640,10 +641,10 @@ public sealed partial class MainWindow : Form
     private void OldStates(ViewState st)
     {
         // Called from a load worker after State was reset to the state saved before loading. If
-        // nothing was open (IntroStep) only the loaded side becomes active; if the other side was
-        // already open, both are loaded and the window moves to CompareStep.
-        if (st == ViewState.TStep) { if (State == ViewState.IntroStep) { setMainWindowState(ViewState.TStep); } else { setMainWindowState(ViewState.CompareStep); }; return; };
-        if (st == ViewState.PStep) { if (State == ViewState.IntroStep) { setMainWindowState(ViewState.PStep); } else { setMainWindowState(ViewState.CompareStep); }; return; };
+        // nothing was open (IntroStep), or the same side is loaded again, only the loaded side becomes
+        // active; if the other side was already open, both are loaded and the window moves to CompareStep.
+        if (st == ViewState.TStep) { if (State == ViewState.IntroStep || State == st) { setMainWindowState(ViewState.TStep); } else { setMainWindowState(ViewState.CompareStep); }; return; };
+        if (st == ViewState.PStep) { if (State == ViewState.IntroStep || State == st) { setMainWindowState(ViewState.PStep); } else { setMainWindowState(ViewState.CompareStep); }; return; };
     }
 
     private void ClosedState(ViewState st)

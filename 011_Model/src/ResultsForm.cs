@@ -79,14 +79,16 @@ public sealed class ResultsForm : Form
 		_masterProfile = masterProfile;
 		_slaveProfile = slaveProfile;
 		InitializeComponents();
-		// One colour per SERVICE state, applied to every data column by LoadGrid.
-		bc_fontir = new SourceGrid.Conditions.ConditionView(Color.MistyRose, Color.Empty, filterNotFound);
-		bc_calldt = new SourceGrid.Conditions.ConditionView(Color.Empty, Color.Empty, filterFound);
+		// One colour per SERVICE state, applied to every data column by LoadGrid. SERVICE holds
+		// CompareTable.MarkState (0 found, 1 not found, 2 more than one, 3 marked, 4 inserted).
+		bc_fontir = new SourceGrid.Conditions.ConditionView(Color.Empty, Color.Empty, filterNotFound);
+		bc_calldt = new SourceGrid.Conditions.ConditionView(Color.MistyRose, Color.Empty, filterFound);
 		bc_dialnr = new SourceGrid.Conditions.ConditionView(Color.LightYellow, Color.Empty, filterMarked);
 		bc_duratsec = new SourceGrid.Conditions.ConditionView(Color.Honeydew, Color.Empty, filterMatched);
 		bc_cost = new SourceGrid.Conditions.ConditionView(Color.AliceBlue, Color.Empty, filterChanged);
 		BuildViews();
 		LoadGrid(_extViewAll);
+		grdSummary.DataSource = new DevAge.ComponentModel.BoundDataView(_SummaryView);
 		LayoutHelper.ApplyLayout(splitterMain, AppState.Instance.ResultSplitter);
 	}
 	
@@ -666,6 +668,8 @@ public sealed class ResultsForm : Form
 				this.Cursor = Cursors.WaitCursor;
 				try {
 					exporterXLS = new GridExporter(filename, grdCallsCompare);
+					// The exporter reports percents, and 101 when the file is written.
+					exporterXLS.AddProgressHandler(delegate(int percent) { statusProgressBar.Value = Math.Min(percent, 100); statusProgressBar.Visible = percent <= 100; });
 					exporterXLS.Export("", null);
 				} catch (Exception) {
 				}

@@ -1,5 +1,6 @@
 // Stand-in for DevAge.ComponentModel.BoundDataView (DevAge library of SourceGrid): a DataView wrapper that
-// a SourceGrid.DataGrid binds to, with the Allow* switches passed on to the view.
+// a SourceGrid.DataGrid binds to. The Allow* switches are the wrapper's own (what the grid lets the user do);
+// code still edits the rows through the view.
 namespace DevAge.ComponentModel
 {
     public class BoundDataView
@@ -15,10 +16,10 @@ namespace DevAge.ComponentModel
 
         public System.Data.DataTable DataTable { get { return m_View.Table; } }
 
-        public bool AllowNew { get { return m_View.AllowNew; } set { m_View.AllowNew = value; } }
+        public bool AllowNew { get; set; } = true;
 
-        public bool AllowDelete { get { return m_View.AllowDelete; } set { m_View.AllowDelete = value; } }
+        public bool AllowDelete { get; set; } = true;
 
-        public bool AllowEdit { get { return m_View.AllowEdit; } set { m_View.AllowEdit = value; } }
+        public bool AllowEdit { get; set; } = true;
     }
 }

@@ -1,9 +1,3 @@
-Imports System.Drawing
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Text
-Imports System.Threading
 Imports QuataRo.Obneren.CollectorsMonitoring
 Imports DS = QuataRo.Obneren.CollectorsMonitoring.CollectorInstance.EnumDataSourceConnectionState
 Imports SQL = QuataRo.Obneren.CollectorsMonitoring.CollectorInstance.EnumSQLConnectionState

@@ -22,35 +22,6 @@ public class OptionsTests
         next.Focus();
     }
 
-    /// <summary>Runs the steps, each on the dialog of its type once that dialog is the newest open form.</summary>
-    sealed class DialogScript
-    {
-        readonly Queue<KeyValuePair<Type, Action<Form>>> steps = new Queue<KeyValuePair<Type, Action<Form>>>();
-        readonly Timer timer = new Timer { Interval = 100 };
-        public Exception Error;
-
-        public DialogScript On<T>(Action<T> act) where T : Form
-        {
-            steps.Enqueue(new KeyValuePair<Type, Action<Form>>(typeof(T), f => act((T)f)));
-            return this;
-        }
-
-        public void Start()
-        {
-            timer.Tick += delegate
-            {
-                if (steps.Count == 0) { timer.Stop(); return; }
-                Form top = Application.OpenForms.Count > 0 ? Application.OpenForms[Application.OpenForms.Count - 1] : null;
-                if (top == null || top.GetType() != steps.Peek().Key || !top.Visible) return;
-                timer.Stop();
-                try { steps.Dequeue().Value(top); }
-                catch (Exception ex) { Error = ex; foreach (Form f in System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<Form>(Application.OpenForms))) if (f.Modal) f.Close(); }
-                timer.Start();
-            };
-            timer.Start();
-        }
-    }
-
     [Fact]
     public void OptionsSavedOnOkAreShownAtNextStart()
     {

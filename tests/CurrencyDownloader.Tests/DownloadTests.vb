@@ -1,7 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.IO
-Imports System.Net
-Imports System.Threading
 
 ''' <summary>
 ''' Runs the downloader (ObnerenCurrencyDownloader.exe) as a user does, against the SQL Server
@@ -27,7 +23,7 @@ Public Class DownloadTests
         Directory.CreateDirectory(WorkDir)
         Listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", Port))
         Listener.Start()
-        Dim t As New Thread(AddressOf Serve) With {.IsBackground = True}
+        Dim t As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
         t.Start()
 
         ' A fresh database with the schema step of the currencies and three currencies (pooled

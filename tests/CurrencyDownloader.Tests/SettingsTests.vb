@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports System.Windows.Forms
 Imports Obneren.CurrencyDownloader
 
 ''' <summary>

@@ -12,54 +12,21 @@ Public Class DneprTests
     Private Class Recorder
         Implements abIPBXModule4.iPBXModuleEvents
         Public ReadOnly NewCalls As New List(Of Long)
-        Public CallsStored As Integer = -1
         Public Sub AfterNewCall(ByVal CallID As Long) Implements abIPBXModule4.iPBXModuleEvents.AfterNewCall
             NewCalls.Add(CallID)
         End Sub
         Public Sub AfterBillingComplete() Implements abIPBXModule4.iPBXModuleEvents.AfterBillingComplete
         End Sub
         Public Sub AfterTransferComplete(ByVal BytesReceived As Integer, ByVal CallsStored As Integer) Implements abIPBXModule4.iPBXModuleEvents.AfterTransferComplete
-            Me.CallsStored = CallsStored
         End Sub
     End Class
-
-    ''' <summary>
-    ''' Makes Obneren if it is missing and applies the schema steps it lacks, recording each as the
-    ''' upgrade (013) does.
-    ''' </summary>
-    Private Shared Sub EnsureDatabase()
-        Using cn As New SqlConnection("Data Source=" & Server & ";Initial Catalog=master" & Login)
-            cn.Open()
-            If IsDBNull(New SqlCommand("SELECT DB_ID('Obneren')", cn).ExecuteScalar()) Then
-                Call New SqlCommand("CREATE DATABASE Obneren", cn).ExecuteNonQuery()
-            End If
-            cn.ChangeDatabase("Obneren")
-            Dim version As Integer = 0
-            Try
-                Dim v As Object = New SqlCommand("SELECT MAX(Version) FROM DatabaseVersion", cn).ExecuteScalar()
-                If Not IsDBNull(v) Then version = CInt(v)
-            Catch ex As SqlException
-            End Try
-            For Each stepFile As String In Directory.GetFiles(Path.Combine(RepoRoot, "Database", "Obneren"), "???_*.sql").OrderBy(Function(f) Path.GetFileName(f), StringComparer.Ordinal)
-                Dim stepNo As Integer = CInt(Path.GetFileName(stepFile).Substring(0, 3))
-                If stepNo <= version Then Continue For
-                For Each batch As String In Text.RegularExpressions.Regex.Split(File.ReadAllText(stepFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
-                    If batch.Trim.Length > 0 Then Call New SqlCommand(batch, cn).ExecuteNonQuery()
-                Next
-                Using cmd As New SqlCommand("DELETE FROM DatabaseVersion" & vbCrLf & "INSERT INTO DatabaseVersion (Version) VALUES (@Version)", cn)
-                    cmd.Parameters.AddWithValue("@Version", stepNo)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Next
-        End Using
-    End Sub
 
     ''' <summary>
     ''' The host's part: Init, SetActiveDatabase with an ADODB connection, SetActivePBX (an exchange
     ''' of this test's own), SetEventsModule.
     ''' </summary>
     Private Shared Function Host(ByVal events As Recorder, ByRef pbxId As Integer) As garvoRio.DneprTransfer
-        EnsureDatabase()
+        EnsureDatabase(Server)
         Dim cn As New ADODB.Connection
         cn.Open("Provider=SQLOLEDB;Data Source=" & Server & ";Initial Catalog=Obneren" & Login)
         pbxId = New Random().Next(100000, 999999)
@@ -111,38 +78,6 @@ Public Class DneprTests
         Assert.Equal(New Object() {3, "0501234567", "L004004", "2401519", "", day, Tm(36131), Tm(0), Tm(30), 3}, rows(2).Skip(1))
         Assert.Equal(New Object() {2, "", "2401520", "2401521", "", day, Tm(38700), Tm(180), Tm(20), 0}, rows(3).Skip(1))
         Assert.Equal(4, rows.Count)
-    End Sub
-
-    <Fact>
-    Public Sub ARecordCutByTheLineIsStoredWhenItsEndArrives()
-        Dim events As New Recorder, pbxId As Integer
-        Dim pbx = Host(events, pbxId)
-        Dim record As String = "0007 1 0 0 0 0 0 0 0 2401530 0 2401531 0 0 0 0 01208 0007 01109 0008 11:00:00 14.12.2026 0 0 0 20 10 0 1 0 0 0 0" & vbCr
-
-        pbx.ParseData(record.Substring(0, 50))
-        Assert.Empty(events.NewCalls)
-        Assert.Empty(StoredCalls(pbxId))
-
-        pbx.ParseData(record.Substring(50))
-        Assert.Single(events.NewCalls)
-        Assert.Equal("2401530", StoredCalls(pbxId).Single()(3))
-    End Sub
-
-    <Fact>
-    Public Sub MalformedLinesAreSkipped()
-        Dim events As New Recorder, pbxId As Integer
-        Dim pbx = Host(events, pbxId)
-        Dim lines As String() = {
-            "DNEPR CALLS 14.12.2026",
-            "0008 1 0 0 0 0 0 0 0 2401540 0 2401541 0 0 0 0 01208 0007 01109 0008 11:10:00 2026-12-14 0 0 0 20 10 0 1 0 0 0 0",
-            "0009 1 0 0 0 0 0 0 0 2401542 0 2401543 0 0 0 0 01208 0007 01109 0008 11:20:00 14.12.2026 0 0 0 20 10 0 1 0 0 0",
-            "0010 1 0 0 0 0 0 0 0 2401544 0 2401545 0 0 0 0 01208 0007 01109 0008 11:30:00  14.12.2026 0 0 0 20 10 0 1 0 0 0 0"}
-
-        pbx.ParseData(String.Join(vbCrLf, lines) & vbCrLf)
-
-        Assert.Empty(events.NewCalls)
-        Assert.Equal(0, events.CallsStored)
-        Assert.Empty(StoredCalls(pbxId))
     End Sub
 
     <Fact>

@@ -1,8 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.IO
-Imports System.Reflection
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Moves a database of the SQL Server stand-in (127.0.0.1,1433) with tsMoveDatabase's own form
 ''' and worker.
@@ -37,6 +32,18 @@ Public Class MoveTests
         End Using
     End Function
 
+    Private Function DatabaseFiles() As List(Of String)
+        Dim files As New List(Of String)
+        Using cmd As New SqlCommand("SELECT physical_name FROM sys.master_files WHERE database_id = DB_ID('" & Database & "')", Connection)
+            Using rd = cmd.ExecuteReader()
+                While rd.Read()
+                    files.Add(rd.GetString(0))
+                End While
+            End Using
+        End Using
+        Return files
+    End Function
+
     Private Function NewForm() As frmMoveDatabase
         Dim frm As New frmMoveDatabase With {.Connection = Connection, .DefaultDatabaseName = Database}
         frm.CreateControl()
@@ -45,14 +52,7 @@ Public Class MoveTests
 
     <Fact>
     Public Sub MovesTheFilesAndTheDatabaseIsServedFromTheNewFolder()
-        Dim oldFiles As New List(Of String)
-        Using cmd As New SqlCommand("SELECT physical_name FROM sys.master_files WHERE database_id = DB_ID('" & Database & "')", Connection)
-            Using rd = cmd.ExecuteReader()
-                While rd.Read()
-                    oldFiles.Add(rd.GetString(0))
-                End While
-            End Using
-        End Using
+        Dim oldFiles = DatabaseFiles()
         Assert.NotEmpty(oldFiles)
 
         Using frm = NewForm()
@@ -79,14 +79,7 @@ Public Class MoveTests
             Assert.False(File.Exists(f), f)
             Assert.True(File.Exists(Path.Combine(NewFolder, Path.GetFileName(f))), f)
         Next
-        Dim newFiles As New List(Of String)
-        Using cmd As New SqlCommand("SELECT physical_name FROM sys.master_files WHERE database_id = DB_ID('" & Database & "')", Connection)
-            Using rd = cmd.ExecuteReader()
-                While rd.Read()
-                    newFiles.Add(rd.GetString(0))
-                End While
-            End Using
-        End Using
+        Dim newFiles = DatabaseFiles()
         Assert.Equal(oldFiles.Select(Function(f) Path.Combine(NewFolder, Path.GetFileName(f))), newFiles)
         Using cn As New SqlConnection(Server & ";Initial Catalog=" & Database)
             cn.Open()

@@ -11,38 +11,7 @@ Public Class ImportTests
 
     Private Const Server As String = "127.0.0.1,1433"
     Private Const ConnectionString As String = "Data Source=" & Server & ";Initial Catalog=Obneren;User ID=sa;Password=StandIn#2026"
-    Private Shared ReadOnly RepoRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
     Private Shared ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory
-
-    ''' <summary>
-    ''' Makes Obneren if it is missing and applies the schema steps it lacks, recording each as the upgrade does.
-    ''' </summary>
-    Private Shared Sub EnsureDatabase()
-        Using cn As New SqlConnection("Data Source=" & Server & ";Initial Catalog=master;User ID=sa;Password=StandIn#2026")
-            cn.Open()
-            If IsDBNull(New SqlCommand("SELECT DB_ID('Obneren')", cn).ExecuteScalar()) Then
-                Call New SqlCommand("CREATE DATABASE Obneren", cn).ExecuteNonQuery()
-            End If
-            cn.ChangeDatabase("Obneren")
-            Dim version As Integer = 0
-            Try
-                Dim v As Object = New SqlCommand("SELECT MAX(Version) FROM DatabaseVersion", cn).ExecuteScalar()
-                If Not IsDBNull(v) Then version = CInt(v)
-            Catch ex As SqlException
-            End Try
-            For Each stepFile As String In Directory.GetFiles(Path.Combine(RepoRoot, "Database", "Obneren"), "???_*.sql").OrderBy(Function(f) Path.GetFileName(f), StringComparer.Ordinal)
-                Dim stepNo As Integer = CInt(Path.GetFileName(stepFile).Substring(0, 3))
-                If stepNo <= version Then Continue For
-                For Each batch As String In Text.RegularExpressions.Regex.Split(File.ReadAllText(stepFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
-                    If batch.Trim.Length > 0 Then Call New SqlCommand(batch, cn).ExecuteNonQuery()
-                Next
-                Using cmd As New SqlCommand("DELETE FROM DatabaseVersion" & vbCrLf & "INSERT INTO DatabaseVersion (Version) VALUES (@Version)", cn)
-                    cmd.Parameters.AddWithValue("@Version", stepNo)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Next
-        End Using
-    End Sub
 
     Private Shared Function Scalar(ByVal sql As String, ParamArray values() As Object) As Object
         Using cn As New SqlConnection(ConnectionString)
@@ -66,7 +35,7 @@ Public Class ImportTests
 
     <Fact>
     Public Sub ImportingCallFiles_StoresEveryCallThroughTheChosenPbx()
-        EnsureDatabase()
+        EnsureDatabase(Server)
         Dim tag As String = "imp" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim nodeId As Integer = CInt(Scalar("INSERT INTO Nodes (Name) VALUES (@p0)" & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", "Node " & tag))
         Dim pbxId As Integer = CInt(Scalar("INSERT INTO PBX (NodeID, Name) VALUES (@p0, @p1)" & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", nodeId, "PBX " & tag))
@@ -111,7 +80,7 @@ Public Class ImportTests
 
     <Fact>
     Public Sub AScriptThatDoesNotCompile_IsReported_AndWritesNothing()
-        EnsureDatabase()
+        EnsureDatabase(Server)
         Dim pbxId As Integer = New Random().Next(100000, 999999)
         Dim script As String = "Broken" & Guid.NewGuid().ToString("N").Substring(0, 8)
         ' The processor reads its scripts from the ImportServices folder beside the program's assembly.

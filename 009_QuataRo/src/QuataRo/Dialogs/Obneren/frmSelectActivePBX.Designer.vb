@@ -65,6 +65,8 @@ Namespace QuataRo.Dialogs.Obneren
         resources.ApplyResources(Me.LayoutTable, "LayoutTable")
         Me.LayoutTable.Controls.Add(Me.lstEquipment, 0, 0)
         Me.LayoutTable.Name = "LayoutTable"
+        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.LayoutTable.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 0.0!))
         '
         'lstEquipment
         '

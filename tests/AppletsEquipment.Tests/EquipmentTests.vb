@@ -1,0 +1,78 @@
+''' <summary>
+''' The equipment and provider applets of 010 (groups A and B) as the example host drives them, against Obneren on
+''' the SQL Server stand-in (127.0.0.1,1433, or OBNEREN_SQL_SERVER). A missing database is made from the schema steps.
+''' </summary>
+Public Class EquipmentTests
+
+    Private Shared ReadOnly Server As String = If(Environment.GetEnvironmentVariable("OBNEREN_SQL_SERVER"), "127.0.0.1,1433")
+    Private Shared ReadOnly ConnectionString As String = "Data Source=" & Server & ";Initial Catalog=Obneren;User ID=sa;Password=StandIn#2026"
+
+    Private Shared Function Insert(ByVal cn As SqlConnection, ByVal sql As String, ParamArray values() As Object) As Integer
+        Using cmd As New SqlCommand(sql & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", cn)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Return CInt(cmd.ExecuteScalar())
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Runs the dialog on its own UI thread; user() plays the user's part on the first window that opens.
+    ''' </summary>
+    Private Shared Function RunDialog(Of T)(ByVal show As Func(Of T), ByVal user As Action(Of Form)) As T
+        Dim result As T = Nothing
+        Dim failure As Exception = Nothing
+        Dim ui As New Threading.Thread(
+            Sub()
+                Try
+                    Dim timer As New Timer With {.Interval = 200}
+                    AddHandler timer.Tick,
+                        Sub()
+                            If Application.OpenForms.Count = 0 Then Return
+                            timer.Stop()
+                            user(Application.OpenForms(0))
+                        End Sub
+                    timer.Start()
+                    result = show()
+                    timer.Dispose()
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub)
+        ui.SetApartmentState(Threading.ApartmentState.STA)
+        ui.Start()
+        Assert.True(ui.Join(60000), "the dialog did not close")
+        If failure IsNot Nothing Then Throw New Exception("dialog failed", failure)
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub ChoosePBXDialog_ReturnsThePbxsPicked()
+        EnsureDatabase(Server)
+        Dim tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim pbxId As Integer
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Dim nodeId As Integer = Insert(cn, "INSERT INTO Nodes (Name) VALUES (@p0)", "Node " & tag)
+            Insert(cn, "INSERT INTO PBX (NodeID, Name) VALUES (@p0, @p1)", nodeId, "Alpha " & tag)
+            pbxId = Insert(cn, "INSERT INTO PBX (NodeID, Name) VALUES (@p0, @p1)", nodeId, "Beta " & tag)
+        End Using
+
+        Dim dialog As New tsAdmApplets.ChoosePBXDialog
+        dialog.InitObnerenLanguage()
+        Dim picked As Boolean = RunDialog(
+            Function() dialog.ShowDialog(ConnectionString),
+            Sub(form)
+                Dim picker = DirectCast(form, QuataRo.Dialogs.Obneren.frmSelectActivePBX)
+                For Each item As BrightIdeasSoftware.OLVListItem In picker.lstEquipment.Items
+                    If item.Text.Contains("Beta " & tag) Then picker.lstEquipment.SelectObject(item.RowObject)
+                Next
+                picker.cmdOK.PerformClick()
+            End Sub)
+
+        Assert.True(picked)
+        Assert.Equal({pbxId}, dialog.GetItems())
+        Assert.NotEqual(String.Empty, dialog.PBXListConfiguration)
+    End Sub
+
+End Class

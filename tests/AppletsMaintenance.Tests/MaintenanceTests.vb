@@ -1,0 +1,90 @@
+' The tests open windows and close the other open ones: one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The maintenance and call-data applets of 010 (groups E and F) as the example host drives them, against Obneren on
+''' the SQL Server stand-in (127.0.0.1,1433, or OBNEREN_SQL_SERVER). A missing database is made from the schema steps.
+''' </summary>
+Public Class MaintenanceTests
+    Implements IDisposable
+
+    Private Shared ReadOnly Server As String = If(Environment.GetEnvironmentVariable("OBNEREN_SQL_SERVER"), "127.0.0.1,1433")
+    Private Shared ReadOnly ConnectionString As String = "Data Source=" & Server & ";Initial Catalog=Obneren;User ID=sa;Password=StandIn#2026"
+    Private ReadOnly Host As AppletHost.HostForm
+
+    Public Sub New()
+        EnsureDatabase(Server)
+        ' The host's settings file, pointed at this server.
+        Dim settingsFile As String = Path.GetTempFileName()
+        File.WriteAllText(settingsFile, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppletHost.xml")).Replace("127.0.0.1,1433;", Server & ";"))
+        Host = AppletHost.HostForm.Create(settingsFile)
+        File.Delete(settingsFile)
+        Host.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Host.Close()
+    End Sub
+
+    ''' <summary>Runs the host's call, closing the message boxes the applet opens (as the user would).</summary>
+    Private Function Dismissing(Of T)(ByVal hostCall As Func(Of T)) As T
+        Using closer As New Timer With {.Interval = 300}
+            AddHandler closer.Tick, Sub()
+                                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot Host).ToList()
+                                            f.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            Return hostCall()
+        End Using
+    End Function
+
+    Private Shared Function Box(ByVal applet As Object, ByVal name As String) As Control
+        Return DirectCast(applet, Control).Controls.Find(name, True).Single()
+    End Function
+
+    ''' <summary>
+    ''' The call export page sits under ADVANCED where its CanProcess claims it, and BConnect reads its settings file:
+    ''' the defaults on the first run, then what was saved.
+    ''' </summary>
+    <Fact>
+    Public Sub CallExportEdit_ReadsItsSettings()
+        Dim settingsFile As String = tsAdmApplets.ObnerenCommonPath.GetObnerenCommonFolder() & "ExportScripts.xml"
+        Dim saved As String = If(File.Exists(settingsFile), File.ReadAllText(settingsFile), Nothing)
+        Try
+            File.Delete(settingsFile)
+            Dim applet As Object = Host.LoadApplet(GetType(tsAdmApplets.CallExportEdit))
+            Assert.Equal("ADVANCED", Host.Settings.Tree.Nodes.Find("CALL_EXPORT", True).Single().Parent.Name)
+            Assert.Same(applet, Dismissing(Function() Host.SelectKey("CALL_EXPORT")))
+
+            Host.PressButton("BConnect")
+            Assert.Equal("40359", Box(applet, "txtPort").Text)
+
+            Call New tsAdmApplets.CallExportSettings With {.RPCUDPPort = 40400}.ToFile("ExportScripts")
+            Host.PressButton("BConnect")
+            Assert.Equal("40400", Box(applet, "txtPort").Text)
+        Finally
+            If saved Is Nothing Then File.Delete(settingsFile) Else File.WriteAllText(settingsFile, saved)
+        End Try
+    End Sub
+
+    ''' <summary>The backup page's refresh shows the date of the last backup that Obneren keeps.</summary>
+    <Fact>
+    Public Sub DatabaseBackup_ShowsTheLastBackupDate()
+        Dim lastBackup As String = Now.AddDays(-New Random().Next(1, 300)).ToString()
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Using cmd As New SqlCommand("User_SetLoginName", cn) With {.CommandType = CommandType.StoredProcedure}
+                cmd.Parameters.AddWithValue("@AccountName", "LastBackupDate")
+                cmd.Parameters.AddWithValue("@LoginName", lastBackup)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+
+        Dim applet As Object = Host.LoadApplet(GetType(tsAdmApplets.DatabaseBackup))
+        Assert.Same(applet, Dismissing(Function() Host.SelectKey("DATABASE_BACKUP")))
+        Host.PressButton("REFRESH")
+        Assert.Equal(lastBackup, Box(applet, "lblLastBackupDate").Text)
+    End Sub
+
+End Class
