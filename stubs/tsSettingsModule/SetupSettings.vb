@@ -2,9 +2,6 @@
 ' applets of 010 receive in Init, with only the members they call. Its options come from one settings file (FromFile),
 ' its tree items are nodes of a real TreeView (TreeObject), its toolbar buttons items of a real ToolStrip
 ' (ToolbarObject), and it keeps the loaded modules by name; a host window shows the tree and the toolbar.
-Imports System.Windows.Forms
-Imports System.Xml.Linq
-
 Namespace tsSettingsModule
 
     Public Class SetupSettings

@@ -36,19 +36,6 @@ Public Class NotificationsTests
         Return DirectCast(Applet.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Applet), Control)
     End Function
 
-    ''' <summary>Runs the host's call, closing the message boxes it opens (as the user would).</summary>
-    Private Function Dismissing(Of T)(HostCall As Func(Of T)) As T
-        Using Closer As New Timer With {.Interval = 300}
-            AddHandler Closer.Tick, Sub()
-                                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot Host).ToList()
-                                            f.Close()
-                                        Next
-                                    End Sub
-            Closer.Start()
-            Return HostCall()
-        End Using
-    End Function
-
     Private Function RunMailer() As Integer
         Dim Exe As String = GetType(MailerConfiguration).Assembly.Location
         Dim Info As New ProcessStartInfo("mono", """" & Exe & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
@@ -70,7 +57,7 @@ Public Class NotificationsTests
     <Fact>
     Public Sub ServerAndPasswordSavedInThePageAreTheOnesTheMailerSendsWith()
         Dim Applet As Object = Host.LoadApplet(GetType(tsAdmApplets.NotificationsEdit))
-        Assert.Same(Applet, Dismissing(Function() Host.SelectKey("NOTIFICATIONS")))
+        Assert.Same(Applet, Dismissing(Host, Function() Host.SelectKey("NOTIFICATIONS")))
         Assert.Same(Applet, Host.Current)
 
         ' The page's own fill stops at its hidden password placeholder, before it marks the box untouched (Tag empty);

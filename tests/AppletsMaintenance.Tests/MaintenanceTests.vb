@@ -26,19 +26,6 @@ Public Class MaintenanceTests
         Host.Close()
     End Sub
 
-    ''' <summary>Runs the host's call, closing the message boxes the applet opens (as the user would).</summary>
-    Private Function Dismissing(Of T)(ByVal hostCall As Func(Of T)) As T
-        Using closer As New Timer With {.Interval = 300}
-            AddHandler closer.Tick, Sub()
-                                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot Host).ToList()
-                                            f.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
-            Return hostCall()
-        End Using
-    End Function
-
     Private Shared Function Box(ByVal applet As Object, ByVal name As String) As Control
         Return DirectCast(applet, Control).Controls.Find(name, True).Single()
     End Function
@@ -55,7 +42,7 @@ Public Class MaintenanceTests
             File.Delete(settingsFile)
             Dim applet As Object = Host.LoadApplet(GetType(tsAdmApplets.CallExportEdit))
             Assert.Equal("ADVANCED", Host.Settings.Tree.Nodes.Find("CALL_EXPORT", True).Single().Parent.Name)
-            Assert.Same(applet, Dismissing(Function() Host.SelectKey("CALL_EXPORT")))
+            Assert.Same(applet, Dismissing(Host, Function() Host.SelectKey("CALL_EXPORT")))
 
             Host.PressButton("BConnect")
             Assert.Equal("40359", Box(applet, "txtPort").Text)
@@ -82,7 +69,7 @@ Public Class MaintenanceTests
         End Using
 
         Dim applet As Object = Host.LoadApplet(GetType(tsAdmApplets.DatabaseBackup))
-        Assert.Same(applet, Dismissing(Function() Host.SelectKey("DATABASE_BACKUP")))
+        Assert.Same(applet, Dismissing(Host, Function() Host.SelectKey("DATABASE_BACKUP")))
         Host.PressButton("REFRESH")
         Assert.Equal(lastBackup, Box(applet, "lblLastBackupDate").Text)
     End Sub

@@ -20,15 +20,7 @@ Public Class CurrencyTests
         Host.Show()
         Applet = Host.LoadApplet(GetType(tsAdmApplets.CurrencyEdit))
         ' Show stops at its hidden captions and says so in a message box, which the user closes.
-        Using Closer As New Timer With {.Interval = 300}
-            AddHandler Closer.Tick, Sub()
-                                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot Host).ToList()
-                                            f.Close()
-                                        Next
-                                    End Sub
-            Closer.Start()
-            Assert.Same(Applet, Host.SelectKey("CurrencyEdit"))
-        End Using
+        Assert.Same(Applet, Dismissing(Host, Function() Host.SelectKey("CurrencyEdit")))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

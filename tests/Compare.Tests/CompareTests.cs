@@ -55,8 +55,8 @@ public class CompareTests
         using (SqlConnection cn = new SqlConnection(cs))
         {
             cn.Open();
-            new SqlCommand("INSERT INTO Calls (ParentCallID, PBXID, RecType, CallType, Originator, Dialnumber, CallDate, CallTime, CallDateTime, CallSeconds, Cost) "
-                + "VALUES (6, 1, 1, 3, '105', '84953333333', '20261201', '18991230 14:00', '20261201 14:00', 90, 2)", cn).ExecuteNonQuery();
+            DatabaseTests.Exec(cn, "INSERT INTO Calls (ParentCallID, PBXID, RecType, CallType, Originator, Dialnumber, CallDate, CallTime, CallDateTime, CallSeconds, Cost) "
+                + "VALUES (6, 1, 1, 3, '105', '84953333333', @p0, @p1, @p2, 90, 2)", new DateTime(2026, 12, 1), new DateTime(1899, 12, 30, 14, 0, 0), new DateTime(2026, 12, 1, 14, 0, 0));
         }
         string file = Path.GetTempFileName();
         File.WriteAllText(file, OperatorFile);

@@ -14,7 +14,7 @@ public class DatabaseTests
 {
     static readonly string Server = Environment.GetEnvironmentVariable("COMPARE_SQL") ?? "127.0.0.1,1433";
 
-    static void Exec(SqlConnection cn, string sql, params object[] values)
+    internal static void Exec(SqlConnection cn, string sql, params object[] values)
     {
         using (SqlCommand cmd = new SqlCommand(sql, cn))
         {

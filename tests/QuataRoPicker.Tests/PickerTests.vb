@@ -9,15 +9,6 @@ Public Class PickerTests
     Private Shared ReadOnly Server As String = If(Environment.GetEnvironmentVariable("OBNEREN_SQL_SERVER"), "127.0.0.1,1433")
     Private Shared ReadOnly ConnectionString As String = "Data Source=" & Server & ";Initial Catalog=Obneren;User ID=sa;Password=StandIn#2026"
 
-    Private Shared Function Insert(ByVal cn As SqlConnection, ByVal sql As String, ParamArray values() As Object) As Integer
-        Using cmd As New SqlCommand(sql & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", cn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Return CInt(cmd.ExecuteScalar())
-        End Using
-    End Function
-
     <Fact>
     Public Sub GetItems_ShowsTheNodesWithTheirPbxs_AndReturnsThePbxChosen()
         EnsureDatabase(Server)

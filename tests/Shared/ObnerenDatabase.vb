@@ -34,4 +34,14 @@ Friend Module ObnerenDatabase
             Next
         End Using
     End Sub
+
+    ''' <summary>Runs an INSERT (values as @p0, @p1, ...) and returns the identity it made.</summary>
+    Friend Function Insert(ByVal cn As SqlConnection, ByVal sql As String, ParamArray values() As Object) As Integer
+        Using cmd As New SqlCommand(sql & vbCrLf & "SELECT CAST(SCOPE_IDENTITY() AS int)", cn)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Return CInt(cmd.ExecuteScalar())
+        End Using
+    End Function
 End Module
