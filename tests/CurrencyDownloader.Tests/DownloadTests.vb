@@ -7,7 +7,8 @@ Public Class DownloadTests
     Implements IDisposable
 
     Private Const Server As String = "Data Source=127.0.0.1,1433;User ID=sa;Password=StandIn#2026"
-    Private Const Database As String = "CurrencyDownloaderTest"
+    ' Each test has a database of its own, so a session of the one before can't hold it.
+    Private ReadOnly Database As String = "CurrencyDownloaderTest" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly ConnStr As String = Server & ";Initial Catalog=" & Database
     Private ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory
     Private ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "currency-tests-" & Guid.NewGuid().ToString("N"))
@@ -26,15 +27,9 @@ Public Class DownloadTests
         Dim t As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
         t.Start()
 
-        ' A fresh database with the schema step of the currencies and three currencies (pooled
-        ' connections of an earlier test would keep the old one in use).
-        SqlConnection.ClearAllPools()
+        ' A fresh database with the schema step of the currencies and three currencies.
         Using cn As New SqlConnection(Server & ";Initial Catalog=master")
             cn.Open()
-            Try
-                Exec(cn, "DROP DATABASE " & Database)
-            Catch
-            End Try
             Exec(cn, "CREATE DATABASE " & Database)
         End Using
         Dim step003 As String = Path.Combine(BinDir, "..", "..", "..", "..", "Database", "Obneren", "003_currency.sql")

@@ -6,7 +6,8 @@ Public Class MoveTests
     Implements IDisposable
 
     Private Const Server As String = "Data Source=127.0.0.1,1433;User ID=sa;Password=StandIn#2026"
-    Private Const Database As String = "MoveDatabaseTest"
+    ' Each test moves a database of its own, so a session of the one before can't hold it.
+    Private ReadOnly Database As String = "MoveDatabaseTest" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly NewFolder As String = Path.Combine(Path.GetTempPath(), "move-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Connection As New SqlConnection(Server & ";Initial Catalog=master")
 
@@ -14,10 +15,6 @@ Public Class MoveTests
         Directory.CreateDirectory(NewFolder)
         SqlConnection.ClearAllPools()
         Connection.Open()
-        Try
-            Exec(Connection, "DROP DATABASE " & Database)
-        Catch
-        End Try
         Exec(Connection, "CREATE DATABASE " & Database)
         Using cn As New SqlConnection(Server & ";Initial Catalog=" & Database)
             cn.Open()
