@@ -1,9 +1,7 @@
 using System;
 using System.Data;
 using System.Data.SqlClient;
-using System.IO;
 using System.Reflection;
-using System.Text.RegularExpressions;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
@@ -32,13 +30,14 @@ public class DatabaseTests
             Exec(cn, "CREATE DATABASE " + name);
         }
         string cs = "Data Source=" + Server + ";Initial Catalog=" + name + ";User ID=sa;Password=StandIn#2026";
-        string steps = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../Database/Obneren");
         using (SqlConnection cn = new SqlConnection(cs))
         {
             cn.Open();
-            foreach (string step in Directory.GetFiles(steps, "*.sql"))
-                foreach (string batch in Regex.Split(File.ReadAllText(step), @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase))
-                    if (batch.Trim().Length > 0) Exec(cn, batch);
+            // The schema steps, applied by the upgrade (013) itself.
+            var dbu = new tsDBUpgrade.ObnerenDbUpdate();
+            dbu.InitCN(cn);
+            foreach (string step in dbu.GetPendingSteps())
+                dbu.ApplyStep(step);
             Exec(cn, "INSERT INTO Nodes (Name) VALUES (@p0)", "Office");
             Exec(cn, "INSERT INTO PBX (NodeID, Name, RegionalCode, CountryCode, LongDistanceCode, InternationalCode) VALUES (1, @p0, @p1, @p2, @p3, @p4)", "Main PBX", "495", "7", "8", "10");
             string insert = "INSERT INTO Calls (ParentCallID, PBXID, RecType, CallType, Originator, Dialnumber, CallDate, CallTime, CallDateTime, CallSeconds, Cost) VALUES (@p0, @p1, 1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9)";
