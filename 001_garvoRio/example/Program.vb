@@ -25,7 +25,7 @@ Module Program
 
     <STAThread()> _
     Sub Main(ByVal args() As String)
-        Dim files As String() = args.Where(Function(a) Not a.StartsWith("/")).ToArray()
+        Dim files As String() = args.Where(Function(a) a <> "/setup").ToArray()
         Dim cs As String = If(files.Length > 0, files(0), _
             "Provider=SQLOLEDB;Data Source=127.0.0.1,1433;Initial Catalog=Obneren;User ID=sa;Password=StandIn#2026")
         Dim path As String = If(files.Length > 1, files(1), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.dnp"))
@@ -42,7 +42,7 @@ Module Program
 
         Dim text As String = IO.File.ReadAllText(path)
         Dim secondLine As Integer = text.IndexOf(vbLf) + 1
-        Dim part1 As String = text.Substring(0, secondLine + 40)
+        Dim part1 As String = text.Substring(0, Math.Min(secondLine + 40, text.Length))
         Dim part2 As String = text.Substring(part1.Length)
         pbx.ParseData(part1)
         pbx.ParseData(part2)

@@ -29,6 +29,7 @@ Public Class frmMain
             ' downloading.
             If (args.Contains("/settings") = True) Then
                 Call frmConfig.ShowDialog()
+                frmConfig.Dispose()
                 End
             End If
 

@@ -183,7 +183,7 @@ Public Class frmChooseBackupFiles
     Private Sub txtDatabaseName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDatabaseName.TextChanged
         ErrorProvider1.Clear()
     End Sub
-    Private Sub cmdChooseDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdChooseDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDatabaseLocation.SelectedIndexChanged
         Try
             If cmbDatabaseLocation.SelectedIndex = 2 Then
                 Dim fsAddin As New FolderBrowserDialog()

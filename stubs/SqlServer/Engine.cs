@@ -219,7 +219,8 @@ CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS objec
             }
             else
             {
-                var args = ps.Select(p => (p.Name, (object)p.Value, p.Output)).ToList();
+                // A parameter the caller left unset comes with the "default value" status flag (0x02): it takes the declared default.
+                var args = ps.Select(p => (p.Name, (p.Status & 2) != 0 && !p.Output ? Default.Value : (object)p.Value, p.Output)).ToList();
                 var outs = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
                 status = CallProc(name, args, outs);
                 w.Byte(0x79); w.Int(status);

@@ -42,7 +42,7 @@ Public Class DneprTests
         Dim rows As New List(Of Object())
         Using cn As New SqlConnection("Data Source=" & Server & ";Initial Catalog=Obneren" & Login)
             cn.Open()
-            Using cmd As New SqlCommand("SELECT CallID, RecType, CLID, Originator, Terminator, Dialnumber, CallDate, CallTime, CallDuration, RingTime, NoAnswerReasonID FROM Calls WHERE PBXID = @PBXID ORDER BY CallID", cn)
+            Using cmd As New SqlCommand("SELECT CallID, RecType, CLID, Originator, Terminator, Dialnumber, CallDate, CallTime, CallDuration, RingTime, NoAnswerReasonID, Cost FROM Calls WHERE PBXID = @PBXID ORDER BY CallID", cn)
                 cmd.Parameters.AddWithValue("@PBXID", pbxId)
                 Using r = cmd.ExecuteReader()
                     Do While r.Read()
@@ -72,11 +72,12 @@ Public Class DneprTests
         Dim rows = StoredCalls(pbxId)
         Assert.Equal(rows.Select(Function(r) CLng(r(0))), events.NewCalls)
         Dim day As New Date(2026, 12, 14)
-        ' RecType, CLID, Originator, Terminator, Dialnumber, CallDate, CallTime, CallDuration, RingTime, NoAnswerReasonID
-        Assert.Equal(New Object() {2, "2401517", "L023005", "L014001", "0442223344", day, Tm(33330), Tm(125), Tm(15), 0}, rows(0).Skip(1))
-        Assert.Equal(New Object() {2, "", "2401518", "L035003", "0675551212", day, Tm(33605), Tm(60), Tm(5), 0}, rows(1).Skip(1))
-        Assert.Equal(New Object() {3, "0501234567", "L004004", "2401519", "", day, Tm(36131), Tm(0), Tm(30), 3}, rows(2).Skip(1))
-        Assert.Equal(New Object() {2, "", "2401520", "2401521", "", day, Tm(38700), Tm(180), Tm(20), 0}, rows(3).Skip(1))
+        ' RecType, CLID, Originator, Terminator, Dialnumber, CallDate, CallTime, CallDuration, RingTime, NoAnswerReasonID,
+        ' Cost (not sent: ab_addcall's default 0)
+        Assert.Equal(New Object() {2, "2401517", "L023005", "L014001", "0442223344", day, Tm(33330), Tm(125), Tm(15), 0, 0D}, rows(0).Skip(1))
+        Assert.Equal(New Object() {2, "", "2401518", "L035003", "0675551212", day, Tm(33605), Tm(60), Tm(5), 0, 0D}, rows(1).Skip(1))
+        Assert.Equal(New Object() {3, "0501234567", "L004004", "2401519", "", day, Tm(36131), Tm(0), Tm(30), 3, 0D}, rows(2).Skip(1))
+        Assert.Equal(New Object() {2, "", "2401520", "2401521", "", day, Tm(38700), Tm(180), Tm(20), 0, 0D}, rows(3).Skip(1))
         Assert.Equal(4, rows.Count)
     End Sub
 

@@ -50,30 +50,40 @@ Public Class ImportTests
         Dim file1 As String = Path.Combine(appDir, "day1.csv"), file2 As String = Path.Combine(appDir, "day2.csv")
         Const Header As String = "Date,Time,Duration,Originator,Terminator,Dialnumber,RecType"
         File.WriteAllLines(file1, {Header, "2026-12-01,09:15:00,125,5550101,101,5550101,2", "2026-12-01,10:00:30,60,5550102,102,5550102,2", "2026-12-01,23:59:59,3600,5550103,103,5550103,2"})
-        File.WriteAllLines(file2, {Header, "2026-12-02,08:00:00,5,5550104,104,5550104,2", "2026-12-02,12:30:00,90061,5550105,105,5550105,2"})
 
-        Dim app As Process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" ""{2}""", Path.Combine(appDir, "QuataRoServicesImport.exe"), file1, file2)) With {.UseShellExecute = False})
+        ' A second start after a normal close imports again; a line of the file that can't be read is skipped.
+        File.WriteAllLines(file2, {Header, "2026-12-02,08:00:00,5,5550104,104,5550104,2", "2026-12-02,25:61:00,x,5550199,199,5550199,2", "2026-12-02,12:30:00,90061,5550105,105,5550105,2"})
+        Dim app As Process = Nothing
         Try
-            ' The files on the command line start the import as the form loads; the picker asks for the PBX.
-            ' Typing filters the picker's list to this test's PBX and selects it; Enter presses OK.
-            Dim picker As String = Run("timeout", "60 xdotool search --sync --onlyvisible --name ""^Select PBX$""", 65000)
-            Assert.False(picker = "", "the PBX picker did not open")
-            Run("xdotool", "windowfocus --sync " & picker.Split({vbLf}, StringSplitOptions.None)(0))
-            Run("xdotool", "type --delay 100 " & tag)
-            Threading.Thread.Sleep(1000)
-            Run("xdotool", "key Return")
+            For Each start In {New With {.File = file1, .Calls = 3}, New With {.File = file2, .Calls = 5}}
+                app = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}""", Path.Combine(appDir, "QuataRoServicesImport.exe"), start.File)) With {.UseShellExecute = False})
+                ' The file on the command line starts the import as the form loads; the picker asks for the PBX.
+                ' Typing filters the picker's list to this test's PBX and selects it; Enter presses OK.
+                Dim picker As String = Run("timeout", "60 xdotool search --sync --onlyvisible --name ""^Select PBX$""", 65000)
+                Assert.False(picker = "", "the PBX picker did not open")
+                Run("xdotool", "windowfocus --sync " & picker.Split({vbLf}, StringSplitOptions.None)(0))
+                Run("xdotool", "type --delay 100 " & tag)
+                Threading.Thread.Sleep(1000)
+                Run("xdotool", "key Return")
 
-            Dim deadline As Date = Date.Now.AddSeconds(60)
-            While CInt(Scalar("SELECT COUNT(*) FROM Calls WHERE PBXID = @p0", pbxId)) < 5 AndAlso Date.Now < deadline
-                Threading.Thread.Sleep(500)
-            End While
+                Dim deadline As Date = Date.Now.AddSeconds(60)
+                While CInt(Scalar("SELECT COUNT(*) FROM Calls WHERE PBXID = @p0", pbxId)) < start.Calls AndAlso Date.Now < deadline
+                    Threading.Thread.Sleep(500)
+                End While
+                Assert.Equal(start.Calls, CInt(Scalar("SELECT COUNT(*) FROM Calls WHERE PBXID = @p0", pbxId)))
+                ' The window's Close button, as the user closes it (the program then saves its settings).
+                Threading.Thread.Sleep(1000)
+                Dim main As String = Run("xdotool", "search --onlyvisible --name ""^Services import$""").Split({vbLf}, StringSplitOptions.None)(0)
+                Run("xdotool", "mousemove --window " & main & " 403 14 click 1")
+                Assert.True(app.WaitForExit(20000), "the program did not close")
+            Next
             Assert.Equal(5, CInt(Scalar("SELECT COUNT(*) FROM Calls WHERE PBXID = @p0", pbxId)))
             Assert.Equal(125 + 60 + 3600 + 5 + 90061, CInt(Scalar("SELECT SUM(CallSeconds) FROM Calls WHERE PBXID = @p0", pbxId)))
             Assert.Equal(New Date(2026, 12, 1, 23, 59, 59), CDate(Scalar("SELECT CallDateTime FROM Calls WHERE PBXID = @p0 AND Originator = '5550103'", pbxId)))
             Assert.Equal("105|5550105", CStr(Scalar("SELECT Terminator + '|' + Dialnumber FROM Calls WHERE PBXID = @p0 AND Originator = '5550105'", pbxId)))
         Finally
-            If Not app.HasExited Then app.Kill()
-            app.WaitForExit(10000)
+            If app IsNot Nothing AndAlso Not app.HasExited Then app.Kill()
+            If app IsNot Nothing Then app.WaitForExit(10000)
             Directory.Delete(appDir, True)
         End Try
     End Sub

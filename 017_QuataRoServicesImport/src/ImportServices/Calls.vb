@@ -20,8 +20,11 @@ Public Class CallsScript
         For i As Integer = 1 To lines.Length - 1
             If lines(i).Trim().Length = 0 Then Continue For
             Dim f() As String = Host.SplitCSV(lines(i), ",")
-            Dim callDate As Date = Date.ParseExact(f(0) & " " & f(1), "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
-            Host.AddCallItem(CInt(f(6)), callDate, CInt(f(2)), f(3), f(4), f(5))
+            ' A line that cannot be read is skipped, and the file goes on.
+            Dim callDate As Date, duration As Integer, recType As Integer
+            If f.Length < 7 OrElse Not Date.TryParseExact(f(0) & " " & f(1), "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.None, callDate) _
+                OrElse Not Integer.TryParse(f(2), duration) OrElse Not Integer.TryParse(f(6), recType) Then Continue For
+            Host.AddCallItem(recType, callDate, duration, f(3), f(4), f(5))
             If Host.IsCancelling Then Exit For
         Next
     End Sub
