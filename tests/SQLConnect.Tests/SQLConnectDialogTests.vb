@@ -23,12 +23,13 @@ Public Class SQLConnectDialogTests
                                  dlg.cmbDatabaseName.DroppedDown = True
                                  stage = 1
                              Case 1
-                                 If dlg.cmbDatabaseName.Items.Contains("master") Then
-                                     dlg.cmbDatabaseName.DroppedDown = False
-                                     dlg.cmbDatabaseName.Text = "master"
-                                     DirectCast(UiDriver.FindControl(dlg, "cmdConnect"), Button).PerformClick()
-                                     stage = 2
-                                 End If
+                                 ' The list is filled; the user picks from it a moment later, once its search has ended.
+                                 If dlg.cmbDatabaseName.Items.Contains("master") Then stage = 2
+                             Case 2
+                                 dlg.cmbDatabaseName.DroppedDown = False
+                                 dlg.cmbDatabaseName.Text = "master"
+                                 DirectCast(UiDriver.FindControl(dlg, "cmdConnect"), Button).PerformClick()
+                                 stage = 3
                          End Select
                      End Sub)
         Assert.Equal(DialogResult.OK, result)
