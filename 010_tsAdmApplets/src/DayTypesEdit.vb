@@ -193,9 +193,9 @@ Partial Public Class DayTypesEdit
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function PopupMenu(ByVal Key As String) As Boolean
-        ' Like with no wildcard characters behaves as an equality test. Any other key shows
-        ' nothing, and the function returns the default False.
-        If Key Like "tree" Then
+        ' The page's keys are "tree_<year>". Any other key shows nothing, and the function returns
+        ' the default False.
+        If Key Like "tree*" Then
             Me.mnuTree.Show(Cursor.Position)
         End If
     End Function
@@ -233,8 +233,8 @@ Partial Public Class DayTypesEdit
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function CanProcess(ByVal Key As String) As Boolean
-        ' Keys other than "tree" fall through and return the default False.
-        If Key Like "tree" Then
+        ' Keys other than "tree_<year>" fall through and return the default False.
+        If Key Like "tree*" Then
             Return True
         End If
     End Function

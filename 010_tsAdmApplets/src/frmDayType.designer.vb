@@ -43,7 +43,7 @@ Partial Class frmDayType
     'txtName
     '
     resources.ApplyResources(Me.txtName, "txtName")
-    Me.txtName.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.DataItem, "Name", True))
+    Me.txtName.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.DataItem, "Description", True))
     Me.txtName.Name = "txtName"
     '
     'DataItem

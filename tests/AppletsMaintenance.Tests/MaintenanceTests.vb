@@ -74,4 +74,33 @@ Public Class MaintenanceTests
         Assert.Equal(lastBackup, Box(applet, "lblLastBackupDate").Text)
     End Sub
 
+    ''' <summary>
+    ''' The backup page's history: LogRepository.GetReader reads the backup log (CurrencyRates_GetList) and
+    ''' ListViewState.FillListFromReader fills the page's list by the fields its columns name, as RefreshContents does.
+    ''' (RefreshContents itself stops between the two, at the hidden captions of the log's types and results, GetText038,
+    ''' so the list is filled here without those captions.)
+    ''' </summary>
+    <Fact>
+    Public Sub DatabaseBackup_HistoryListsTheBackupLog()
+        Dim label As String = "Backup " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim id As Integer
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            id = Insert(cn, "INSERT INTO BackupLog (LABEL, BACKUP_TYPE, BACKUP_FILE, BACKUP_RESULT) VALUES (@p0, @p1, @p2, @p3)", label, 1, "/backups/" & label & ".bak", 0)
+        End Using
+
+        Dim applet As Object = Host.LoadApplet(GetType(tsAdmApplets.DatabaseBackup))
+        Dim history As ListView = DirectCast(Box(applet, "lstBackups"), ListView)
+        Dim applets As Reflection.Assembly = applet.GetType().Assembly
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Using reader As SqlDataReader = DirectCast(applets.GetType("tsAdmApplets.LogRepository").GetMethod("GetReader").Invoke(Nothing, {cn}), SqlDataReader)
+                applets.GetType("tsAdmApplets.ListViewState").GetMethod("FillListFromReader", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {history, reader, Nothing})
+            End Using
+        End Using
+        Dim entry As ListViewItem = history.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = label)
+        Assert.Equal(id, CInt(entry.Tag))
+        Assert.Equal({"1", "/backups/" & label & ".bak", "0"}, {entry.SubItems(2).Text, entry.SubItems(3).Text, entry.SubItems(4).Text})
+    End Sub
+
 End Class

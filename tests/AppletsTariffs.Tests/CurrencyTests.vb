@@ -79,38 +79,25 @@ Public Class CurrencyTests
     End Sub
 
     ''' <summary>
-    ''' The online import asks the rate service the code names, over HTTP; a proxy in this process answers it, in the
-    ''' form the page reads.
+    ''' The online import asks the rate service the code names, over HTTP; the service's stand-in (stubs/RateService),
+    ''' started with the rate of this currency against the main one, answers it as the proxy, in the form the page reads.
     ''' </summary>
     <Fact>
     Public Sub ImportOnline_StoresTheRateTheServiceGives()
-        Dim rateService As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        rateService.Start()
-        Dim asked As String = Nothing
-        Dim answer = Threading.Tasks.Task.Run(
-            Sub()
-                Using client = rateService.AcceptTcpClient(), stream = client.GetStream(), reader As New StreamReader(stream)
-                    asked = reader.ReadLine()
-                    Do While reader.ReadLine().Length > 0
-                    Loop
-                    Dim body As String = "<to_currency><double>0.9125</double></to_currency>"
-                    Dim reply = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: text/xml" & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & body)
-                    stream.Write(reply, 0, reply.Length)
-                End Using
-            End Sub)
+        Dim rateService As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "RateService.exe") & """ 0 " & Tag.Substring(0, 3) & ":EUR=0.9125") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim savedProxy = Net.WebRequest.DefaultWebProxy
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", CType(rateService.LocalEndpoint, Net.IPEndPoint).Port)
         Try
+            ' Its first line: "Listening on 127.0.0.1:PORT".
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", CInt(rateService.StandardOutput.ReadLine().Split(":"c).Last()))
             Scalar("UPDATE CurrencyNames SET IsMain = 0 INSERT INTO CurrencyNames (Name, IsMain) VALUES ('EUR', 1) INSERT INTO CurrencyNames (Name) VALUES (@p0)", Tag)
             DirectCast(Member("mnuRefresh"), ToolStripItem).PerformClick()
             List.SelectObject(Listed(Tag))
             DirectCast(Member("ImportOnlineToolStripMenuItem"), ToolStripItem).PerformClick()
-            Assert.True(answer.Wait(10000))
         Finally
             Net.WebRequest.DefaultWebProxy = savedProxy
-            rateService.Stop()
+            rateService.Kill()
+            rateService.Dispose()
         End Try
-        Assert.Contains("currency?from=" & Tag.Substring(0, 3) & "&to=EUR", asked)
         Assert.Equal(0.9125D, CDec(Scalar("SELECT r.Rate FROM CurrencyRates r JOIN CurrencyNames c ON c.ID = r.CurrencyID WHERE c.Name = @p0", Tag)))
     End Sub
 
