@@ -369,8 +369,6 @@ public sealed class CallsTableControl : UserControl
 			findForm.cmdFind.Click += delegate
 			{
 				System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
-				// Row 0 is never searched, because the loop starts one step past the pointer and
-				// stops at r > 0; searching up from the start row therefore ends at once.
 				System.Int32 rowPointer = 1;
 				System.Int32 step = 1;
 				System.StringComparison comparer = (findForm.chkMatchCase.Checked ? System.StringComparison.CurrentCulture:System.StringComparison.CurrentCultureIgnoreCase);
@@ -379,7 +377,8 @@ public sealed class CallsTableControl : UserControl
 				if(findForm.optUp.Checked) step = -1;
 				if(findForm.optStartTop.Checked)
 				{
-					rowPointer = 1;
+					// The loop starts one step past the pointer, so From top starts at row 0.
+					rowPointer = -1;
 					
 				}
 				else if(findForm.optStartCurrent.Checked)
@@ -394,11 +393,9 @@ public sealed class CallsTableControl : UserControl
 				
 				System.Boolean isfound = false;
 				
-				// The last grid row and the last column are also skipped, because both bounds
-				// subtract one.
-				for(System.Int32 r = rowPointer + step; r < rowsNo -1 && r > 0; r = r + step)
+				for(System.Int32 r = rowPointer + step; r < rowsNo && r >= 0; r = r + step)
 				{
-					for(System.Int32 c = 0; c < colsNo - 1; c++)
+					for(System.Int32 c = 0; c < colsNo; c++)
 					{
 						// A cell whose value is null throws here; the match is a substring test
 						// under the chosen culture comparison.

@@ -50,6 +50,10 @@ public sealed class CompareProfileEditor : Form
 	private TextBox tbRegionCode;
 	private TextBox tbCountryCode;
 	private Label lbCountryCode;
+	private TextBox tbLongDistanceCode;
+	private Label lbLongDistanceCode;
+	private TextBox tbInternationalCode;
+	private Label lbInternationalCode;
 	private TabPage tabDeviations;
 	private GroupBox gBoxDurationOptions;
 	private NumericUpDown numUpDownDurationDevMax;
@@ -142,6 +146,10 @@ public sealed class CompareProfileEditor : Form
 		this.tbRegionCode = new TextBox();
 		this.tbCountryCode = new TextBox();
 		this.lbCountryCode = new Label();
+		this.tbLongDistanceCode = new TextBox();
+		this.lbLongDistanceCode = new Label();
+		this.tbInternationalCode = new TextBox();
+		this.lbInternationalCode = new Label();
 		this.tabDeviations = new TabPage();
 		this.label5 = new Label();
 		this.numStepsCount = new NumericUpDown();
@@ -453,6 +461,10 @@ public sealed class CompareProfileEditor : Form
 		this.gBoxNumber.Controls.Add(this.tbRegionCode);
 		this.gBoxNumber.Controls.Add(this.tbCountryCode);
 		this.gBoxNumber.Controls.Add(this.lbCountryCode);
+		this.gBoxNumber.Controls.Add(this.tbLongDistanceCode);
+		this.gBoxNumber.Controls.Add(this.lbLongDistanceCode);
+		this.gBoxNumber.Controls.Add(this.tbInternationalCode);
+		this.gBoxNumber.Controls.Add(this.lbInternationalCode);
 		this.gBoxNumber.Name = "gBoxNumber";
 		this.gBoxNumber.TabStop = false;
 		// 
@@ -514,6 +526,28 @@ public sealed class CompareProfileEditor : Form
 		// 
 		resources.ApplyResources(this.lbCountryCode, "lbCountryCode");
 		this.lbCountryCode.Name = "lbCountryCode";
+		// 
+		// tbLongDistanceCode
+		// 
+		resources.ApplyResources(this.tbLongDistanceCode, "tbLongDistanceCode");
+		this.tbLongDistanceCode.DataBindings.Add(new Binding("Text", this.ProfileBindings, "LongDistanceCode", true));
+		this.tbLongDistanceCode.Name = "tbLongDistanceCode";
+		// 
+		// lbLongDistanceCode
+		// 
+		resources.ApplyResources(this.lbLongDistanceCode, "lbLongDistanceCode");
+		this.lbLongDistanceCode.Name = "lbLongDistanceCode";
+		// 
+		// tbInternationalCode
+		// 
+		resources.ApplyResources(this.tbInternationalCode, "tbInternationalCode");
+		this.tbInternationalCode.DataBindings.Add(new Binding("Text", this.ProfileBindings, "InternationalCode", true));
+		this.tbInternationalCode.Name = "tbInternationalCode";
+		// 
+		// lbInternationalCode
+		// 
+		resources.ApplyResources(this.lbInternationalCode, "lbInternationalCode");
+		this.lbInternationalCode.Name = "lbInternationalCode";
 		// 
 		// tabDeviations
 		// 

@@ -22,7 +22,7 @@ public class CompareTests
         return new CompareProfile
         {
             Name = "Operator", NumberColumn = "Number", DateTimeColumn = "Date", TimeColumn = "", DurationColumn = "Seconds",
-            CountryCode = "7", RegionCode = "495", CityCode = "495", LongDistanceCode = "8", InternationalCode = "810",
+            CountryCode = "7", RegionCode = "495", CityCode = "495",
             StartTimeDeviationMin = 5, StartTimeDeviationStep = 30, DurationTimeDeviationMin = 2, DurationTimeDeviationStep = 10, StepsCount = 3
         };
     }
@@ -61,11 +61,34 @@ public class CompareTests
         string file = Path.GetTempFileName();
         File.WriteAllText(file, OperatorFile);
         AppState.Instance.CompareProfiles.Add(OperatorProfile());
+        // Options saves the configuration on OK: a configuration of the test's own.
+        AppState.Properties = "test-" + Guid.NewGuid().ToString("N");
         try
         {
             using (MainWindow main = new MainWindow())
             {
                 main.Show();
+                // The long-distance and international codes are typed into the profile's editor, opened from Options.
+                DialogScript script = new DialogScript()
+                    .On<OptionsForm>(f =>
+                    {
+                        Get<TabControl>(f, "tabOptions").SelectedTab = Get<TabPage>(f, "tabCompareProfiles");
+                        Get<BrightIdeasSoftware.ObjectListView>(f, "lvProfiles").SelectedObject = Get<ConfigurationProfile>(f, "Profile").CompareProfiles.Last();
+                        Get<ToolStripButton>(f, "tsbEditProfile").PerformClick();
+                    })
+                    .On<CompareProfileEditor>(f =>
+                    {
+                        Get<TextBox>(f, "tbLongDistanceCode").Focus();
+                        Get<TextBox>(f, "tbLongDistanceCode").Text = "8";
+                        Get<TextBox>(f, "tbInternationalCode").Focus();
+                        Get<TextBox>(f, "tbInternationalCode").Text = "810";
+                        Get<Button>(f, "cmdOK").Focus();
+                        Get<Button>(f, "cmdOK").PerformClick();
+                    })
+                    .On<OptionsForm>(f => Get<Button>(f, "btApply").PerformClick());
+                script.Start();
+                typeof(MainWindow).GetMethod("ShowConfigurationDialog", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(main, null);
+                Assert.Null(script.Error);
                 Assert.Equal(3, DatabaseTests.OpenDatabase(main, cs).GetDataView().Count);
                 FileFormat format = new FileFormat { Name = "Semicolon separated", FileType = FileFormat.EnumFileFormat.CSV, ColumnDelimiter = ";" };
                 Assert.Equal(3, FileTests.Open(main, new CallsImporter { Format = format, SourceType = FileKind.Delimited }, file).Count);
@@ -98,6 +121,7 @@ public class CompareTests
         {
             AppState.Instance.CompareProfiles.RemoveAt(AppState.Instance.CompareProfiles.Count - 1);
             File.Delete(file);
+            File.Delete(Path.Combine(ConfigurationProfile.DefaultConfigPath, AppState.Properties + ".xml"));
         }
     }
 

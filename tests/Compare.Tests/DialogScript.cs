@@ -38,7 +38,7 @@ internal sealed class DialogScript
         timer.Tick += delegate
         {
             if (steps.Count == 0) { timer.Stop(); Application.ThreadException -= OnThreadException; return; }
-            if (++waited > 150) Fail(new TimeoutException("No " + steps.Peek().Key.Name + " was shown."));
+            if (++waited > 150) { Fail(new TimeoutException("No " + steps.Peek().Key.Name + " was shown.")); return; }
             Form top = Application.OpenForms.Count > 0 ? Application.OpenForms[Application.OpenForms.Count - 1] : null;
             if (top == null || top.GetType() != steps.Peek().Key || !top.Visible) return;
             // The step may open a modal dialog: it runs after this tick, so the timer goes on ticking in that dialog's loop.

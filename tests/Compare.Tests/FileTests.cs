@@ -102,6 +102,51 @@ public class FileTests
         }
     }
 
+    [Fact]
+    public void FindFromTopReachesTheFirstRowTheLastRowAndTheLastColumn()
+    {
+        DataTable calls = new DataTable("calls");
+        calls.Columns.Add("Number");
+        calls.Columns.Add("Seconds");
+        calls.Rows.Add("4951111111", "60");
+        calls.Rows.Add("4952222222", "75");
+        calls.Rows.Add("4953333333", "90");
+        using (Form host = new Form())
+        {
+            CallsTableControl grid = new CallsTableControl { Dock = DockStyle.Fill };
+            host.Controls.Add(grid);
+            host.Show();
+            grid.BindData(calls.DefaultView);
+            Get<ToolStripMenuItem>(grid, "mnuFind").PerformClick();
+            frmFind find = Get<frmFind>(grid, "findForm");
+            find.optStartTop.Checked = true;
+            // A search that finds nothing ends in the "search complete" dialog: the timer notes it and closes it.
+            bool notFound = false;
+            Timer watch = new Timer { Interval = 100 };
+            watch.Tick += delegate
+            {
+                foreach (Form f in System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<Form>(Application.OpenForms)))
+                    if (f != host && f != find && f.Visible) { notFound = true; f.Close(); }
+            };
+            watch.Start();
+            try
+            {
+                foreach (string[] hit in new[] { new[] { "4951111111", "0", "0" }, new[] { "4953333333", "2", "0" }, new[] { "75", "1", "1" } })
+                {
+                    find.txtFindText.Text = hit[0];
+                    find.cmdFind.PerformClick();
+                    Assert.False(notFound, hit[0]);
+                    Assert.Equal(hit[1] + "," + hit[2], grid.CallsGrid.CurrentCell.RowIndex + "," + grid.CallsGrid.CurrentCell.ColumnIndex);
+                }
+            }
+            finally
+            {
+                watch.Stop();
+                find.cmdClose.PerformClick();
+            }
+        }
+    }
+
     static T Get<T>(object owner, string name)
     {
         return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(owner);
