@@ -32,25 +32,12 @@ partial class Engine : ITranslateContext
     public Engine(TdsWriter w, Login l, string app) { this.w = w; login = l; AppName = app; }
     public void Register() { lock (Server.Sessions) Server.Sessions.Add(this); }
 
-    public string UserName => login.User ?? "dbo";
+    public string UserName => login.User ?? "guest";
     public string LoginName => login.Name;
     public string MasterPrefix => DbId == 1 ? "main." : "mastercat.";
     public bool IsMaster(string db) => db.Equals("master", StringComparison.OrdinalIgnoreCase) && DbId != 1;
     readonly HashSet<string> attached = new(StringComparer.OrdinalIgnoreCase), tableVars = new(StringComparer.OrdinalIgnoreCase);
     public bool IsTableVar(string name) => tableVars.Contains(name);
-
-    public (List<string> pars, List<Tok> body)? InlineFunction(string name)
-    {
-        var r = Raw1("SELECT sql FROM __objects WHERE type = 'IF' AND name = @n", new() { ["@n"] = name });
-        if (r.Count == 0) return null;
-        var t = Lexer.Lex((string)r[0][0]);
-        int ret = t.FindIndex(x => x.Is("RETURN"));
-        var body = t.Skip(ret + 1).ToList();
-        if (body.Count > 0 && body[0].IsOp("(") && MatchParen(body, 0) == body.Count - 1) body = body.Skip(1).Take(body.Count - 2).ToList();
-        int open = t.FindIndex(x => x.IsOp("(") );
-        var pars = t.Take(ret).Where(x => x.K == TK.Var).Select(x => x.T).ToList();
-        return (pars, body);
-    }
 
     /// <summary>The schema prefix for a three-part name's database: another database is attached to this connection.</summary>
     public string DbPrefix(string db)
@@ -106,14 +93,14 @@ partial class Engine : ITranslateContext
     {
         using var cmd = c.CreateCommand();
         cmd.CommandText = $@"CREATE TABLE IF NOT EXISTS __objects (object_id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT COLLATE NOCASE, type TEXT, parent TEXT COLLATE NOCASE, sql TEXT, create_date TEXT);
-CREATE TEMP VIEW IF NOT EXISTS sys_objects AS SELECT name, object_id + 1000 AS object_id, 1 AS schema_id, 0 AS parent_object_id, type, CASE type WHEN 'U' THEN 'USER_TABLE' WHEN 'V' THEN 'VIEW' WHEN 'P' THEN 'SQL_STORED_PROCEDURE' WHEN 'FN' THEN 'SQL_SCALAR_FUNCTION' ELSE type END AS type_desc, create_date, create_date AS modify_date, 0 AS is_ms_shipped FROM main.__objects WHERE type IN ('U','V','P','FN','TR','IF');
+CREATE TEMP VIEW IF NOT EXISTS sys_objects AS SELECT name, object_id + 1000 AS object_id, 1 AS schema_id, 0 AS parent_object_id, type, CASE type WHEN 'U' THEN 'USER_TABLE' WHEN 'V' THEN 'VIEW' WHEN 'P' THEN 'SQL_STORED_PROCEDURE' WHEN 'FN' THEN 'SQL_SCALAR_FUNCTION' ELSE type END AS type_desc, create_date, create_date AS modify_date, 0 AS is_ms_shipped FROM main.__objects WHERE type IN ('U','V','P','FN','TR');
 CREATE TEMP VIEW IF NOT EXISTS sysobjects AS SELECT name, object_id AS id, type AS xtype, 1 AS uid, type, create_date AS crdate FROM sys_objects;
 CREATE TEMP VIEW IF NOT EXISTS sys_tables AS SELECT * FROM sys_objects WHERE type = 'U';
 CREATE TEMP VIEW IF NOT EXISTS sys_views AS SELECT * FROM sys_objects WHERE type = 'V';
 CREATE TEMP VIEW IF NOT EXISTS sys_procedures AS SELECT * FROM sys_objects WHERE type = 'P';
 CREATE TEMP VIEW IF NOT EXISTS sys_sql_modules AS SELECT object_id + 1000 AS object_id, sql AS definition FROM main.__objects WHERE type IN ('V','P','FN','TR');
 CREATE TEMP VIEW IF NOT EXISTS sys_schemas AS SELECT 'dbo' AS name, 1 AS schema_id;
-CREATE TEMP VIEW IF NOT EXISTS sys_database_principals AS SELECT name, rowid AS principal_id, 'S' AS type FROM {(id == 1 ? "main" : "mastercat")}.logins;
+CREATE TEMP VIEW IF NOT EXISTS sys_database_principals AS SELECT dbuser AS name, rowid AS principal_id, 'S' AS type FROM {(id == 1 ? "main" : "mastercat")}.logins WHERE dbuser IS NOT NULL;
 CREATE TEMP VIEW IF NOT EXISTS sys_database_files AS SELECT file_id, type, type_desc, data_space_id, name, physical_name, state, state_desc, size, max_size, growth FROM {(id == 1 ? "main" : "mastercat")}.sys_master_files WHERE database_id = {id};
 CREATE TEMP VIEW IF NOT EXISTS sys_sysfiles AS SELECT file_id AS fileid, name, physical_name AS filename, size FROM sys_database_files;
 CREATE TEMP VIEW IF NOT EXISTS information_schema_tables AS SELECT '' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name AS TABLE_NAME, CASE type WHEN 'V' THEN 'VIEW' ELSE 'BASE TABLE' END AS TABLE_TYPE FROM main.__objects WHERE type IN ('U','V');
@@ -168,7 +155,7 @@ CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS objec
         "@@IDENTITY" or "SCOPE_IDENTITY" => identity, "@@ROWCOUNT" => rowcount, "@@ERROR" => lastError, "@@TRANCOUNT" => (long)trancount,
         "@@VERSION" => "Microsoft SQL Server 2019 (RTM) - 15.0.2000.5 (X64) SQL Server stand-in (SQLite) for this project's tests",
         "@@SERVERNAME" => Server.Name, "@@SPID" => (long)(Environment.CurrentManagedThreadId + 50), "@@LANGUAGE" => "us_english", "@@SERVICENAME" => "MSSQLSERVER",
-        "@@MAX_PRECISION" => 38L, "@@DATEFIRST" => 7L, "@@NESTLEVEL" => (long)procDepth, "@@FETCH_STATUS" => fetchStatus, "@@OPTIONS" => 5496L, "@@PROCID" => 0L,
+        "@@MAX_PRECISION" => 38L, "@@DATEFIRST" => 7L, "@@NESTLEVEL" => (long)procDepth, "@@OPTIONS" => 5496L, "@@PROCID" => 0L,
         "@@MICROSOFTVERSION" => 251658240L, "@@DBTS" => null, "@@LOCK_TIMEOUT" => -1L, "@@TEXTSIZE" => 2147483647L,
         "ERROR_MESSAGE" => errMsg, "ERROR_NUMBER" => errMsg == null ? null : errNum, "ERROR_SEVERITY" => errMsg == null ? null : errSev, "ERROR_STATE" => errMsg == null ? null : errState,
         "ERROR_LINE" => errMsg == null ? null : 1L, "ERROR_PROCEDURE" => null, "XACT_STATE" => trancount > 0 ? 1L : 0L,
@@ -248,7 +235,6 @@ CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS objec
     {
         lastError = e.Number;
         w.Message(true, e.Number, e.State, e.Class, e.Message);
-        if (Server.Trace) Console.Error.WriteLine($"ERROR {e.Number}: {e.Message}");
     }
 
     static SqlError Map(SqliteException e)
@@ -332,11 +318,9 @@ CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS objec
             case "RECONFIGURE": Server.Exec("UPDATE configurations SET value_in_use = value"); return;
             case "BACKUP": Backup(t); return;
             case "RESTORE": Restore(t); return;
-            case "OPEN": case "FETCH": case "CLOSE": case "DEALLOCATE": Cursor(t); return;
             case "WAITFOR":
                 for (var until = DateTime.Now + TimeSpan.Parse(Val.ToStr(Eval(t.Skip(2).ToList()))); DateTime.Now < until; Thread.Sleep(20)) CheckAttention();
                 return;
-            case "DBCC": Info(2528, "DBCC execution completed. If DBCC printed error messages, contact your system administrator."); return;
             case "ELSE": case "END": throw new SqlError(156, $"Incorrect syntax near the keyword '{s.Kind.ToLowerInvariant()}'.", 15);
         }
         throw new SqlError(102, $"Incorrect syntax near '{t[0].T}'.", 15);
@@ -450,7 +434,6 @@ CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS objec
     /// <summary>Runs SQL; a result set goes to the client.</summary>
     long Query(string sql, Dictionary<string, object> ps, bool send)
     {
-        if (Server.Trace) Console.Error.WriteLine("  SQL: " + sql);
         using var cmd = Conn.CreateCommand(); cmd.CommandText = sql; Bind(cmd, ps);
         var kw = sql.TrimStart().Split(' ', 2)[0].ToUpperInvariant();
         curCmd = kw switch { "INSERT" => 0xC3, "UPDATE" => 0xC5, "DELETE" => 0xC4, _ => 0xC1 };
@@ -588,28 +571,6 @@ CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS objec
     }
 
     List<object[]> capture;
-    readonly Dictionary<string, (List<Tok> query, List<object[]> rows, int pos)> cursors = new(StringComparer.OrdinalIgnoreCase);
-    long fetchStatus = -1;
-
-    void Cursor(List<Tok> t)
-    {
-        string verb = t[0].U; int i = 1;
-        if (verb == "FETCH") { while (i < t.Count && !t[i].Is("FROM") && t[i].K == TK.Ident && t[i + 1].IsName) i++; if (t[i].Is("FROM")) i++; }
-        if (i < t.Count && t[i].Is("GLOBAL")) i++;
-        string name = t[i].T;
-        if (!cursors.TryGetValue(name, out var c)) throw new SqlError(16916, $"A cursor with the name '{name}' does not exist.");
-        switch (verb)
-        {
-            case "OPEN": var sql = Tr(c.query, out var ps); cursors[name] = (c.query, Raw1(sql, ps), 0); return;
-            case "CLOSE": cursors[name] = (c.query, null, 0); return;
-            case "DEALLOCATE": cursors.Remove(name); return;
-        }
-        if (c.rows == null) throw new SqlError(16917, "Cursor is not open.");
-        var into = t.Skip(i + 2).Where(x => x.K == TK.Var).Select(x => x.T).ToList();
-        if (c.pos >= c.rows.Count) { fetchStatus = -1; return; }
-        var row = c.rows[c.pos]; cursors[name] = (c.query, c.rows, c.pos + 1); fetchStatus = 0;
-        for (int k = 0; k < into.Count && k < row.Length; k++) SetVar(into[k], row[k]);
-    }
 
     // ---------------- variables
     void Declare(List<Tok> t)
@@ -625,13 +586,6 @@ CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS objec
                 Raw($"DROP TABLE IF EXISTS temp.{Translator.Quote(name.ToLowerInvariant())}");
                 Raw($"CREATE TEMP TABLE {Translator.Quote(name.ToLowerInvariant())} {CreateTableBody(t.Skip(i + 1).ToList(), name)}");
                 tableVars.Add(name);
-                return;
-            }
-            if (i < t.Count && t[i].Is("CURSOR"))
-            {
-                int f = t.FindIndex(i, x => x.Is("FOR"));
-                int upd = TopLevel(t, f + 1, x => x.Is("FOR"));
-                cursors[name] = (t.Skip(f + 1).Take((upd < 0 ? t.Count : upd) - f - 1).ToList(), null, 0);
                 return;
             }
             int st = i; i++;

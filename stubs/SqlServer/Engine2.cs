@@ -97,7 +97,6 @@ partial class Engine
     static ProcDef ParseModule(string text)
     {
         var t = Lexer.Lex(text); int i = 1;
-        if (t[i].Is("OR")) i += 2;
         var def = new ProcDef { IsFunction = t[i].Is("FUNCTION") }; i++;
         def.Name = Name(t, i); i = NameEnd(t, i);
         if (i < t.Count && t[i].IsOp(";")) i += 2;
@@ -193,18 +192,6 @@ partial class Engine
                     SendRows(new[] { "name", "minimum", "maximum", "config_value", "run_value" }, new[] { "nvarchar", "int", "int", "int", "int" }, rows.Select(r => r.Take(5).ToArray()).ToList());
                     return 0;
                 }
-            case "sp_databases":
-                SendRows(new[] { "DATABASE_NAME", "DATABASE_SIZE", "REMARKS" }, new[] { "nvarchar", "int", "varchar" },
-                    Server.Query("SELECT name, 8192, NULL FROM databases ORDER BY name"));
-                return 0;
-            case "sp_helpdb":
-                SendRows(new[] { "name", "db_size", "owner", "dbid", "created", "status", "compatibility_level" }, new[] { "nvarchar", "nvarchar", "nvarchar", "smallint", "nvarchar", "nvarchar", "tinyint" },
-                    Server.Query("SELECT name, '8.00 MB', 'sa', database_id, create_date, 'Status=' || CASE state WHEN 0 THEN 'ONLINE' ELSE 'OFFLINE' END, 150 FROM databases WHERE $n IS NULL OR name = $n", ("$n", Arg(0))));
-                return 0;
-            case "sp_helpfile":
-                SendRows(new[] { "name", "fileid", "filename", "filegroup", "size", "maxsize", "growth", "usage" }, new[] { "nvarchar", "smallint", "nvarchar", "nvarchar", "nvarchar", "nvarchar", "nvarchar", "varchar" },
-                    Server.Query("SELECT name, file_id, physical_name, CASE type WHEN 0 THEN 'PRIMARY' END, '8192 KB', 'Unlimited', '1024 KB', CASE type WHEN 0 THEN 'data only' ELSE 'log only' END FROM files WHERE database_id = $i", ("$i", DbId)));
-                return 0;
             case "sp_procedure_params_rowset": case "sp_sproc_columns": case "sp_procedure_params_100_managed": case "sp_procedure_params_managed":
                 ProcParams(Val.ToStr(Arg(0)), n == "sp_sproc_columns"); return 0;
             case "sp_tablecollations_100": case "sp_tablecollations_90": case "sp_tablecollations":
@@ -216,29 +203,8 @@ partial class Engine
                         cols.Select(c => new object[] { c[0], c[1], Types.IsChar((string)c[2]) ? TypeInfo.Collation : null, Types.IsChar((string)c[2]) ? "SQL_Latin1_General_CP1_CI_AS" : null }).ToList());
                     return 0;
                 }
-            case "sp_rename":
-                {
-                    string from = Val.ToStr(Arg(0)).Replace("[", "").Replace("]", ""), to = Val.ToStr(Arg(1));
-                    var parts = from.Split('.');
-                    if (parts.Length >= 2 && Val.ToStr(Arg(2))?.ToUpperInvariant() == "COLUMN") Raw($"ALTER TABLE {Translator.Quote(parts[^2])} RENAME COLUMN {Translator.Quote(parts[^1])} TO {Translator.Quote(to)}");
-                    else { Raw($"ALTER TABLE {Translator.Quote(parts[^1])} RENAME TO {Translator.Quote(to)}"); Raw($"UPDATE __objects SET name = {Translator.Literal(to)} WHERE name = {Translator.Literal(parts[^1])}"); }
-                    Info(15477, "Caution: Changing any part of an object name could break scripts and stored procedures.");
-                    return 0;
-                }
-            case "sp_detach_db": Detach(Val.ToStr(Arg(0, "@dbname"))); return 0;
-            case "sp_attach_db":
-                {
-                    string db = Val.ToStr(Arg(0, "@dbname")), f1 = Server.MapPath(Val.ToStr(Arg(1, "@filename1"))), f2 = Arg(2, "@filename2") is { } f ? Server.MapPath(Val.ToStr(f)) : Path.ChangeExtension(f1, null) + "_log.ldf";
-                    Attach(db, f1, f2, db, db + "_log"); return 0;
-                }
-            case "sp_who": case "sp_who2":
-                SendRows(new[] { "spid", "status", "loginame", "dbname", "cmd" }, new[] { "smallint", "nchar", "nchar", "nvarchar", "nchar" }, new() { new object[] { 51L, "runnable", LoginName, Db, "SELECT" } });
-                return 0;
-            case "sp_reset_connection": case "sp_addlogin": case "sp_droplogin": case "sp_adduser": case "sp_dropuser": case "sp_grantdbaccess": case "sp_revokedbaccess": case "sp_addrolemember":
-            case "sp_droprolemember": case "sp_changedbowner": case "sp_defaultdb": case "sp_dboption": case "sp_addextendedproperty": case "sp_dropextendedproperty":
-            case "sp_updateextendedproperty": case "sp_addsrvrolemember": case "sp_password": case "sp_change_users_login": case "sp_recompile": case "sp_updatestats": case "sp_refreshview":
-            case "sp_oacreate": case "sp_oamethod": case "sp_oadestroy": case "sp_oasetproperty": case "sp_oagetproperty": case "sp_settriggerorder": case "sp_unprepare":
-                return 0;
+            case "sp_reset_connection": Reset(); return 0;
+            case "sp_unprepare": return 0;
         }
         return null;
     }
@@ -285,7 +251,7 @@ partial class Engine
         if (name == null) return null;
         var parts = name.Split('.'); var n = parts[^1].Trim('[', ']');
         if (n.StartsWith('#')) return Raw1($"SELECT count(*) FROM sqlite_temp_master WHERE name = {Translator.Literal(n)}")[0][0] is long c && c > 0 ? (object)(long)(Math.Abs(n.GetHashCode()) % 1000000 + 2000000) : null;
-        var r = Raw1("SELECT object_id + 1000 FROM __objects WHERE name = @n AND type IN ('U','V','P','FN','TR','IF')", new() { ["@n"] = n });
+        var r = Raw1("SELECT object_id + 1000 FROM __objects WHERE name = @n AND type IN ('U','V','P','FN','TR')", new() { ["@n"] = n });
         return r.Count > 0 ? r[0][0] : null;
     }
 

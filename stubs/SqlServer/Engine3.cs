@@ -12,7 +12,6 @@ partial class Engine
     void Ddl(Stmt s)
     {
         var t = s.Toks; string verb = t[0].U; int i = 1; if (t.Count < 3) throw new SqlError(102, $"Incorrect syntax near '{t[^1].T}'.", 15); string text = s.Text ?? Source(t);
-        if (t[i].Is("OR") && t[i + 1].Is("ALTER")) { verb = "ALTER"; i += 2; }
         string what = t[i].U;
         if (verb != "DROP" && what is "UNIQUE" or "CLUSTERED" or "NONCLUSTERED") { int k = i; while (!t[k].Is("INDEX")) k++; CreateIndex(t, i, k, text); return; }
         switch (what)
@@ -25,7 +24,8 @@ partial class Engine
             case "DATABASE":
                 if (verb == "CREATE") CreateDatabase(t); else if (verb == "DROP") DropDatabase(t); else AlterDatabase(t);
                 return;
-            default: return; // LOGIN, USER, ROLE, SCHEMA, TYPE, STATISTICS, SYNONYM, AUTHORIZATION ...: accepted
+            case "LOGIN": case "USER" when verb != "CREATE": Principal(t, verb, what); return;
+            default: throw new SqlError(50000, $"SQL Server stand-in: {verb} {what} is not supported.");
         }
     }
 
@@ -203,7 +203,7 @@ partial class Engine
                 Raw($"DROP TABLE temp.{Translator.Quote(name)}"); continue;
             }
             string type = kind switch { "table" => "U", "view" => "V", "procedure" => "P", "function" => "FN", _ => "TR" };
-            var exists = Raw1("SELECT count(*) FROM __objects WHERE name = @n AND (type = @t OR (@t = 'FN' AND type = 'IF'))", new() { ["@n"] = name, ["@t"] = type })[0][0] is long n && n > 0;
+            var exists = Raw1("SELECT count(*) FROM __objects WHERE name = @n AND type = @t", new() { ["@n"] = name, ["@t"] = type })[0][0] is long n && n > 0;
             if (!exists) { if (ifExists) continue; throw new SqlError(3701, $"Cannot drop the {kind} '{name}', because it does not exist or you do not have permission.", 11, 5); }
             if (type == "U") Raw($"DROP TABLE IF EXISTS {Translator.Quote(name)}");
             if (type == "V") Raw($"DROP VIEW IF EXISTS {Translator.Quote(name)}");
@@ -213,15 +213,14 @@ partial class Engine
 
     void CreateModule(List<Tok> t, string text, bool alter, string what)
     {
-        int i = 1; if (t[i].Is("OR")) i += 2; i++;
+        int i = 2;
         string name = Name(t, i);
         string type = what switch { "VIEW" => "V", "FUNCTION" => "FN", "TRIGGER" => "TR", _ => "P" };
-        if (type == "FN" && Regex.IsMatch(text, @"\bRETURNS\s+TABLE\b", RegexOptions.IgnoreCase)) type = "IF";
         bool exists = Raw1("SELECT count(*) FROM __objects WHERE name = @n", new() { ["@n"] = name })[0][0] is long n && n > 0;
         if (exists && !alter) throw new SqlError(2714, $"There is already an object named '{name}' in the database.");
-        if (!exists && alter && !t[1].Is("OR")) throw new SqlError(208, $"Invalid object name '{name}'.");
+        if (!exists && alter) throw new SqlError(208, $"Invalid object name '{name}'.");
         // store it as a CREATE statement
-        var stored = Regex.Replace(text, @"^\s*(CREATE\s+OR\s+ALTER|ALTER)\b", "CREATE", RegexOptions.IgnoreCase);
+        var stored = Regex.Replace(text, @"^\s*ALTER\b", "CREATE", RegexOptions.IgnoreCase);
         if (type == "V")
         {
             while (i < t.Count && !t[i].Is("AS")) i++;
@@ -236,9 +235,41 @@ partial class Engine
             var def = ParseModule(stored);
             lock (procCache) procCache[stored] = def;
         }
-        if (exists) Raw1("DELETE FROM __objects WHERE name = @n AND type IN (@t, 'FN', 'IF')", new() { ["@n"] = name, ["@t"] = type });
+        if (exists) Raw1("DELETE FROM __objects WHERE name = @n AND type = @t", new() { ["@n"] = name, ["@t"] = type });
         Record(name, type, stored.TrimEnd(), null);
         if (type == "FN") RegisterUdf(name);
+    }
+
+    // ---------------- logins and their database users: master's table logins (name, password, dbuser; no dbuser: none)
+    void Principal(List<Tok> t, string verb, string what)
+    {
+        string name = t[2].T, v = verb.ToLowerInvariant(), gone = $"Cannot {v} the {what.ToLowerInvariant()} '{name}', because it does not exist or you do not have permission.";
+        var opts = new Dictionary<string, Tok>(StringComparer.OrdinalIgnoreCase);
+        for (int i = 4; i + 2 < t.Count; i += 4) opts[t[i].T] = t[i + 2]; // WITH a = x , b = y
+        string pw = !opts.TryGetValue("PASSWORD", out var p) ? null : p.K == TK.Str ? p.T : Val.ToStr(Eval(new() { p }));
+        if (what == "USER")
+        {
+            if (name.Equals("dbo", StringComparison.OrdinalIgnoreCase)) throw new SqlError(15150, $"Cannot {v} the user 'dbo'.");
+            if (verb == "ALTER" && !opts.ContainsKey("NAME")) throw new SqlError(50000, "SQL Server stand-in: this ALTER USER is not supported.");
+            if (Server.Exec("UPDATE logins SET dbuser = $v WHERE dbuser = $u COLLATE NOCASE", ("$v", verb == "ALTER" ? opts["NAME"].T : null), ("$u", name)) == 0) throw new SqlError(15151, gone);
+            return;
+        }
+        bool exists = Server.Query("SELECT 1 FROM logins WHERE name = $n", ("$n", name)).Count > 0;
+        if (verb == "CREATE")
+        {
+            if (exists) throw new SqlError(15025, $"The server principal '{name}' already exists.");
+            Server.Exec("INSERT INTO logins VALUES ($n, $p, NULL)", ("$n", name), ("$p", pw)); // no database user yet: USER_NAME() is guest
+            return;
+        }
+        if (!exists) throw new SqlError(15151, gone);
+        if (verb == "DROP")
+        {
+            lock (Server.Sessions) if (Server.Sessions.Any(e => e.LoginName.Equals(name, StringComparison.OrdinalIgnoreCase))) throw new SqlError(15434, $"Could not drop login '{name}' as the user is currently logged in.");
+            Server.Exec("DELETE FROM logins WHERE name = $n", ("$n", name));
+            return;
+        }
+        if (opts.Keys.Any(k => k.ToUpperInvariant() is not ("PASSWORD" or "CHECK_POLICY" or "CHECK_EXPIRATION"))) throw new SqlError(50000, "SQL Server stand-in: this ALTER LOGIN is not supported.");
+        if (pw != null) Server.Exec("UPDATE logins SET password = $p WHERE name = $n", ("$p", pw), ("$n", name));
     }
 
     // ---------------- databases
@@ -260,28 +291,9 @@ partial class Engine
             if (t[i].Is("FILENAME") && t[i + 1].IsOp("=")) { var v = Server.MapPath(Opt(t, ref i)); if (inLog) log = v; else data = v; }
         }
         data ??= Path.Combine(Server.DataDir, name + ".mdf"); log ??= Path.Combine(Server.DataDir, name + "_log.ldf");
-        if (t.Any(x => x.Is("FOR")) && t.Any(x => x.Is("ATTACH"))) { Attach(name, data, log, dataName, logName); return; }
         if (File.Exists(data)) throw new SqlError(1802, $"CREATE DATABASE failed. The file '{data}' already exists.");
         MakeDbFile(data, log);
         Server.NewDatabase(name, data, log, dataName, logName);
-    }
-
-    void Attach(string name, string data, string log, string dataName, string logName)
-    {
-        if (Server.FindDb(name) != null) throw new SqlError(1801, $"Database '{name}' already exists. Choose a different database name.");
-        if (!File.Exists(data)) throw new SqlError(5120, $"Unable to open the physical file \"{data}\". Operating system error 2: \"2(The system cannot find the file specified.)\".");
-        if (!File.Exists(log)) Server.WriteLogPlaceholder(log);
-        Server.NewDatabase(name, data, log, dataName, logName);
-    }
-
-    /// <summary>sp_detach_db / sp_attach_db.</summary>
-    void Detach(string name)
-    {
-        var d = Server.FindDb(name) ?? throw new SqlError(15010, $"The database '{name}' does not exist. Supply a valid database name. To see available databases, use sys.databases.", 16);
-        if (d.Id <= 4) throw new SqlError(3708, $"Cannot detach the database '{d.Name}' because it is a system database.");
-        if (d.Id == DbId || Server.InUse(d.Id, this) > 0) throw new SqlError(3703, $"Cannot detach the database '{d.Name}' because it is currently in use.", 16, 2);
-        Server.Exec("DELETE FROM databases WHERE database_id = $i", ("$i", d.Id));
-        Server.Exec("DELETE FROM files WHERE database_id = $i", ("$i", d.Id));
     }
 
     static void MakeDbFile(string data, string log)
@@ -350,7 +362,7 @@ partial class Engine
             }
             return;
         }
-        if (t[3].Is("MODIFY") && t[4].Is("NAME")) { Server.Exec("UPDATE databases SET name = $n WHERE database_id = $i", ("$n", t[6].T), ("$i", d.Id)); Info(5021, $"The database name '{t[6].T}' has been set."); }
+        throw new SqlError(50000, "SQL Server stand-in: this ALTER DATABASE is not supported.");
     }
 
     // ---------------- BACKUP / RESTORE
@@ -479,21 +491,6 @@ partial class Engine
         if (fileNo != 1) { w.Message(true, 4038, 1, 16, $"Cannot find file ID {fileNo} on device '{path}'."); throw new SqlError(3013, $"{verb} is terminating abnormally."); }
         string src = srcName == "" ? (o.Db ?? "database") : srcName;
         if (files.Count == 0) files = new() { (src, "ROWS"), (src + "_log", "LOG") };
-        if (o.Kind == "FILELISTONLY")
-        {
-            SendRows(new[] { "LogicalName", "PhysicalName", "Type", "FileGroupName", "Size", "MaxSize", "FileId", "BackupSizeInBytes" },
-                new[] { "nvarchar", "nvarchar", "char", "nvarchar", "decimal", "decimal", "bigint", "decimal" },
-                files.Select((f, i) => new object[] { f.logical, Path.Combine(Server.DataDir, f.type == "ROWS" ? src + ".mdf" : src + "_log.ldf"), f.type == "ROWS" ? "D" : "L", f.type == "ROWS" ? "PRIMARY" : null, 8388608L, 35184372080640L, (long)i + 1, (long)script.Length }).ToList());
-            return;
-        }
-        if (o.Kind == "HEADERONLY")
-        {
-            SendRows(new[] { "BackupName", "BackupDescription", "BackupType", "Position", "DatabaseName", "ServerName", "BackupStartDate", "BackupFinishDate", "BackupSize", "RecoveryModel" },
-                new[] { "nvarchar", "nvarchar", "smallint", "smallint", "nvarchar", "nvarchar", "datetime", "datetime", "decimal", "nvarchar" },
-                new() { new object[] { src + "-Full Database Backup", null, 1L, 1L, src, Server.Name, Val.Date(File.GetLastWriteTime(path)), Val.Date(File.GetLastWriteTime(path)), (long)script.Length, "SIMPLE" } });
-            return;
-        }
-        if (o.Kind is "VERIFYONLY" or "LABELONLY") { Info(3262, "The backup set on file 1 is valid."); return; }
         if (o.Kind != "DATABASE") throw new SqlError(3032, $"This RESTORE statement is not supported by the SQL Server stand-in.");
         string target = o.Db;
         foreach (var mv in o.Moves)

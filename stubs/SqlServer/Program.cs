@@ -1,5 +1,5 @@
 // A stand-in for SQL Server for this project's tests and runs: start-up, settings, the master catalog and path mapping.
-// Start: dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll [--port 1433] [--data DIR] [--trace]
+// Start: dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll [--port 1433] [--data DIR]
 using System.Globalization;
 using System.Net;
 using System.Net.Sockets;
@@ -15,7 +15,6 @@ static class Server
     public const string Name = "STANDIN";
     public static string DataDir;
     public static List<Login> Logins = new();
-    public static bool Trace;
     public static int CatalogVersion;
     static SqliteConnection master;
     public static readonly object Lock = new();
@@ -38,7 +37,6 @@ static class Server
         {
             if (args[i] == "--port") port = int.Parse(args[++i]);
             else if (args[i] == "--data") DataDir = Path.GetFullPath(args[++i]);
-            else if (args[i] == "--trace") Trace = true;
         }
         Directory.CreateDirectory(DataDir);
         var settings = Path.Combine(AppContext.BaseDirectory, "settings.json");
@@ -78,8 +76,11 @@ CREATE VIEW sys_sysaltfiles AS SELECT file_id AS fileid, database_id AS dbid, na
 CREATE VIEW sys_configurations AS SELECT * FROM configurations;
 CREATE VIEW sys_sql_logins AS SELECT name, rowid AS principal_id, 'S' AS type, 'SQL_LOGIN' AS type_desc, 0 AS is_disabled FROM logins;
 CREATE VIEW sys_server_principals AS SELECT * FROM sys_sql_logins;");
-        Exec("DELETE FROM logins");
-        foreach (var l in Logins) Exec("INSERT INTO logins VALUES ($n, $p, $u)", ("$n", l.Name), ("$p", l.Password), ("$u", l.User ?? "dbo"));
+        foreach (var l in Logins)
+        {
+            Exec("DELETE FROM logins WHERE name = $n", ("$n", l.Name));
+            Exec("INSERT INTO logins VALUES ($n, $p, $u)", ("$n", l.Name), ("$p", l.Password), ("$u", l.User ?? "dbo"));
+        }
         if (fresh)
         {
             foreach (var (id, n) in new[] { (1, "master"), (2, "tempdb"), (3, "model"), (4, "msdb") })
@@ -123,6 +124,14 @@ CREATE VIEW sys_server_principals AS SELECT * FROM sys_sql_logins;");
             while (r.Read()) { var row = new object[r.FieldCount]; r.GetValues(row); rows.Add(row.Select(x => x is DBNull ? null : x).ToArray()); }
             return rows;
         }
+    }
+
+    /// <summary>A login of the catalog (settings.json's, or made by CREATE LOGIN) with this password; its database user (null: none).</summary>
+    public static Login FindLogin(string name, string password)
+    {
+        var r = Query("SELECT name, password, dbuser FROM logins WHERE name = $n AND password = $p", ("$n", name), ("$p", password));
+        if (r.Count == 0) return null;
+        return new Login { Name = (string)r[0][0], Password = (string)r[0][1], User = (string)r[0][2], DefaultDatabase = Logins.FirstOrDefault(l => l.Name.Equals(name, StringComparison.OrdinalIgnoreCase))?.DefaultDatabase };
     }
 
     /// <summary>A database of the catalog: id, name, state, data file and log file (Unix paths).</summary>

@@ -110,22 +110,9 @@ class Parser
     static readonly HashSet<string> Starts = new(StringComparer.OrdinalIgnoreCase) {
         "SELECT","INSERT","UPDATE","DELETE","DECLARE","SET","IF","ELSE","WHILE","BEGIN","END","RETURN","EXEC","EXECUTE","PRINT",
         "RAISERROR","CREATE","DROP","ALTER","USE","GRANT","DENY","REVOKE","TRUNCATE","BACKUP","RESTORE","RECONFIGURE","BREAK",
-        "CONTINUE","COMMIT","ROLLBACK","DBCC","WITH","WAITFOR" };
+        "CONTINUE","COMMIT","ROLLBACK","WITH","WAITFOR" };
 
     Tok Peek(int k = 0) => p + k < t.Count ? t[p + k] : null;
-
-    static readonly HashSet<string> NotCursorName = new(StringComparer.OrdinalIgnoreCase) { "FROM", "AS", "WHERE", "AND", "OR", "ORDER", "GROUP", "INTO", "ON", "JOIN", "UNION", "THEN", "ELSE", "END", "WHEN", "IS", "IN", "LIKE", "BETWEEN", "HAVING" };
-
-    /// <summary>OPEN/FETCH/CLOSE/DEALLOCATE of a cursor (and not a column of that name).</summary>
-    bool CursorStart(int at)
-    {
-        var a = at < t.Count ? t[at] : null; var n = at + 1 < t.Count ? t[at + 1] : null;
-        if (a == null || n == null || a.K != TK.Ident) return false;
-        var prev = at > 0 ? t[at - 1] : null;
-        if (prev != null && (prev.IsOp(",") || prev.IsOp(".") || prev.Is("SELECT") || prev.Is("AS") || prev.Is("BY") || prev.IsOp("="))) return false;
-        if (a.Is("FETCH")) return n.U is "NEXT" or "PRIOR" or "FIRST" or "LAST" or "ABSOLUTE" or "RELATIVE" or "FROM";
-        return (a.Is("OPEN") || a.Is("CLOSE") || a.Is("DEALLOCATE")) && n.IsName && !NotCursorName.Contains(n.T) && !(at + 2 < t.Count && (t[at + 2].IsOp("(") || t[at + 2].IsOp(".")));
-    }
 
     public List<Stmt> ParseAll()
     {
@@ -166,12 +153,6 @@ class Parser
             var s = new Stmt { Kind = u, Line = line, Toks = t.GetRange(p, t.Count - p), Text = src[a.Pos..] };
             p = t.Count; return s;
         }
-        if (CursorStart(p))
-        {
-            var cs = new Stmt { Kind = u, Line = line }; cs.Toks.Add(t[p++]);
-            while (p < t.Count && !(t[p].K == TK.Ident && (Starts.Contains(t[p].T) || CursorStart(p))) && !t[p].IsOp(";")) cs.Toks.Add(t[p++]);
-            return cs;
-        }
         if (u == "ELSE" || u == "END") { p++; throw new SqlError(156, $"Incorrect syntax near the keyword '{u.ToLowerInvariant()}'.", 15); }
         var st = new Stmt { Kind = u != null && Starts.Contains(u) ? (u == "EXECUTE" ? "EXEC" : u) : "EXEC", Line = line };
         if (!(u != null && Starts.Contains(u))) { st.Toks.Add(new Tok { K = TK.Ident, T = "EXEC" }); }
@@ -181,11 +162,7 @@ class Parser
         return st;
     }
 
-    bool IsModule()
-    {
-        int k = 1; if (Peek(k)?.Is("OR") == true) k += 2;
-        return Peek(k)?.U is "PROC" or "PROCEDURE" or "FUNCTION" or "TRIGGER" or "VIEW";
-    }
+    bool IsModule() => Peek(1)?.U is "PROC" or "PROCEDURE" or "FUNCTION" or "TRIGGER" or "VIEW";
 
     List<Stmt> Block()
     {
@@ -207,13 +184,11 @@ class Parser
             else if (depth == 0 && a.IsOp(";")) { if (kind != "IF" && kind != "WHILE") p++; break; }
             else if (a.Is("CASE")) cases++;
             else if (a.Is("END") && cases > 0) { cases--; r.Add(a); p++; continue; }
-            if (depth == 0 && cases == 0 && (r.Count > 0 || !first) && CursorStart(p)) break;
             if (depth == 0 && cases == 0 && a.K == TK.Ident && Starts.Contains(a.T) && (r.Count > 0 || !first))
             {
                 string u = a.U, prev = r.Count > 0 ? r[^1].U : null;
                 bool keep = false;
                 if (prev is "ON" or "FOR" or "AFTER" or "OF" or "INSTEAD" && kind is "CREATE" or "ALTER" or "DECLARE" && u is "DELETE" or "UPDATE" or "INSERT" or "SELECT") keep = true;
-                if (prev == "OR" && u == "ALTER") keep = true;
                 if (kind is "GRANT" or "DENY" or "REVOKE" && u is "SELECT" or "INSERT" or "UPDATE" or "DELETE" or "EXEC" or "EXECUTE" or "ALTER" or "CREATE") keep = true;
                 if (u == "SELECT" && (prev is "UNION" or "ALL" or "EXCEPT" or "INTERSECT" || kind is "CREATE" or "WITH" || (kind == "INSERT" && !seen))) { keep = true; seen = true; }
                 if (u is "EXEC" or "EXECUTE" && kind == "INSERT" && !seen) { keep = true; seen = true; }

@@ -365,7 +365,7 @@ class TdsSession
         var pw = new byte[plen * 2];
         for (int i = 0; i < pw.Length; i++) { int b = d[poff + i] ^ 0xA5; pw[i] = (byte)((b << 4 | b >> 4) & 0xFF); }
         string password = Encoding.Unicode.GetString(pw);
-        var login = Server.Logins.FirstOrDefault(l => string.Equals(l.Name, user, StringComparison.OrdinalIgnoreCase) && l.Password == password);
+        var login = Server.FindLogin(user, password);
         if (login == null)
         {
             w.Message(true, 18456, 1, 14, $"Login failed for user '{user}'.");
@@ -398,7 +398,6 @@ class TdsSession
     {
         int h = SkipHeaders(d);
         string sql = Encoding.Unicode.GetString(d, h, d.Length - h);
-        if (Server.Trace) Console.Error.WriteLine("BATCH: " + sql);
         engine.ExecuteBatch(sql);
         w.Flush(true);
     }
@@ -420,7 +419,6 @@ class TdsSession
                 p.Type = TypeInfo.Read(r); p.Value = p.Type.ReadValue(r);
                 ps.Add(p);
             }
-            if (Server.Trace) Console.Error.WriteLine("RPC: " + name + " " + string.Join(", ", ps.Select(p => p.Name + "=" + p.Value)));
             engine.ExecuteRpc(name, ps);
         }
         w.Flush(true);

@@ -13,7 +13,6 @@ interface ITranslateContext
     bool IsMaster(string db);
     string DbPrefix(string db);
     bool IsTableVar(string name);
-    (List<string> pars, List<Tok> body)? InlineFunction(string name); // an inline table-valued function
 }
 
 class Node
@@ -60,30 +59,10 @@ class Translator
     // ---- names, hints, variables, literals (flat pass)
     List<Tok> Names(List<Tok> s)
     {
-        var r = new List<Tok>(); s = new List<Tok>(s);
+        var r = new List<Tok>();
         for (int i = 0; i < s.Count; i++)
         {
             var a = s[i];
-            if (a.IsName && i + 1 < s.Count && s[i + 1].IsOp("(") && i > 0 && (s[i - 1].Is("FROM") || s[i - 1].Is("JOIN") || s[i - 1].IsOp(",")) && ctx.InlineFunction(a.T) is var (pars, body))
-            {
-                // name(args) in FROM → (the function's SELECT with its parameters replaced by the arguments)
-                int close = SkipGroup(s, i + 1); var args = new List<List<Tok>> { new() }; int d = 0;
-                for (int k = i + 2; k < close; k++)
-                {
-                    if (s[k].IsOp("(")) d++; else if (s[k].IsOp(")")) d--;
-                    if (d == 0 && s[k].IsOp(",")) { args.Add(new()); continue; }
-                    args[^1].Add(s[k]);
-                }
-                var exp = new List<Tok> { new Tok { K = TK.Op, T = "(" } };
-                foreach (var b in body)
-                {
-                    int pi = b.K == TK.Var ? pars.FindIndex(p => p.Equals(b.T, StringComparison.OrdinalIgnoreCase)) : -1;
-                    if (pi < 0) { exp.Add(b); continue; }
-                    exp.Add(new Tok { K = TK.Op, T = "(" }); exp.AddRange(pi < args.Count ? args[pi] : new List<Tok> { new Tok { K = TK.Ident, T = "NULL" } }); exp.Add(new Tok { K = TK.Op, T = ")" });
-                }
-                exp.Add(new Tok { K = TK.Op, T = ")" });
-                s.RemoveRange(i, close - i + 1); s.InsertRange(i, exp); i--; continue;
-            }
             if (a.Is("WITH") && i + 2 < s.Count && s[i + 1].IsOp("(") && s[i + 2].K == TK.Ident && Hints.Contains(s[i + 2].T)) { i = SkipGroup(s, i + 1); continue; }
             if (a.IsOp("(") && i + 2 < s.Count && s[i + 1].K == TK.Ident && Hints.Contains(s[i + 1].T) && s[i + 2].IsOp(")") && i > 0 && s[i - 1].IsName) { i += 2; continue; }
             if (a.K == TK.Var)
@@ -118,7 +97,7 @@ class Translator
                 if (parts.Count >= 2 && parts[^1] != null)
                 {
                     var last = parts[^1];
-                    if (j + 1 < s.Count && s[j + 1].IsOp("(") && ctx.InlineFunction(last.T) != null) { s.RemoveRange(i, j - i); i--; continue; } string schema = parts[^2]?.T;
+                    string schema = parts[^2]?.T;
                     string db = parts.Count >= 3 ? parts[^3]?.T : null;
                     if (schema != null && schema.Equals("sys", StringComparison.OrdinalIgnoreCase))
                     {

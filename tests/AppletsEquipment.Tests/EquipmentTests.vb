@@ -66,4 +66,35 @@ Public Class EquipmentTests
         Assert.NotEqual(String.Empty, dialog.PBXListConfiguration)
     End Sub
 
+    ''' <summary>
+    ''' The prefixes page reads its connection string from the host's option "Prefixes*" (its own key pattern). Its
+    ''' refresh (toolbar key PREFIX_REFRESH; Show stops at its hidden captions before its own) reads the providers over
+    ''' that connection, then stops at the hidden "no provider" text.
+    ''' </summary>
+    <Fact>
+    Public Sub PrefixEdit_RefreshReadsTheProviders()
+        EnsureDatabase(Server)
+        Dim name As String = "Provider " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim providerId As Integer
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            providerId = Insert(cn, "INSERT INTO Providers (Name) VALUES (@p0)", name)
+        End Using
+        ' The host's settings file, pointed at this server.
+        Dim settingsFile As String = Path.GetTempFileName()
+        File.WriteAllText(settingsFile, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppletHost.xml")).Replace("127.0.0.1,1433;", Server & ";"))
+        Dim host As AppletHost.HostForm = AppletHost.HostForm.Create(settingsFile)
+        File.Delete(settingsFile)
+        host.Show()
+        Try
+            Dim applet As Object = host.LoadApplet(GetType(tsAdmApplets.PrefixEdit))
+            Assert.Same(applet, Dismissing(host, Function() host.SelectKey("Prefixes_1")))
+            host.PressButton("PREFIX_REFRESH")
+            Dim providers = DirectCast(applet.GetType().GetField("CountryCodes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(applet), Dictionary(Of Integer, String))
+            Assert.Equal(name, providers(providerId))
+        Finally
+            host.Close()
+        End Try
+    End Sub
+
 End Class

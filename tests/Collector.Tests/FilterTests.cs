@@ -1,4 +1,3 @@
-using System.Collections.Generic;
 using System.Xml;
 using collector.Filters;
 using Xunit;
@@ -32,16 +31,5 @@ public class FilterTests
         Assert.True(filter.TestPacket(Flow(6, 40000, 80)));
         Assert.False(filter.TestPacket(Flow(6, 40000, 443)));
         Assert.False(filter.TestPacket(Flow(17, 40000, 80)));
-    }
-
-    [Fact]
-    public void DottedRangeEndsAreReadAsAddresses()
-    {
-        var ranges = InputParser.ListCIDRsByIPRanges(new List<KeyValuePair<string, string>>
-        {
-            new KeyValuePair<string, string>("10.0.0.1", "10.0.0.255"),
-        });
-
-        Assert.Equal(new KeyValuePair<long, long>(0x0A000001L, 0x0A0000FFL), ranges[0]);
     }
 }

@@ -31,7 +31,8 @@ Public Class MoveTests
 
     Private Function DatabaseFiles() As List(Of String)
         Dim files As New List(Of String)
-        Using cmd As New SqlCommand("SELECT physical_name FROM sys.master_files WHERE database_id = DB_ID('" & Database & "')", Connection)
+        Using cmd As New SqlCommand("SELECT physical_name FROM sys.master_files WHERE database_id = DB_ID(@name)", Connection)
+            cmd.Parameters.AddWithValue("@name", Database)
             Using rd = cmd.ExecuteReader()
                 While rd.Read()
                     files.Add(rd.GetString(0))
