@@ -1,2 +1,0 @@
-// Lets the collector tests reach the internal decoders.
-[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Collector.Tests")]
