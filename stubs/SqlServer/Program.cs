@@ -70,9 +70,8 @@ CREATE VIEW sys_databases AS SELECT name, database_id, NULL AS source_database_i
 CREATE VIEW sys_sysdatabases AS SELECT name, database_id AS dbid, X'01' AS sid, 0 AS mode, CASE state WHEN 0 THEN 0 ELSE 512 END AS status, create_date AS crdate,
   (SELECT physical_name FROM files f WHERE f.database_id = d.database_id AND f.file_id = 1) AS filename, 150 AS cmptlevel FROM databases d;
 CREATE VIEW sys_master_files AS SELECT f.database_id, f.file_id, f.type, CASE f.type WHEN 0 THEN 'ROWS' ELSE 'LOG' END AS type_desc, CASE f.type WHEN 0 THEN 1 ELSE 0 END AS data_space_id,
-  f.name, f.physical_name, d.state, CASE d.state WHEN 0 THEN 'ONLINE' WHEN 1 THEN 'RESTORING' ELSE 'OFFLINE' END AS state_desc, 1024 AS size, -1 AS max_size, 128 AS growth, 0 AS is_percent_growth
+  f.name, f.physical_name, d.state, CASE d.state WHEN 0 THEN 'ONLINE' WHEN 1 THEN 'RESTORING' ELSE 'OFFLINE' END AS state_desc
   FROM files f JOIN databases d ON d.database_id = f.database_id;
-CREATE VIEW sys_sysaltfiles AS SELECT file_id AS fileid, database_id AS dbid, name, physical_name AS filename, 1024 AS size FROM files;
 CREATE VIEW sys_configurations AS SELECT * FROM configurations;
 CREATE VIEW sys_sql_logins AS SELECT name, rowid AS principal_id, 'S' AS type, 'SQL_LOGIN' AS type_desc, 0 AS is_disabled FROM logins;
 CREATE VIEW sys_server_principals AS SELECT * FROM sys_sql_logins;");

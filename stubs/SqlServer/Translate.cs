@@ -29,7 +29,7 @@ class Translator
     public Translator(ITranslateContext c) { ctx = c; }
     public static readonly HashSet<string> Udf = new(StringComparer.OrdinalIgnoreCase);
 
-    static readonly HashSet<string> ServerViews = new(StringComparer.OrdinalIgnoreCase) { "databases", "master_files", "configurations", "sysdatabases", "server_principals", "sql_logins", "syslogins", "sysaltfiles" };
+    static readonly HashSet<string> ServerViews = new(StringComparer.OrdinalIgnoreCase) { "databases", "master_files", "configurations", "sysdatabases", "server_principals", "sql_logins", "syslogins" };
     static readonly HashSet<string> Hints = new(StringComparer.OrdinalIgnoreCase) { "NOLOCK", "READUNCOMMITTED", "ROWLOCK", "UPDLOCK", "HOLDLOCK", "TABLOCK", "TABLOCKX", "PAGLOCK", "NOWAIT", "READPAST", "XLOCK", "READCOMMITTED", "SERIALIZABLE", "REPEATABLEREAD", "INDEX", "FORCESEEK" };
     static readonly HashSet<string> Keywords = new(StringComparer.OrdinalIgnoreCase) {
         "SELECT","FROM","WHERE","AND","OR","NOT","AS","ON","JOIN","INNER","LEFT","RIGHT","OUTER","FULL","CROSS","GROUP","ORDER","BY","HAVING",
