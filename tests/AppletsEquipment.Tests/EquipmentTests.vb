@@ -80,11 +80,7 @@ Public Class EquipmentTests
             cn.Open()
             providerId = Insert(cn, "INSERT INTO Providers (Name) VALUES (@p0)", name)
         End Using
-        ' The host's settings file, pointed at this server.
-        Dim settingsFile As String = Path.GetTempFileName()
-        File.WriteAllText(settingsFile, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppletHost.xml")).Replace("127.0.0.1,1433;", Server & ";"))
-        Dim host As AppletHost.HostForm = AppletHost.HostForm.Create(settingsFile)
-        File.Delete(settingsFile)
+        Dim host As AppletHost.HostForm = HostOn(Server)
         host.Show()
         Try
             Dim applet As Object = host.LoadApplet(GetType(tsAdmApplets.PrefixEdit))

@@ -14,11 +14,7 @@ Public Class MaintenanceTests
 
     Public Sub New()
         EnsureDatabase(Server)
-        ' The host's settings file, pointed at this server.
-        Dim settingsFile As String = Path.GetTempFileName()
-        File.WriteAllText(settingsFile, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppletHost.xml")).Replace("127.0.0.1,1433;", Server & ";"))
-        Host = AppletHost.HostForm.Create(settingsFile)
-        File.Delete(settingsFile)
+        Host = HostOn(Server)
         Host.Show()
     End Sub
 
