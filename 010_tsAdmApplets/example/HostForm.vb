@@ -1,4 +1,4 @@
-' The example host of the admin applets (issue 18): the admin shell's part and no more. A window with the shell's
+' The example host of the admin applets: the admin shell's part and no more. A window with the shell's
 ' tree, its toolbar and a panel; it creates every applet of tsAdmApplets, calls Init with the settings (one settings
 ' file), shows in the panel the applet that can process the selected tree key, and routes toolbar clicks, tree
 ' clicks, the context menu and the search box to that applet. Applets that stop (hidden strings etc.) are listed.

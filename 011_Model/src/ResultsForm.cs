@@ -726,7 +726,7 @@ public sealed class ResultsForm : Form
 		}
 		// Set start
 		if (frmFind.optStartTop.Checked) {
-			startIndex = 1;
+			startIndex = 0;
 		} else if (frmFind.optStartCurrent.Checked) {
 			// The search starts from the active row and tests the rows after it in the chosen
 			// direction.

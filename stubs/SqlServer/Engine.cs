@@ -12,7 +12,7 @@ class Var { public string Type; public object Value; }
 class ProcDef
 {
     public string Name; public List<(string name, string type, bool output, bool hasDefault, object def)> Params = new();
-    public List<Stmt> Body; public bool IsFunction; public string Returns;
+    public List<Stmt> Body;
 }
 
 partial class Engine : ITranslateContext
@@ -86,25 +86,24 @@ partial class Engine : ITranslateContext
         Functions.Register(Conn, this);
         if (d.Id != 1) Raw($"ATTACH DATABASE {Translator.Literal(Server.MasterPath)} AS mastercat");
         PrepareCatalog(Conn, d.Id);
-        foreach (var f in Raw1("SELECT name, sql FROM __objects WHERE type = 'FN'").Select(r => r)) RegisterUdf((string)f[0]);
     }
 
     static void PrepareCatalog(SqliteConnection c, long id)
     {
         using var cmd = c.CreateCommand();
         cmd.CommandText = $@"CREATE TABLE IF NOT EXISTS __objects (object_id INTEGER PRIMARY KEY AUTOINCREMENT, name TEXT COLLATE NOCASE, type TEXT, parent TEXT COLLATE NOCASE, sql TEXT, create_date TEXT);
-CREATE TEMP VIEW IF NOT EXISTS sys_objects AS SELECT name, object_id + 1000 AS object_id, 1 AS schema_id, 0 AS parent_object_id, type, CASE type WHEN 'U' THEN 'USER_TABLE' WHEN 'V' THEN 'VIEW' WHEN 'P' THEN 'SQL_STORED_PROCEDURE' WHEN 'FN' THEN 'SQL_SCALAR_FUNCTION' ELSE type END AS type_desc, create_date, create_date AS modify_date, 0 AS is_ms_shipped FROM main.__objects WHERE type IN ('U','V','P','FN','TR');
+CREATE TEMP VIEW IF NOT EXISTS sys_objects AS SELECT name, object_id + 1000 AS object_id, 1 AS schema_id, 0 AS parent_object_id, type, CASE type WHEN 'U' THEN 'USER_TABLE' WHEN 'V' THEN 'VIEW' WHEN 'P' THEN 'SQL_STORED_PROCEDURE' ELSE type END AS type_desc, create_date, create_date AS modify_date, 0 AS is_ms_shipped FROM main.__objects WHERE type IN ('U','V','P');
 CREATE TEMP VIEW IF NOT EXISTS sysobjects AS SELECT name, object_id AS id, type AS xtype, 1 AS uid, type, create_date AS crdate FROM sys_objects;
 CREATE TEMP VIEW IF NOT EXISTS sys_tables AS SELECT * FROM sys_objects WHERE type = 'U';
 CREATE TEMP VIEW IF NOT EXISTS sys_views AS SELECT * FROM sys_objects WHERE type = 'V';
 CREATE TEMP VIEW IF NOT EXISTS sys_procedures AS SELECT * FROM sys_objects WHERE type = 'P';
-CREATE TEMP VIEW IF NOT EXISTS sys_sql_modules AS SELECT object_id + 1000 AS object_id, sql AS definition FROM main.__objects WHERE type IN ('V','P','FN','TR');
+CREATE TEMP VIEW IF NOT EXISTS sys_sql_modules AS SELECT object_id + 1000 AS object_id, sql AS definition FROM main.__objects WHERE type IN ('V','P');
 CREATE TEMP VIEW IF NOT EXISTS sys_schemas AS SELECT 'dbo' AS name, 1 AS schema_id;
 CREATE TEMP VIEW IF NOT EXISTS sys_database_principals AS SELECT dbuser AS name, rowid AS principal_id, 'S' AS type FROM {(id == 1 ? "main" : "mastercat")}.logins WHERE dbuser IS NOT NULL;
 CREATE TEMP VIEW IF NOT EXISTS sys_database_files AS SELECT file_id, type, type_desc, data_space_id, name, physical_name, state, state_desc FROM {(id == 1 ? "main" : "mastercat")}.sys_master_files WHERE database_id = {id};
 CREATE TEMP VIEW IF NOT EXISTS sys_sysfiles AS SELECT file_id AS fileid, name, physical_name AS filename FROM sys_database_files;
 CREATE TEMP VIEW IF NOT EXISTS information_schema_tables AS SELECT '' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name AS TABLE_NAME, CASE type WHEN 'V' THEN 'VIEW' ELSE 'BASE TABLE' END AS TABLE_TYPE FROM main.__objects WHERE type IN ('U','V');
-CREATE TEMP VIEW IF NOT EXISTS information_schema_routines AS SELECT '' AS SPECIFIC_CATALOG, 'dbo' AS SPECIFIC_SCHEMA, name AS SPECIFIC_NAME, name AS ROUTINE_NAME, 'dbo' AS ROUTINE_SCHEMA, CASE type WHEN 'P' THEN 'PROCEDURE' ELSE 'FUNCTION' END AS ROUTINE_TYPE, sql AS ROUTINE_DEFINITION FROM main.__objects WHERE type IN ('P','FN');
+CREATE TEMP VIEW IF NOT EXISTS information_schema_routines AS SELECT '' AS SPECIFIC_CATALOG, 'dbo' AS SPECIFIC_SCHEMA, name AS SPECIFIC_NAME, name AS ROUTINE_NAME, 'dbo' AS ROUTINE_SCHEMA, 'PROCEDURE' AS ROUTINE_TYPE, sql AS ROUTINE_DEFINITION FROM main.__objects WHERE type = 'P';
 CREATE TEMP VIEW IF NOT EXISTS information_schema_columns AS SELECT '' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, o.name AS TABLE_NAME, p.name AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, p.dflt_value AS COLUMN_DEFAULT, CASE p.""notnull"" WHEN 1 THEN 'NO' ELSE 'YES' END AS IS_NULLABLE, replace(lower(CASE WHEN instr(p.type, '(') > 0 THEN substr(p.type, 1, instr(p.type, '(') - 1) ELSE p.type END), 'integer', 'int') AS DATA_TYPE, CASE WHEN instr(p.type, '(') > 0 AND p.type LIKE '%char%' THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH FROM main.__objects o, pragma_table_info(o.name) p WHERE o.type IN ('U','V');
 CREATE TEMP VIEW IF NOT EXISTS sys_columns AS SELECT o.object_id + 1000 AS object_id, p.name, p.cid + 1 AS column_id, CASE p.""notnull"" WHEN 1 THEN 0 ELSE 1 END AS is_nullable, CASE WHEN p.pk = 1 AND p.type = 'INTEGER' THEN 1 ELSE 0 END AS is_identity FROM main.__objects o, pragma_table_info(o.name) p WHERE o.type IN ('U','V');";
         cmd.ExecuteNonQuery();

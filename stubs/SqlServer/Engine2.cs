@@ -84,7 +84,7 @@ partial class Engine
 
     ProcDef GetProc(string name)
     {
-        var r = Raw1($"SELECT sql FROM __objects WHERE type IN ('P','FN') AND name = {Translator.Literal(name)}");
+        var r = Raw1($"SELECT sql FROM __objects WHERE type = 'P' AND name = {Translator.Literal(name)}");
         if (r.Count == 0) return null;
         var text = (string)r[0][0];
         lock (procCache)
@@ -97,14 +97,13 @@ partial class Engine
     static ProcDef ParseModule(string text)
     {
         var t = Lexer.Lex(text); int i = 1;
-        var def = new ProcDef { IsFunction = t[i].Is("FUNCTION") }; i++;
+        var def = new ProcDef(); i++;
         def.Name = Name(t, i); i = NameEnd(t, i);
         if (i < t.Count && t[i].IsOp(";")) i += 2;
         bool paren = i < t.Count && t[i].IsOp("(");
         if (paren) i++;
         def.Params = ParseParamList(t, i, out i);
         if (paren && i < t.Count && t[i].IsOp(")")) i++;
-        if (def.IsFunction && t[i].Is("RETURNS")) { int st = ++i; i++; if (t[i].IsOp("(")) { while (!t[i].IsOp(")")) i++; i++; } def.Returns = string.Concat(t.Skip(st).Take(i - st).Select(x => x.T)); }
         while (i < t.Count && !t[i].Is("AS") && !t[i].Is("BEGIN")) i++;
         if (i < t.Count && t[i].Is("AS")) i++;
         def.Body = i < t.Count ? new Parser(text[t[i].Pos..]).ParseAll() : new();
@@ -134,20 +133,6 @@ partial class Engine
             if (i < t.Count && t[i].IsOp(",")) i++; else break;
         }
         end = i; return r;
-    }
-
-    void RegisterUdf(string name)
-    {
-        lock (Translator.Udf) Translator.Udf.Add(name);
-        Conn.CreateFunction("T_UDF_" + name.ToLowerInvariant(), (object[] a) =>
-        {
-            var def = GetProc(name);
-            var scope = new Dictionary<string, Var>(StringComparer.OrdinalIgnoreCase);
-            for (int k = 0; k < def.Params.Count; k++) scope[def.Params[k].name] = new Var { Type = def.Params[k].type, Value = Val.To(k < a.Length ? a[k] : def.Params[k].def, def.Params[k].type) };
-            scopes.Add(scope); procDepth++; var saved = returnValue; returnValue = null;
-            try { RunList(def.Body); return Val.To(returnValue, def.Returns) ?? DBNull.Value; }
-            finally { scopes.RemoveAt(scopes.Count - 1); procDepth--; returnValue = saved; }
-        }, false);
     }
 
     // ---------------- system procedures
@@ -251,7 +236,7 @@ partial class Engine
         if (name == null) return null;
         var parts = name.Split('.'); var n = parts[^1].Trim('[', ']');
         if (n.StartsWith('#')) return Raw1($"SELECT count(*) FROM sqlite_temp_master WHERE name = {Translator.Literal(n)}")[0][0] is long c && c > 0 ? (object)(long)(Math.Abs(n.GetHashCode()) % 1000000 + 2000000) : null;
-        var r = Raw1("SELECT object_id + 1000 FROM __objects WHERE name = @n AND type IN ('U','V','P','FN','TR')", new() { ["@n"] = n });
+        var r = Raw1("SELECT object_id + 1000 FROM __objects WHERE name = @n AND type IN ('U','V','P')", new() { ["@n"] = n });
         return r.Count > 0 ? r[0][0] : null;
     }
 
@@ -264,8 +249,8 @@ partial class Engine
         if (r.Count == 0) return null; var t = (string)r[0][0];
         return prop?.ToLowerInvariant() switch
         {
-            "isprocedure" => t == "P" ? 1L : 0L, "isusertable" => t == "U" ? 1L : 0L, "isview" => t == "V" ? 1L : 0L, "isscalarfunction" => t == "FN" ? 1L : 0L,
-            "istable" => t == "U" ? 1L : 0L, "istrigger" => t == "TR" ? 1L : 0L, "ismsshipped" => 0L, "ownerid" => 1L, "schemaid" => 1L, _ => 0L
+            "isprocedure" => t == "P" ? 1L : 0L, "isusertable" => t == "U" ? 1L : 0L, "isview" => t == "V" ? 1L : 0L,
+            "istable" => t == "U" ? 1L : 0L, "ismsshipped" => 0L, "ownerid" => 1L, "schemaid" => 1L, _ => 0L
         };
     }
 

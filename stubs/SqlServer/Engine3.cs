@@ -18,8 +18,8 @@ partial class Engine
         {
             case "TABLE": if (verb == "CREATE") CreateTable(t, text); else if (verb == "ALTER") AlterTable(t, text); else DropObjects(t, "table"); return;
             case "INDEX": if (verb == "CREATE") CreateIndex(t, i, i, text); else if (verb == "DROP") DropIndex(t); return;
-            case "VIEW": case "PROC": case "PROCEDURE": case "FUNCTION": case "TRIGGER":
-                if (verb == "DROP") { DropObjects(t, what is "PROC" or "PROCEDURE" ? "procedure" : what.ToLowerInvariant()); return; }
+            case "VIEW": case "PROC": case "PROCEDURE":
+                if (verb == "DROP") { DropObjects(t, what == "VIEW" ? "view" : "procedure"); return; }
                 CreateModule(t, s.Text, verb == "ALTER", what); return;
             case "DATABASE":
                 if (verb == "CREATE") CreateDatabase(t); else if (verb == "DROP") DropDatabase(t); else AlterDatabase(t);
@@ -202,7 +202,7 @@ partial class Engine
                 { if (ifExists) continue; throw new SqlError(3701, $"Cannot drop the table '{name}', because it does not exist or you do not have permission.", 11, 5); }
                 Raw($"DROP TABLE temp.{Translator.Quote(name)}"); continue;
             }
-            string type = kind switch { "table" => "U", "view" => "V", "procedure" => "P", "function" => "FN", _ => "TR" };
+            string type = kind switch { "table" => "U", "view" => "V", _ => "P" };
             var exists = Raw1("SELECT count(*) FROM __objects WHERE name = @n AND type = @t", new() { ["@n"] = name, ["@t"] = type })[0][0] is long n && n > 0;
             if (!exists) { if (ifExists) continue; throw new SqlError(3701, $"Cannot drop the {kind} '{name}', because it does not exist or you do not have permission.", 11, 5); }
             if (type == "U") Raw($"DROP TABLE IF EXISTS {Translator.Quote(name)}");
@@ -215,7 +215,7 @@ partial class Engine
     {
         int i = 2;
         string name = Name(t, i);
-        string type = what switch { "VIEW" => "V", "FUNCTION" => "FN", "TRIGGER" => "TR", _ => "P" };
+        string type = what == "VIEW" ? "V" : "P";
         bool exists = Raw1("SELECT count(*) FROM __objects WHERE name = @n", new() { ["@n"] = name })[0][0] is long n && n > 0;
         if (exists && !alter) throw new SqlError(2714, $"There is already an object named '{name}' in the database.");
         if (!exists && alter) throw new SqlError(208, $"Invalid object name '{name}'.");
@@ -230,14 +230,13 @@ partial class Engine
             if (exists) Raw($"DROP VIEW IF EXISTS {Translator.Quote(name)}");
             Raw($"CREATE VIEW {Translator.Quote(name)} {colList} AS {sql}");
         }
-        else if (type is "P" or "FN")
+        else
         {
             var def = ParseModule(stored);
             lock (procCache) procCache[stored] = def;
         }
         if (exists) Raw1("DELETE FROM __objects WHERE name = @n AND type = @t", new() { ["@n"] = name, ["@t"] = type });
         Record(name, type, stored.TrimEnd(), null);
-        if (type == "FN") RegisterUdf(name);
     }
 
     // ---------------- logins and their database users: master's table logins (name, password, dbuser; no dbuser: none)

@@ -162,7 +162,7 @@ class Parser
         return st;
     }
 
-    bool IsModule() => Peek(1)?.U is "PROC" or "PROCEDURE" or "FUNCTION" or "TRIGGER" or "VIEW";
+    bool IsModule() => Peek(1)?.U is "PROC" or "PROCEDURE" or "VIEW";
 
     List<Stmt> Block()
     {
@@ -188,12 +188,12 @@ class Parser
             {
                 string u = a.U, prev = r.Count > 0 ? r[^1].U : null;
                 bool keep = false;
-                if (prev is "ON" or "FOR" or "AFTER" or "OF" or "INSTEAD" && kind is "CREATE" or "ALTER" or "DECLARE" && u is "DELETE" or "UPDATE" or "INSERT" or "SELECT") keep = true;
+                if (prev == "ON" && kind is "CREATE" or "ALTER" && u is "DELETE" or "UPDATE") keep = true;
                 if (kind is "GRANT" or "DENY" or "REVOKE" && u is "SELECT" or "INSERT" or "UPDATE" or "DELETE" or "EXEC" or "EXECUTE" or "ALTER" or "CREATE") keep = true;
                 if (u == "SELECT" && (prev is "UNION" or "ALL" or "EXCEPT" or "INTERSECT" || kind is "CREATE" or "WITH" || (kind == "INSERT" && !seen))) { keep = true; seen = true; }
                 if (u is "EXEC" or "EXECUTE" && kind == "INSERT" && !seen) { keep = true; seen = true; }
                 if (u == "SET" && ((kind == "UPDATE" && !seen) || kind is "ALTER" or "CREATE")) { keep = true; seen = true; }
-                if (u == "IF" && kind == "DROP" && prev is "TABLE" or "VIEW" or "PROCEDURE" or "PROC" or "FUNCTION" or "INDEX" or "DATABASE" or "TRIGGER") keep = true;
+                if (u == "IF" && kind == "DROP" && prev is "TABLE" or "VIEW" or "PROCEDURE" or "PROC" or "INDEX" or "DATABASE") keep = true;
                 if (u == "WITH" || prev == "WITH") keep = true;
                 if (u == "DELETE" && kind == "INSERT") keep = false;
                 if (!keep) break;

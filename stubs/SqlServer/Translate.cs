@@ -27,7 +27,6 @@ class Translator
     readonly ITranslateContext ctx;
     public readonly Dictionary<string, object> Params = new();
     public Translator(ITranslateContext c) { ctx = c; }
-    public static readonly HashSet<string> Udf = new(StringComparer.OrdinalIgnoreCase);
 
     static readonly HashSet<string> ServerViews = new(StringComparer.OrdinalIgnoreCase) { "databases", "master_files", "configurations", "sysdatabases", "server_principals", "sql_logins", "syslogins" };
     static readonly HashSet<string> Hints = new(StringComparer.OrdinalIgnoreCase) { "NOLOCK", "READUNCOMMITTED", "ROWLOCK", "UPDLOCK", "HOLDLOCK", "TABLOCK", "TABLOCKX", "PAGLOCK", "NOWAIT", "READPAST", "XLOCK", "READCOMMITTED", "SERIALIZABLE", "REPEATABLEREAD", "INDEX", "FORCESEEK" };
@@ -207,7 +206,7 @@ class Translator
                     args[0] = new Node { Tok = Lit(args[0].Tok.T.ToLowerInvariant()) };
                 if (Functions.Contains(u)) { r.Add(Node.Raw("T_" + u)); r.Add(xs[i + 1]); i++; continue; }
                 if (u == "GETDATE") { r.Add(Node.Raw("T_GETDATE")); r.Add(xs[i + 1]); i++; continue; }
-                r.Add(Udf.Contains(name) ? Node.Raw("T_UDF_" + name.ToLowerInvariant()) : name != a.Tok.T ? Node.Raw(name) : a);
+                r.Add(name != a.Tok.T ? Node.Raw(name) : a);
                 r.Add(xs[i + 1]); i++; continue;
             }
             r.Add(a);

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The currency page of 010 (group C) as the example host hosts it, against Obneren on the SQL Server stand-in
+''' The currency page of 010 as the example host hosts it, against Obneren on the SQL Server stand-in
 ''' (127.0.0.1,1433, or OBNEREN_SQL_SERVER); a missing database is made from the schema steps. The page's toolbar stops
 ''' at its hidden captions, so the user works through the list's context menu.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The calendar page of 010 (DayTypesEdit, group C) as the example host hosts it, against Obneren on the SQL Server
+''' The calendar page of 010 (DayTypesEdit) as the example host hosts it, against Obneren on the SQL Server
 ''' stand-in (127.0.0.1,1433, or OBNEREN_SQL_SERVER); a missing database is made from the schema steps.
 ''' </summary>
 Public Class DayTypesTests

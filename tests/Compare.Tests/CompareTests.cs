@@ -9,7 +9,7 @@ using System.Windows.Forms;
 using Model.FixedText;
 using Xunit;
 
-// Comparing the two sides (011, issue 16): MainWindow's Start compare on the database calls and an operator file,
+// Comparing the two sides (011): MainWindow's Start compare on the database calls and an operator file,
 // ab_compare_findrow (schema step 005) on its own, the results window's save/reopen and export.
 public class CompareTests
 {
@@ -106,6 +106,23 @@ public class CompareTests
                     Assert.Equal(DBNull.Value, table.Rows[2]["SlaveDate"]);
                     Assert.Equal((int)CompareTable.MarkState.NotFound, table.Rows[2]["SERVICE"]);
                     Assert.Equal(1, Get<DataView>(results, "_NotFoundView").Count);
+                    // Find, From top: a number only in the first result row (grid row 1), one only in the last; one in none ends in "Search complete.".
+                    Get<ToolStripMenuItem>(results, "mnuFind").PerformClick();
+                    frmFind find = Get<frmFind>(results, "frmFind");
+                    find.optStartTop.Checked = true;
+                    bool complete = false;
+                    System.Windows.Forms.Timer watch = new System.Windows.Forms.Timer { Interval = 100 };
+                    watch.Tick += delegate { foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) if (f != main && f != results && f != find && f.Visible) { complete = true; f.Close(); } };
+                    watch.Start();
+                    foreach (string[] hit in new[] { new[] { "1234567", "1" }, new[] { "9999999", "3" }, new[] { "0000000", "3" } })
+                    {
+                        find.txtFindText.Text = hit[0];
+                        find.cmdFind.PerformClick();
+                        Assert.Equal(hit[0] == "0000000", complete);
+                        Assert.Equal(int.Parse(hit[1]), Get<SourceGrid.DataGrid>(results, "grdCallsCompare").Selection.ActivePosition.Row);
+                    }
+                    watch.Stop();
+                    find.cmdClose.PerformClick();
                 }
                 // Direction 1: the database is the master; C has no operator call.
                 using (ResultsForm results = Compare(main, 1))
