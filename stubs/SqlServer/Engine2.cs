@@ -96,8 +96,8 @@ partial class Engine
 
     static ProcDef ParseModule(string text)
     {
-        var t = Lexer.Lex(text); int i = 1;
-        var def = new ProcDef(); i++;
+        var t = Lexer.Lex(text); int i = 2;
+        var def = new ProcDef();
         def.Name = Name(t, i); i = NameEnd(t, i);
         if (i < t.Count && t[i].IsOp(";")) i += 2;
         bool paren = i < t.Count && t[i].IsOp("(");
