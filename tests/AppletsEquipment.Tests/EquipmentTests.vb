@@ -1,5 +1,5 @@
 ''' <summary>
-''' The equipment and provider applets of 010 (groups A and B) as the example host drives them, against Obneren on
+''' The equipment and provider applets of 010 as the example host drives them, against Obneren on
 ''' the SQL Server stand-in (127.0.0.1,1433, or OBNEREN_SQL_SERVER). A missing database is made from the schema steps.
 ''' </summary>
 Public Class EquipmentTests

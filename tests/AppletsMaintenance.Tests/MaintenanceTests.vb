@@ -2,7 +2,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The maintenance and call-data applets of 010 (groups E and F) as the example host drives them, against Obneren on
+''' The maintenance and call-data applets of 010 as the example host drives them, against Obneren on
 ''' the SQL Server stand-in (127.0.0.1,1433, or OBNEREN_SQL_SERVER). A missing database is made from the schema steps.
 ''' </summary>
 Public Class MaintenanceTests
