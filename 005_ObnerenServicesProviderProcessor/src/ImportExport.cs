@@ -380,8 +380,8 @@ namespace Obneren.Services.ProviderProcessor
                     if (row_Items[0].ToString() == operator_id)
                         writer.WriteLine("<provider ID=\"{0}\" Name=\"{1}\" Description=\"{2}\" FromAmount=\"{3}\" ToAmount=\"{4}\" />",
                             row_Items[0].ToString(),
-                            row_Items[1].ToString(),
-                            row_Items[2].ToString(),
+                            System.Security.SecurityElement.Escape(row_Items[1].ToString()),
+                            System.Security.SecurityElement.Escape(row_Items[2].ToString()),
                             row_Items[3].ToString(),
                             row_Items[4].ToString());
                 }
@@ -1109,7 +1109,8 @@ namespace Obneren.Services.ProviderProcessor
                     // Each call gets its own clone so that parameter values set during recursion
                     // into parents do not overwrite the values of the command that is still being
                     // filled.
-                    InsertTelephone(TelephoneID, add.Clone(), xmlTel);
+                    if (!d_tel.ContainsKey(TelephoneID))
+                        InsertTelephone(TelephoneID, add.Clone(), xmlTel);
                 }
 
                 pForm.pb.Value = 80;
@@ -1119,7 +1120,7 @@ namespace Obneren.Services.ProviderProcessor
 
                 /*запись ip-сетей*/
 
-                if (File.Exists(strXMLFile))
+                if (strXMLContents.Length > 0 || File.Exists(strXMLFile))
                 {
                     add = new SqlCommand("INSERT INTO IPNetworks (Network,Mask,IPFrom,IPTo,CategoryID,ZoneID,ProviderID,Description) VALUES (@net,@mask,@ipfrom,@ipto,@catId,@zoneId,@provId,@descr) ", connection);
                     add.Parameters.Add(new SqlParameter("@net", SqlDbType.VarChar, 50));
@@ -1218,6 +1219,7 @@ namespace Obneren.Services.ProviderProcessor
                 pForm.lblStatus.Refresh();
 
                 Thread.Sleep(1000);
+                pForm.Close();
                 // Commit runs only when no rollback took place, because the catch block sets t to
                 // null after rolling back.
                 if (t != null)
@@ -1307,10 +1309,7 @@ namespace Obneren.Services.ProviderProcessor
 
                     insert.ExecuteNonQuery();
 
-                    // A parent inserted earlier through recursion is inserted again when the outer
-                    // loop reaches its own ID, because only slInsertedParents is checked before
-                    // recursing; the check keeps the first database ID as the mapping for its
-                    // children.
+                    // The check keeps the first database ID as the mapping for its children.
                     if (!d_tel.ContainsKey(TelephoneIDInXML))
                         d_tel.Add(TelephoneIDInXML, (int)insert.Parameters["@Ident"].Value);
 
