@@ -149,16 +149,10 @@ internal sealed partial class CompareSession
                     command.Parameters["@calldate"].Value = masterRow["_CallDateTime"];
                     command.Parameters["@dialnumber"].Value = masterRow["_Dialnumber"];
                     command.Parameters["@duration"].Value = masterRow["_CallDuration"];
-                    try
-                    {
-                        command.ExecuteNonQuery();
-                    }
-                    catch
-                    {
-                    }
+                    command.ExecuteNonQuery();
 
-                    // The return value, the two corrections and the miss count are read even if
-                    // the call above threw, so they keep whatever the parameters held before.
+                    // The return value, the two corrections and the miss count are read only
+                    // after the call above has succeeded.
                     int result = (int)command.Parameters["@retValue"].Value;
                     int dateCorrection = (int)command.Parameters["@datecorrection"].Value;
                     int durationCorrection = (int)command.Parameters["@durationcorrection"].Value;
