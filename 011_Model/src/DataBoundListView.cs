@@ -210,7 +210,7 @@ public sealed class DataBoundListView : ListView
         String[] subItems = new String[numProps];
         // Sub-item i holds property i, which keeps the text in line with column i.
         for (int i = 0; i < subItems.Length; ++i) {
-            subItems[i] = properties[i].GetValue(o).ToString();
+            subItems[i] = Convert.ToString(properties[i].GetValue(o));
         }
 
         ListViewItem newItem = new ListViewItem(subItems);
@@ -251,6 +251,7 @@ public sealed class DataBoundListView : ListView
             case ListChangedType.ItemMoved:
                 BeginUpdate();
                 ListViewItem toMove = Items[e.OldIndex];
+                Items.RemoveAt(e.OldIndex);
                 Items.Insert(e.NewIndex, toMove);
                 EndUpdate();
                 break;
@@ -281,7 +282,7 @@ public sealed class DataBoundListView : ListView
             selecting = true;
             SelectedItems.Clear();
             // A position past the last row leaves nothing selected.
-            if (Items.Count > pos) {
+            if ((pos >= 0) && (Items.Count > pos)) {
                 ListViewItem newItem = Items[pos];
                 newItem.Selected = true;
                 newItem.EnsureVisible();
@@ -305,7 +306,9 @@ public sealed class DataBoundListView : ListView
         if (e.Index == -1) {
             // the whole list has changed
             if (! object.ReferenceEquals(bindingList, currencyManager.List)) {
-                bindingList.ListChanged -= new ListChangedEventHandler(OnListChanged);
+                if (bindingList != null) {
+                    bindingList.ListChanged -= new ListChangedEventHandler(OnListChanged);
+                }
                 bindingList = currencyManager.List as IBindingList;
                 if (bindingList != null) {
                     bindingList.ListChanged += new ListChangedEventHandler(OnListChanged);
