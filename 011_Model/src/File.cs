@@ -546,10 +546,6 @@ internal sealed class CallsImporter
             adapter.Fill(CallData, "calls");
             return true;
          }
-         catch (System.Exception)
-         {
-            return false;
-         }
          finally
          {
             if (connection.State != System.Data.ConnectionState.Closed)
@@ -632,10 +628,6 @@ internal sealed class CallsImporter
             }
             adapter.Fill(CallData, "calls");
             return true;
-         }
-         catch (System.Exception)
-         {
-            return false;
          }
          finally
          {
