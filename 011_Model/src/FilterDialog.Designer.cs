@@ -187,7 +187,7 @@ public sealed class FilterDialog : Form
         if (this.txDoubleValue.Visible)
         {
             // double garanti
-            txValue = this.txDoubleValue.Text;
+            txValue = this.txDoubleValue.Text.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator, ".");
             query_string = string.Format("[{0}] {1} {2}", nom_du_champs, this.lbOperators.SelectedItem.ToString(), txValue);
         }
         if (this.dtPicker.Visible)
