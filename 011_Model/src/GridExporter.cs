@@ -161,7 +161,7 @@ public sealed class GridExporter
                         // for example "2009-07-20 15:02:25" becomes "2009-07-20T15:02:25".
                         if (type == typeof(System.DateTime))  
                         {   // resultat 2009-07-20T15:02:25.723
-                            string value=((DateTime)val).ToString("yyyy-MM-dd HH:mm:ss");
+                            string value=((DateTime)val).ToString("yyyy-MM-dd'T'HH:mm:ss");
                             if (value.Contains("00:00:00"))
                                 res=string.Format("<Cell ss:StyleID=\"s22\"><Data ss:Type=\"DateTime\">{0}</Data></Cell>", value);
                             else
