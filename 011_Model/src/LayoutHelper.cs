@@ -15,9 +15,9 @@ static class LayoutHelper
 
         int relativeSplit = 0;
 
-        if (source.Orientation == Orientation.Horizontal)
+        if (source.Orientation == Orientation.Horizontal && size.Height > 0)
             relativeSplit = Convert.ToInt32(((decimal)splitterDistance / (decimal)size.Height) * 100M);
-        else
+        else if (source.Orientation != Orientation.Horizontal && size.Width > 0)
             relativeSplit = Convert.ToInt32(((decimal)splitterDistance / (decimal)size.Width) * 100M);
 
         return string.Format("{1};{0}", relativeSplit, source.Orientation);
