@@ -29,8 +29,7 @@ namespace Model
             // not moved up.
             if (!strMenuItems.Contains(menuItem))
            {
-				// Below five entries new names go to the end; once full, the entry at index 4 is
-				// dropped and the new name goes to the top.
+				// New names go to the end; once full, the oldest entry at index 0 is dropped first.
 				if (MenuItems.Count < 5 || MenuItems.Count == 0) {
                 MenuItems.Add(new ToolStripMenuItem(menuItem));
                 strMenuItems.Add(menuItem);
@@ -39,10 +38,10 @@ namespace Model
     {
                     // Both lists are changed the same way so that file names and menu items keep
                     // matching indexes.
-                    strMenuItems.RemoveAt(4);
-                    strMenuItems.Insert(0, menuItem);
-                    MenuItems.RemoveAt(4);
-                    MenuItems.Insert(0, new ToolStripMenuItem(menuItem));
+                    strMenuItems.RemoveAt(0);
+                    strMenuItems.Add(menuItem);
+                    MenuItems.RemoveAt(0);
+                    MenuItems.Add(new ToolStripMenuItem(menuItem));
     } //--- Конец условия ---
             }        
         }
