@@ -379,6 +379,8 @@ internal sealed class OptionsForm : Form
 	/// </summary>
 	private void FileFormatNameEdited(object sender, CellEditEventArgs e)
 	{
+		if (e.Cancel)
+			return;
 		((FileFormat)e.RowObject).Name = e.NewValue.ToString();
 	}
 
@@ -387,6 +389,8 @@ internal sealed class OptionsForm : Form
 	/// </summary>
 	private void ProfileNameEdited(object sender, CellEditEventArgs e)
 	{
+		if (e.Cancel)
+			return;
 		((CompareProfile)e.RowObject).Name = e.NewValue.ToString();
 	}
 
