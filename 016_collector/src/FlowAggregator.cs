@@ -22,6 +22,7 @@ public sealed class FlowProcessor
 	private System.Threading.ManualResetEvent _StopThreadsEvent;
 	private ItemBuffer _Flow;
 	private Dictionary<WordPair, SessionRecord> _FlowRecords = new Dictionary<WordPair, SessionRecord>();
+	private readonly object _FlowRecordsLock = new object();
 	private Dictionary<string, int> _Senders = new Dictionary<string,int>();
 	private List<string> _UnknownSenders = new List<string>();
 	private SortedList<int, SortedList<Reading2, Reading2>> _NetworksWithGenericRules = new SortedList<int, SortedList<Reading2, Reading2>>();
@@ -54,9 +55,12 @@ public sealed class FlowProcessor
 		{
 			try
 			{
-				while (_IsRunning)
+				bool running = true;
+				while (running)
 				{
-					System.Threading.Thread.Sleep(1000);
+					running = _IsRunning;
+					if (running)
+						System.Threading.Thread.Sleep(1000);
 
 					List<SessionRecord> aggregatedList = _Flow.DequeueAll();
 
@@ -67,7 +71,7 @@ public sealed class FlowProcessor
 
 					// The dictionary is only added to while holding this lock. FlushBuffer takes
 					// the same lock to swap it out.
-					lock (_FlowRecords)
+					lock (_FlowRecordsLock)
 					{
 						int octets = 0;
 						int packets = 0;
@@ -91,7 +95,7 @@ public sealed class FlowProcessor
 							{
 								// Interface mapping.
 								bool isInputIgnored = IsRuleInList(record.ClientAddress, ref octets, ref packets, ref out_if, if_id);
-								bool isOutputIgnored = IsRuleInList(record.ServerAddress, ref octets, ref packets, ref out_if, if_id);
+								bool isOutputIgnored = IsRuleInList(record.ServerAddress, ref octets, ref packets, ref network_if, if_id);
 
 								// When both addresses are inside the interface networks, nothing
 								// is recorded and the addresses are kept.
@@ -281,15 +285,15 @@ public sealed class FlowProcessor
 			_timer = null;
 		}
 
-		FlushBuffer();
-		_UsageRecorder.FlushNow();
-
 		// Wait aggregator thread to stop.
 		if (_Thread != null)
 		{
 			_StopThreadsEvent.Set();
 			_Thread.Join();
 		}
+
+		FlushBuffer();
+		_UsageRecorder.FlushNow();
 
 		if (this._SqlConnection != null && this._SqlConnection.State != System.Data.ConnectionState.Closed)
 			this._SqlConnection.Close();
@@ -430,7 +434,7 @@ public sealed class FlowProcessor
 
 				Dictionary<WordPair, SessionRecord> sent;
 
-				lock (_FlowRecords)
+				lock (_FlowRecordsLock)
 				{
 					sent = _FlowRecords;
 					_FlowRecords = new Dictionary<WordPair, SessionRecord>();
@@ -487,7 +491,16 @@ public sealed class FlowProcessor
 				int if_id = 0;
 
 				if (_Senders.TryGetValue(record.GetServerName(), out if_id))
-					FlushRecord(record, cmdInsert, if_id);
+				{
+					try
+					{
+						FlushRecord(record, cmdInsert, if_id);
+					}
+					catch (Exception ex)
+					{
+						Logger.LogCaught(ex);
+					}
+				}
 				else
 				{
 					// Each unknown sender is warned about once. After more than 100 names the list
