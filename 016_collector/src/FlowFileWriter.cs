@@ -22,6 +22,7 @@ public sealed class FlowFileWriter
     private DateTime nextNewFileDate;
     private Stream file;
     private BinaryWriter filewriter;
+    private readonly object fileLock = new object();
     private long currentFileSize;
     private ManualResetEvent messageEvent;
     private ItemBuffer queue;
@@ -462,18 +463,18 @@ public sealed class FlowFileWriter
 
                                     if (templates.TryGetValue(templKey, out tempCreate))
                                     {
-                                        // The record count is set length divided by template data
-                                        // length. For example, a 100-byte set with 24-byte records
-                                        // gives 4. Because the set header is counted, the last
-                                        // slot may be padding, and the bounds check stops it from
-                                        // being read.
-                                        var packets = tempCreate.GetDataLength() == 0 ? 0 : setHeader.flowsetLength / tempCreate.GetDataLength();
+                                        // The record count is the set's data length divided by
+                                        // template data length. For example, a 100-byte set with
+                                        // 24-byte records gives 4; padding after the last record
+                                        // gives no further slot.
+                                        var packets = tempCreate.GetDataLength() == 0 ? 0 : (setHeader.flowsetLength - setHeaderSize) / tempCreate.GetDataLength();
                                         for (var y = 0; y < packets; y++)
                                         {
-                                            if (!HasBytes(pointer, dataPointerEnd, tempCreate.GetDataLength()))
+                                            var recordPointer = MarshalExtensions.Offset(pointer, y * tempCreate.GetDataLength());
+                                            if (!HasBytes(recordPointer, dataPointerEnd, tempCreate.GetDataLength()))
                                                 break;
 
-                                            var packet = FieldReader.NetFlowPacket9(pointer, tempCreate);
+                                            var packet = FieldReader.NetFlowPacket9(recordPointer, tempCreate);
                                             packet.SetTimestamp(nfPackHeader1.Word2, GetUseExtensions());
                                             packet.Server = exporter;
                                             if (GetFlowFilter().TestPacket(packet))
@@ -483,11 +484,11 @@ public sealed class FlowFileWriter
                                         }
                                     }
 
-                                    // The pointer moves by the full set length measured from after
-                                    // the header, which is 4 bytes past the true end of the set.
+                                    // The pointer moves to the end of the set, which is the set
+                                    // length less the header that was already passed.
                                     // This happens even when no template is known, so unknown data
                                     // sets are skipped.
-                                    pointer = MarshalExtensions.Offset(pointer, setHeader.flowsetLength);
+                                    pointer = MarshalExtensions.Offset(pointer, setHeader.flowsetLength - setHeaderSize);
                                 }
                                 catch (Exception ex)
                                 {
@@ -574,7 +575,7 @@ public sealed class FlowFileWriter
 
                             try
                             {
-                                pointer = MarshalExtensions.Offset(pointer, setHeader.flowsetLength);
+                                pointer = MarshalExtensions.Offset(pointer, setHeader.flowsetLength - setHeaderSize);
                             }
                             catch (Exception ex)
                             {
@@ -627,13 +628,14 @@ public sealed class FlowFileWriter
                                         // The same division rule as v9 is used, with the batch's
                                         // total size as the record length. A size of zero means
                                         // nothing is decoded but the set is still skipped.
-                                        var packets = tempCreate.GetTotalSize() == 0 ? 0 : setHeader.setLength / tempCreate.GetTotalSize();
+                                        var packets = tempCreate.GetTotalSize() == 0 ? 0 : (setHeader.setLength - setHeaderSize) / tempCreate.GetTotalSize();
                                         for (var y = 0; y < packets; y++)
                                         {
-                                            if (!HasBytes(pointer, dataPointerEnd, tempCreate.GetTotalSize()))
+                                            var recordPointer = MarshalExtensions.Offset(pointer, y * tempCreate.GetTotalSize());
+                                            if (!HasBytes(recordPointer, dataPointerEnd, tempCreate.GetTotalSize()))
                                                 break;
 
-                                            var packet = FieldReader.NetFlowPacket10(pointer, tempCreate);
+                                            var packet = FieldReader.NetFlowPacket10(recordPointer, tempCreate);
                                             packet.SetTimestamp(ipfixHeader.Word1, GetUseExtensions());
                                             packet.Server = exporter;
                                             if (GetFlowFilter().TestPacket(packet))
@@ -643,7 +645,7 @@ public sealed class FlowFileWriter
                                         }
                                     }
 
-                                    pointer = MarshalExtensions.Offset(pointer, setHeader.setLength);
+                                    pointer = MarshalExtensions.Offset(pointer, setHeader.setLength - setHeaderSize);
                                 }
                                 catch (OutOfMemoryException)
                                 {
@@ -720,7 +722,7 @@ public sealed class FlowFileWriter
 
                                 try
                                 {
-                                    pointer = MarshalExtensions.Offset(pointer, setHeader.setLength);
+                                    pointer = MarshalExtensions.Offset(pointer, setHeader.setLength - setHeaderSize);
                                 }
                                 catch (Exception ex)
                                 {
@@ -760,9 +762,9 @@ public sealed class FlowFileWriter
     private void NFC_UpdateIPLogFile(byte[] rawData, int addRecivedData, IPAddress iPAddress)
     {
         // Sessions on different ports call this method at the same time. The lock keeps each entry
-        // together in one piece, but the lock object is the writer itself, and that writer is
+        // together in one piece. The lock uses a separate object because the writer is
         // replaced below.
-        lock (filewriter)
+        lock (fileLock)
         {
             filewriter.Write(iPAddress.GetAddressBytes().Length);
             filewriter.Write(iPAddress.GetAddressBytes());
@@ -782,10 +784,9 @@ public sealed class FlowFileWriter
             if (currentFileSize > GetMaxFileSize() || DateTime.Now > nextNewFileDate)
             {
                 filewriter.Close();
-                // The next deadline is moved one period forward from the old deadline, not from
-                // the current time. After a long idle gap, several rotations in a row may be
-                // needed to catch up.
-                nextNewFileDate = SetNextNewFile(nextNewFileDate);
+                // The next deadline is moved one period forward from the current time, so a long
+                // idle gap causes only one rotation.
+                nextNewFileDate = SetNextNewFile(DateTime.Now);
                 file = NFC_CreateOrAppendFile(file, ref fileName);
                 filewriter = new BinaryWriter(file);
             }
@@ -835,22 +836,22 @@ public sealed class FlowFileWriter
         switch (GetCompressionMode())
         {
             case FlowCollectorConfig.CompressionModeEnum.None:
-                // OpenOrCreate does not truncate the file. Reopening an existing longer file
-                // overwrites its start and leaves the old bytes after it.
-                return new FileStream(fn, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read);
+                // Append keeps an existing file with the same name and adds new entries after
+                // its old bytes.
+                return new FileStream(fn, FileMode.Append, FileAccess.Write, FileShare.Read);
             case FlowCollectorConfig.CompressionModeEnum.Zip:
                 var zipfile = new ZipOutputStream(fn);
                 zipfile.CompressionLevel = Ionic.Zlib.CompressionLevel.BestSpeed;
                 zipfile.PutNextEntry(MessageResources.GetMessageText02());
                 return zipfile;
             case FlowCollectorConfig.CompressionModeEnum.Bzip:
-                var fs = new FileStream(fn, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read);
+                var fs = new FileStream(fn, FileMode.Append, FileAccess.Write, FileShare.Read);
                 // The Bzip mode actually writes a GZip stream. The last argument false makes
                 // closing it also close the file.
                 var bzipfile = new Ionic.Zlib.GZipStream(fs, Ionic.Zlib.CompressionMode.Compress, false);
                 return bzipfile;
             default:
-                return new FileStream(fn, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read);
+                return new FileStream(fn, FileMode.Append, FileAccess.Write, FileShare.Read);
         }
 
     }
