@@ -69,27 +69,28 @@ public sealed class FlowSession : UdpChannel
     }
 
     /// <summary>
-    /// The handler is read twice, so a concurrent removal between the null check and the call can
-    /// raise an exception. Copy it to a local first if handlers are removed while the channel is
-    /// open.
+    /// The handler is read once into a local, so a concurrent removal between the null check and
+    /// the call cannot raise an exception.
     /// </summary>
     protected override void OnReceived(ReceiveState state)
     {
-        if (recordHandler != null)
+        RecordHandler handler = recordHandler;
+        if (handler != null)
         {
-            recordHandler(state);
+            handler(state);
         }
     }
 
     /// <summary>
-    /// Send completions go to batch handlers with the byte count. The same pattern of reading the
-    /// handler twice applies here.
+    /// Send completions go to batch handlers with the byte count. The handler is likewise read
+    /// once into a local here.
     /// </summary>
     protected override void OnSent(ReceiveState state, int count)
     {
-        if (batchHandler != null)
+        IndexedRecordHandler handler = batchHandler;
+        if (handler != null)
         {
-            batchHandler(state, count);
+            handler(state, count);
         }
     }
 
