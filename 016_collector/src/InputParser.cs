@@ -17,11 +17,11 @@ public sealed class InputParser
 
         if (!string.IsNullOrEmpty(source))
         {
-            // A comma only selects this branch; the entries are then split on ';', so "1-5,7"
-            // stays one entry.
+            // A comma selects this branch; the entries are then split on ',', so "1-5,7"
+            // gives the entries "1-5" and "7".
             if (source.Contains(",")) // multiple entries
             {
-                string[] temp = source.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
+                string[] temp = source.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
                 if (temp.Length > 0)
                 {
                     foreach (string s in temp)
@@ -68,7 +68,7 @@ public sealed class InputParser
         {
             if (source.Contains(",")) // multiple entries
             {
-                string[] temp = source.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
+                string[] temp = source.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
                 if (temp.Length > 0)
                 {
                     foreach (string s in temp)
