@@ -29,7 +29,7 @@ public sealed class Ledger
         try
         {
             this.records.Clear();
-            reader = new SqlCommand(query, connection) { CommandType = CommandType.StoredProcedure }.ExecuteReader();
+            reader = new SqlCommand(query, connection) { CommandType = CommandType.Text }.ExecuteReader();
             while (reader.Read())
                 this.records.Add(new Measurement(reader.GetDateTime(0), reader.GetInt32(1), reader.GetDecimal(2), reader.GetInt32(3)));
             reader.Close();
@@ -67,7 +67,7 @@ public sealed class Ledger
                 foreach (Measurement record in this.records)
                 {
                     if (record.GetTimestamp() <= date && record.GetSequence() == sequence && record.GetQuality() == this.version)
-                        this.matches.Add(record.GetTimestamp(), record.GetValue());
+                        this.matches[record.GetTimestamp()] = record.GetValue();
                 }
                 if (this.matches.Count > 0)
                 {
