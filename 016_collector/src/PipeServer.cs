@@ -80,10 +80,9 @@ internal sealed class PipeServer
     {
         this.listenThread = new Thread(new ThreadStart(this.ListenLoop));
         this.listenThread.Name = "Pipe read";
-        this.listenThread.Start();
-        // The flag is set after the thread starts, so the loop can read false and exit at once if
-        // it runs before this line.
+        // The flag is set before the thread starts, so the loop always sees it as true at first.
         this.running = true;
+        this.listenThread.Start();
     }
 
     public void Stop()
@@ -114,8 +113,11 @@ internal sealed class PipeServer
                 // An invalid handle ends listening for good and leaves no new instances.
                 if (handle.IsInvalid)
                     return;
-                if (PipeServer.ConnectNamedPipe(handle, IntPtr.Zero) == 0)
-                    break;
+                if (PipeServer.ConnectNamedPipe(handle, IntPtr.Zero) == 0 && Marshal.GetLastWin32Error() != 535)
+                {
+                    handle.Close();
+                    continue;
+                }
                 PipeClient newClient = new PipeClient();
                 newClient.Handle = handle;
                 Monitor.Enter((object)(this.clients));
@@ -187,8 +189,20 @@ internal sealed class PipeServer
             byte[] data = new ASCIIEncoding().GetBytes(message);
             foreach (PipeClient client in this.clients)
             {
-                client.Stream.Write(data, 0, data.Length);
-                client.Stream.Flush();
+                FileStream stream = client.Stream;
+                if (stream == null)
+                    continue;
+                try
+                {
+                    stream.Write(data, 0, data.Length);
+                    stream.Flush();
+                }
+                catch (IOException)
+                {
+                }
+                catch (ObjectDisposedException)
+                {
+                }
             }
         }
     }
