@@ -35,9 +35,8 @@ public sealed class RankedItem : IComparable
         {
             UInt64 comp1 = this.GetCount();
             RankedItem comp2 = (RankedItem)value;
-            // Never returns -1: a smaller count compares as equal, and a null or wrong-typed
-            // argument also gives 0.
-            return comp1 > comp2.GetCount() ? 1 : 0;
+            // A null or wrong-typed argument gives 0.
+            return comp1.CompareTo(comp2.GetCount());
         }
         catch
         {
