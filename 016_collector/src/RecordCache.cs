@@ -119,7 +119,7 @@ public sealed class RecordCache
                     {
 
                         // The first row for an address gets the flag value 0. Every later row for
-                        // the same address gets 1, because tempFlag is never reset between rows.
+                        // the same address gets 1.
                         if (domainNames.TryGetValue(domainNameIP, out tempDomainRsr))
                         {
                             tempFlag = 1;
@@ -128,6 +128,7 @@ public sealed class RecordCache
                         }
                         else
                         {
+                            tempFlag = 0;
                             tempDomainRsr = new List<Subscription>();
                             tempDomainRsr.Add(new Subscription(srcid, (int)dr[1], (int)dr[2], (int)dr[6], time, tempEnd, tempFlag));
                             domainNames.Add(domainNameIP, tempDomainRsr);
