@@ -60,7 +60,7 @@ public sealed class RecordIndex
         {
             foreach (TransactionRecord m in messages)
                 if (m.GetStatus() == proto)
-                    msgs.Add(m.GetCreatedAt(), m.GetOrderId());
+                    msgs[m.GetCreatedAt()] = m.GetOrderId();
             if (msgs.Count > 0)
                 result = msgs.Values[msgs.Count - 1];
         }
