@@ -141,7 +141,7 @@ public sealed partial class SyncManager
                 if (result != null && bool.Parse(result.ToString()))
                 {
                     Logger.LogDebug("Wykonywanie procedury składowanej [usp_MaintenanceDBSC_V2]");
-                    command = new SqlCommand("EXEC usp_MaintenanceDBSC_V2", connection);
+                    command = new SqlCommand("usp_MaintenanceDBSC_V2", connection);
                     command.CommandType = CommandType.StoredProcedure;
                     // Twenty minutes, since the default 30 second timeout would be too short for
                     // maintenance.
