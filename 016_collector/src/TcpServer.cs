@@ -64,7 +64,8 @@ public sealed class TcpServer
                 {
                     TcpClient tcpCli = listener.AcceptTcpClient();
                     tcpCli.SendTimeout = 1000;
-                    clients.Add(tcpCli);
+                    lock (clients)
+                        clients.Add(tcpCli);
                 }
                 catch (ThreadAbortException)
                 {
@@ -86,21 +87,28 @@ public sealed class TcpServer
         Encoding encoder = Encoding.ASCII;
         byte[] buffer = encoder.GetBytes(data + "|IP|END");
 
-        for (int i = 0; i < clients.Count; ++i)
+        // Accepting adds to the list and a broadcast may remove from it, so both hold its lock.
+        lock (clients)
         {
-            try
+            for (int i = 0; i < clients.Count; ++i)
             {
-                if ((clients[i].Connected))
+                try
                 {
-                    clients[i].GetStream().Write(buffer, 0, buffer.Length);
+                    if ((clients[i].Connected))
+                    {
+                        clients[i].GetStream().Write(buffer, 0, buffer.Length);
+                        continue;
+                    }
                 }
+                catch (System.IO.IOException)
+                { }
+                catch (System.Net.Sockets.SocketException)
+                { }
+                catch (System.Exception)
+                { }
+                clients[i].Close();
+                clients.RemoveAt(i--);
             }
-            catch (System.IO.IOException)
-            { }
-            catch (System.Net.Sockets.SocketException)
-            { }
-            catch (System.Exception)
-            { }
         }
     }
     // ---------------/ 
