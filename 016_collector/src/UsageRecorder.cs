@@ -223,10 +223,13 @@ public sealed partial class UsageRecorder
                         TransferStats stats = new TransferStats();
                         stats.SetTotalBytes(statisticsStore.FetchCount(databaseLocation, instanceId, firstOfMonth, lastOfMonth));
                         transferStats.Add(key, stats);
-                        if (!pendingCharges.ContainsKey(key))
-                            pendingCharges.Add(key, 0);
-                        else
-                            Logger.LogDebug("Key already exists in charge list: " + key);
+                        lock (pendingCharges)
+                        {
+                            if (!pendingCharges.ContainsKey(key))
+                                pendingCharges.Add(key, 0);
+                            else
+                                Logger.LogDebug("Key already exists in charge list: " + key);
+                        }
                     }
                 }
                 catch (System.Exception ex)
@@ -300,7 +303,7 @@ public sealed partial class UsageRecorder
         {
             foreach (TransactionRecord m in msgs) // Message parsing.
                 if (m.GetStatus() == proto)
-                    latest.Add(m.GetCreatedAt(), m.GetOrderId());
+                    latest[m.GetCreatedAt()] = m.GetOrderId();
             if (latest.Count > 0)
             {
                 serverId = latest.Values[latest.Count - 1];
