@@ -107,9 +107,9 @@ public sealed class DayTypeCalendar
         // A second lookup moves the date to year 3000, so entries stored in that year act as dates
         // that repeat every year; a 29 February date in a non-leap target year becomes 28
         // February.
-        day = day.AddYears(3000 - day.Year);
+        DateTime repeatDay = day.AddYears(3000 - day.Year);
 
-        if (dtbd.TryGetValue (day, out ret))
+        if (dtbd.TryGetValue (repeatDay, out ret))
             {
             return ret;
             }
