@@ -128,12 +128,12 @@ public sealed class SessionRecord
             uint start  = NetworkByteHelper.SwapUInt32Bytes (this.StartTimeRaw);
             uint end    = NetworkByteHelper.SwapUInt32Bytes (this.EndTimeRaw);
 
-            // Unsigned subtraction: when end is later than start the result wraps to a huge value,
+            // Unsigned subtraction: when end is earlier than start the result wraps to a huge value,
             // which the 10000 limit below turns into 1.
-            uint passed   = (start - end) /1000;
+            uint passed   = (end - start) /1000;
             
             // The result is clamped so that anything outside 1..10000 becomes 1; for example start
-            // 5000 and end 2000 give 3.
+            // 2000 and end 5000 give 3.
             if (passed < 1)        passed = 1;
             if (passed > 10000)    passed = 1;
 
@@ -168,9 +168,8 @@ public sealed class SessionRecord
 
     public override string ToString ()
         {
-        // Fixed-width columns; the format names 14 slots but only 12 arguments are passed, so
-        // string.Format throws FormatException.
-        string row = "{0,23}{1,17}{2,17}{3,11}{4,4}{5,7}{6,7}{7,7}{8,5}{9,5}{10,7}{11,7}{12,1}{13,1}";
+        // Fixed-width columns; the format names 12 slots, one for each argument passed.
+        string row = "{0,23}{1,17}{2,17}{3,11}{4,4}{5,7}{6,7}{7,7}{8,5}{9,5}{10,7}{11,7}";
 
         return string.Format (row, this.GetTimestamp().ToString(), new IPAddress (this.TranslatedClientAddress), new IPAddress (this.TranslatedServerAddress),
                                this.SentBytes, 130, this.TranslatedPort, this.Port, this.ReceivedBytes, this.SentBytes, this.ProtocolNumber,
