@@ -148,7 +148,7 @@ internal sealed class NetworkByteHelper              // used for deserializing .
         return new IPAddress (NetworkByteHelper.SwapUInt32Bytes (address) ).ToString();
         }
 
-    internal static uint IpStringToUInt32 (string address)      { return BytesToUInt32 (IPAddress.Parse (address).GetAddressBytes(), 0); }
+    internal static uint IpStringToUInt32 (string address)      { return SwapUInt32Bytes (BytesToUInt32 (IPAddress.Parse (address).GetAddressBytes(), 0)); }
 
     internal static uint IpAddressToUInt32 (IPAddress address)        { return BytesToUInt32 (address.GetAddressBytes(), 0); }
 
