@@ -114,13 +114,13 @@ namespace collector.Filters
     /// </summary>
     private bool CheckIP(long ip, List<long> ips, List<RuleNetwork> ranges, bool NOT)
     {
-      // An empty or null address list makes the side match everything. Ranges can only turn a miss
+      // A side with no addresses and no ranges matches everything. Ranges can only turn a miss
       // into a match, never a match into a miss.
       bool match = false;
 
       if (ips == null || ips.Count <= 0)
       {
-        match = true;
+        match = (ranges == null || ranges.Count <= 0);
       }
       else
       {
