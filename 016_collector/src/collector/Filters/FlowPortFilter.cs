@@ -224,16 +224,16 @@ namespace collector.Filters
     {
       bool match = false;
 
-      // An empty or null port list matches every port. Ranges can then only add matches, never
-      // remove them.
-      if (ports == null || ports.Count <= 0)
+      // A side with no ports and no ranges matches every port. Otherwise the port must be listed
+      // or fall within a range.
+      if ((ports == null || ports.Count <= 0) && (ranges == null || ranges.Count <= 0))
       {
         match = true;
       }
       else
       {
         // The int port is widened to long to compare against the long list.
-        if (ports.Contains(PortNumber))
+        if (ports != null && ports.Contains(PortNumber))
         {
           match = true;
         }
