@@ -72,15 +72,14 @@ namespace collector.Filters
     {
       bool match = false;
 
-      // With no single protocols listed, every protocol matches before the ranges are looked at.
-      // Ranges then cannot reject anything.
-      if (lsProtocols == null || lsProtocols.Count <= 0) // If the protocol filterList contains no protocols
+      // With no single protocols and no ranges listed, every protocol matches.
+      if ((lsProtocols == null || lsProtocols.Count <= 0) && (lsRanges == null || lsRanges.Count <= 0)) // If the filterList contains no protocols and no ranges
       {
         match = true;
       }
       else
       {
-        if (this.lsProtocols.Contains(protocolID)) match = true;
+        if (this.lsProtocols != null && this.lsProtocols.Contains(protocolID)) match = true;
       }
 
       if (this.lsRanges != null && this.lsRanges.Count > 0)
