@@ -162,8 +162,9 @@ namespace collector.Filters
     {
       long ipInt = ((RuleNetwork)obj).GetFromIp();
 
-      // Equal fromIp values return 1, so this method never reports two networks as equal.
-      if (this.fromIp >= ipInt) return 1;
+      // Equal fromIp values return 0, so networks sharing a start address are reported as equal.
+      if (this.fromIp > ipInt) return 1;
+      if (this.fromIp == ipInt) return 0;
       return -1;
     }
 
