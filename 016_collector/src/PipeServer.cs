@@ -154,8 +154,9 @@ internal sealed class PipeServer
                         {
                             // Each read is handled as one message, so a message longer than 4096
                             // bytes or split by the sender arrives in pieces.
-                            if (this.messageHandler != null)
-                                this.messageHandler(client, new ASCIIEncoding().GetString(buffer, 0, read));
+                            PipeMessageHandler handler = this.messageHandler;
+                            if (handler != null)
+                                handler(client, new ASCIIEncoding().GetString(buffer, 0, read));
                         }
                         else
                             break;
