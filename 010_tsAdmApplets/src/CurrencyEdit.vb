@@ -549,6 +549,7 @@ Public Class CurrencyEdit
     ''' list keeps the old name.
     ''' </summary>
     Private Sub mtlvColumnOrderList_CellEditFinishing(ByVal sender As Object, ByVal e As BrightIdeasSoftware.CellEditEventArgs) Handles lstCurrencyNames.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Dim oOriginal, oUpdated As Obneren.DAL.CurrencyName
         Cursor.Current = Cursors.WaitCursor
         Using conn As New SqlClient.SqlConnection(mstrConnectionString)

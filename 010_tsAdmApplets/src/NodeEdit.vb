@@ -538,6 +538,7 @@ Partial Public Class NodeEdit
 
     'Pastes the new label.
     Private Sub olvPBXs_CellEditFinishing(sender As Object, e As CellEditEventArgs) Handles PbxListView.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
 
         Using oConn As New SqlConnection(msConnection)

@@ -439,6 +439,7 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
 #Region "ObjectListView events"
 
     Private Sub lstExpire_CellEditFinishing(ByVal sender As Object, ByVal e As CellEditEventArgs) Handles lstPlans.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Dim mOldPlan, mNewPlan As Plane
 
         Cursor.Current = Cursors.WaitCursor  'Set the Cursor to an hourglass

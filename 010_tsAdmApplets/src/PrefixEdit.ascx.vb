@@ -577,6 +577,7 @@ Partial Public Class PrefixEdit
 
     Private Sub Component_CellEditFinishing(ByVal sender As Object, _
                                             ByVal e As BrightIdeasSoftware.CellEditEventArgs) Handles lstPrefixes.CellEditFinishing
+        If e.Cancel Then Exit Sub
 
         Cursor.Current = Cursors.WaitCursor
         Using objConnection As New SqlConnection(m_ConnectionString)

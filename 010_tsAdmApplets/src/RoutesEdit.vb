@@ -477,6 +477,7 @@ Imports tsAdmApplets.Obneren.DAL
     End Sub
 
     Private Sub lstRoutes_CellEditFinishing(ByVal sender As Object, ByVal e As BrightIdeasSoftware.CellEditEventArgs) Handles lstRoutes.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
         Using Connection As New SqlConnection(m_SqlConString)
             Try

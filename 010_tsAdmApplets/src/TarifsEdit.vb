@@ -687,6 +687,7 @@ Public Class TarifsEdit
     End Sub
 
     Private Sub lstTarifs_CellEditFinishing(ByVal sender As Object, ByVal e As BrightIdeasSoftware.CellEditEventArgs) Handles lstTarifs.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Dim t As Obneren.DAL.TarifView
         Dim p As Obneren.DAL.TarifView
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor

@@ -571,6 +571,7 @@ Partial Public Class frmTarifEdit
     End Sub
 
     Private Sub olvTarifModifiers_CellEditFinishing(sender As Object, e As CellEditEventArgs) Handles olvTarifModifiers.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Dim rate As TarifModifier = DirectCast(e.RowObject, TarifModifier)
         Dim cursetting As TarifSetting
         Dim oldValue As Object = e.Value
