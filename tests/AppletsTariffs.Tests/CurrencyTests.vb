@@ -66,6 +66,11 @@ Public Class CurrencyTests
         List.FinishCellEdit(False)
         Assert.NotNull(Listed(Tag))
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM CurrencyNames WHERE Name = @p0", Tag)))
+        ' A second one, its typed name cancelled with Escape, keeps its empty name.
+        DirectCast(Member("mnuAdd"), ToolStripItem).PerformClick()
+        List.Controls.OfType(Of TextBox).Single().Text = Tag & "x"
+        List.FinishCellEdit(True)
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM CurrencyNames WHERE Name = @p0", Tag & "x")))
     End Sub
 
     <Fact>

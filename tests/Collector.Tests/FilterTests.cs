@@ -31,5 +31,12 @@ public class FilterTests
         Assert.True(filter.TestPacket(Flow(6, 40000, 80)));
         Assert.False(filter.TestPacket(Flow(6, 40000, 443)));
         Assert.False(filter.TestPacket(Flow(17, 40000, 80)));
+
+        // Comma lists and ranges: a side or a protocol rule with ranges alone passes only what they hold.
+        filter = Filter("<Filter><Ports><Src>30000-50000</Src><Dst>80,1000-2000</Dst></Ports><Protocols>6-17</Protocols></Filter>");
+        Assert.True(filter.TestPacket(Flow(17, 40000, 1500)));
+        Assert.False(filter.TestPacket(Flow(6, 40000, 443)));
+        Assert.False(filter.TestPacket(Flow(6, 1, 80)));
+        Assert.False(filter.TestPacket(Flow(1, 40000, 80)));
     }
 }

@@ -313,7 +313,10 @@ public class ResultsTests
         string html = Path.GetTempFileName(), xml = Path.GetTempFileName();
         try
         {
-            using (ResultsForm results = new ResultsForm(Comparison(new CompareProfile { Name = "Operator" }, new CompareProfile { Name = "Obneren" }), new CompareProfile { Name = "Operator" }, new CompareProfile { Name = "Obneren" }))
+            DataSet data = Comparison(new CompareProfile { Name = "Operator" }, new CompareProfile { Name = "Obneren" });
+            // A call at midnight: its SpreadsheetML DateTime takes the T separator too.
+            data.Tables["results"].Rows[0]["MasterDate"] = new DateTime(2026, 12, 1);
+            using (ResultsForm results = new ResultsForm(data, new CompareProfile { Name = "Operator" }, new CompareProfile { Name = "Obneren" }))
             {
                 results.Show();
                 results.ExportFile(html, 1);
@@ -322,6 +325,7 @@ public class ResultsTests
                 string sheet = File.ReadAllText(xml);
                 Assert.Contains("urn:schemas-microsoft-com:office:spreadsheet", sheet);
                 Assert.Contains("74959999999", sheet);
+                Assert.Contains(">2026-12-01T00:00:00<", sheet);
                 Assert.EndsWith("</Workbook>\n", sheet);
                 Assert.False(Get<ToolStripProgressBar>(results, "statusProgressBar").Visible);
             }
