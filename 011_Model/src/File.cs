@@ -74,7 +74,7 @@ public partial class LocalizedEnumConverter : System.ComponentModel.EnumConverte
    private string GetValueText(System.Globalization.CultureInfo culture, object value)
    {
       System.Type type = value.GetType();
-      string resourceName = string.Format("{0}_{1}", (object)type.Name, (object)value.ToString());
+      string resourceName = string.Format("{0}_{1}", type.Name, value.ToString());
       string text = resourceManager.GetString(resourceName, culture);
       if (text == null)
       {
@@ -116,7 +116,7 @@ public partial class LocalizedEnumConverter : System.ComponentModel.EnumConverte
             }
             else
             {
-               result = string.Format("{0}, {1}", (object)result, (object)flagText);
+               result = string.Format("{0}, {1}", result, flagText);
             }
          }
       }
@@ -165,7 +165,7 @@ public partial class LocalizedEnumConverter : System.ComponentModel.EnumConverte
 
    public override object ConvertTo(System.ComponentModel.ITypeDescriptorContext context, System.Globalization.CultureInfo culture, object value, System.Type destinationType)
    {
-      if (value != null && (object)destinationType == (object)typeof(string))
+      if (value != null && destinationType == typeof(string))
       {
          string text = isFlags ? GetFlagValueText(culture, value) : GetValueText(culture, value);
          return text;
@@ -176,7 +176,7 @@ public partial class LocalizedEnumConverter : System.ComponentModel.EnumConverte
    public static string ToInvariantString(System.Enum value)
    {
       System.ComponentModel.TypeConverter converter = System.ComponentModel.TypeDescriptor.GetConverter(value.GetType());
-      return converter.ConvertToString((object)value);
+      return converter.ConvertToString(value);
    }
 
    public static System.Collections.Generic.List<System.Collections.Generic.KeyValuePair<System.Enum, string>> GetEnumValueNames(System.Type type, System.Globalization.CultureInfo culture)
@@ -185,7 +185,7 @@ public partial class LocalizedEnumConverter : System.ComponentModel.EnumConverte
       System.ComponentModel.TypeConverter converter = System.ComponentModel.TypeDescriptor.GetConverter(type);
       foreach (System.Enum value in System.Enum.GetValues(type))
       {
-         System.Collections.Generic.KeyValuePair<System.Enum, string> pair = new System.Collections.Generic.KeyValuePair<System.Enum, string>(value, converter.ConvertToString((System.ComponentModel.ITypeDescriptorContext)null, culture, (object)value));
+         System.Collections.Generic.KeyValuePair<System.Enum, string> pair = new System.Collections.Generic.KeyValuePair<System.Enum, string>(value, converter.ConvertToString(null, culture, value));
          result.Add(pair);
       }
       return result;
@@ -234,12 +234,12 @@ public sealed class CompareTable
 
       System.Data.DataColumn masterDate = new System.Data.DataColumn("MasterDate", typeof(System.DateTime));
       masterDate.AllowDBNull = true;
-      masterDate.Caption = string.Format(StringResources.HeaderDate(), (object)GetMasterProfile().Name);
+      masterDate.Caption = string.Format(StringResources.HeaderDate(), GetMasterProfile().Name);
       table.Columns.Add(masterDate);
 
       System.Data.DataColumn slaveDate = new System.Data.DataColumn("SlaveDate", typeof(System.DateTime));
       slaveDate.AllowDBNull = true;
-      slaveDate.Caption = string.Format(StringResources.HeaderDate(), (object)GetSlaveProfile().Name);
+      slaveDate.Caption = string.Format(StringResources.HeaderDate(), GetSlaveProfile().Name);
       table.Columns.Add(slaveDate);
 
       System.Data.DataColumn dateDelta = new System.Data.DataColumn("DateDelta", typeof(System.TimeSpan));
@@ -247,23 +247,23 @@ public sealed class CompareTable
       table.Columns.Add(dateDelta);
 
       System.Data.DataColumn masterDuration = new System.Data.DataColumn("MasterDuration", typeof(int));
-      masterDuration.Caption = string.Format(StringResources.HeaderDuration(), (object)GetMasterProfile().Name);
+      masterDuration.Caption = string.Format(StringResources.HeaderDuration(), GetMasterProfile().Name);
       table.Columns.Add(masterDuration);
 
       System.Data.DataColumn slaveDuration = new System.Data.DataColumn("SlaveDuration", typeof(int));
-      slaveDuration.Caption = string.Format(StringResources.HeaderDuration(), (object)GetSlaveProfile().Name);
+      slaveDuration.Caption = string.Format(StringResources.HeaderDuration(), GetSlaveProfile().Name);
       table.Columns.Add(slaveDuration);
 
       System.Data.DataColumn masterNumber = new System.Data.DataColumn("MasterDialnumber", typeof(string));
-      masterNumber.Caption = string.Format(StringResources.HeaderNumber(), (object)GetMasterProfile().Name);
+      masterNumber.Caption = string.Format(StringResources.HeaderNumber(), GetMasterProfile().Name);
       table.Columns.Add(masterNumber);
 
       System.Data.DataColumn slaveNumber = new System.Data.DataColumn("SlaveDialnumber", typeof(string));
-      slaveNumber.Caption = string.Format(StringResources.HeaderNumber(), (object)GetSlaveProfile().Name);
+      slaveNumber.Caption = string.Format(StringResources.HeaderNumber(), GetSlaveProfile().Name);
       table.Columns.Add(slaveNumber);
 
       System.Data.DataColumn slaveOriginalNumber = new System.Data.DataColumn("SlaveDialnumberOriginal", typeof(string));
-      slaveOriginalNumber.Caption = string.Format(StringResources.HeaderOrigNumber(), (object)GetSlaveProfile().Name);
+      slaveOriginalNumber.Caption = string.Format(StringResources.HeaderOrigNumber(), GetSlaveProfile().Name);
       table.Columns.Add(slaveOriginalNumber);
 
       System.Data.DataColumn durationDelta = new System.Data.DataColumn("DurationDelta", typeof(System.TimeSpan));
@@ -275,7 +275,7 @@ public sealed class CompareTable
       table.Columns.Add(masterCost);
 
       System.Data.DataColumn slaveCost = new System.Data.DataColumn("SlaveCost", typeof(decimal));
-      slaveCost.Caption = string.Format(StringResources.HeaderCostOf(), (object)GetSlaveProfile().Name);
+      slaveCost.Caption = string.Format(StringResources.HeaderCostOf(), GetSlaveProfile().Name);
       table.Columns.Add(slaveCost);
 
       System.Data.DataColumn costDelta = new System.Data.DataColumn("CostDelta", typeof(decimal));
@@ -307,13 +307,13 @@ public sealed class CompareTable
          switch (markState)
          {
             case 0:
-               row["SERVICE"] = (object)1;
+               row["SERVICE"] = 1;
                break;
             case 1:
-               row["SERVICE"] = (object)0;
+               row["SERVICE"] = 0;
                break;
             default:
-               row["SERVICE"] = (object)2;
+               row["SERVICE"] = 2;
                break;
          }
          table.Rows.Add(row);
@@ -488,7 +488,7 @@ internal sealed class CallsImporter
                            continue;
                         }
                      }
-                     row[field.Name] = (object)value;
+                     row[field.Name] = value;
                   }
                   catch
                   {
@@ -527,7 +527,7 @@ internal sealed class CallsImporter
 
    private bool ImportExcel(string path)
    {
-      string connectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source = {0}; Extended Properties=\"Excel 8.0;HDR={1}\"", (object)path, (object)(Format.FirstRowContent == Model.FixedText.FileFormat.EnumFirstRowContent.ColumnHeaders ? "YES" : "NO"));
+      string connectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source = {0}; Extended Properties=\"Excel 8.0;HDR={1}\"", path, Format.FirstRowContent == Model.FixedText.FileFormat.EnumFirstRowContent.ColumnHeaders ? "YES" : "NO");
       using (System.Data.OleDb.OleDbConnection connection = new System.Data.OleDb.OleDbConnection(connectionString))
       {
          try
@@ -537,7 +537,7 @@ internal sealed class CallsImporter
             restrictions[3] = "TABLE";
             System.Data.DataTable schema = connection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, restrictions);
             string sheetName = schema.Rows[0].ItemArray[2].ToString();
-            string query = string.Format("SELECT * FROM [{0}]", (object)sheetName);
+            string query = string.Format("SELECT * FROM [{0}]", sheetName);
             System.Data.OleDb.OleDbDataAdapter adapter = new System.Data.OleDb.OleDbDataAdapter(query, connection);
             if (CallData.Tables["calls"] != null)
             {
@@ -610,7 +610,7 @@ internal sealed class CallsImporter
 
    private bool ImportDbase(string path)
    {
-      string connectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source = {0}; Extended Properties=DBASE III", (object)System.IO.Path.GetDirectoryName(path));
+      string connectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source = {0}; Extended Properties=DBASE III", System.IO.Path.GetDirectoryName(path));
       using (System.Data.OleDb.OleDbConnection connection = new System.Data.OleDb.OleDbConnection(connectionString))
       {
          try
@@ -620,7 +620,7 @@ internal sealed class CallsImporter
             restrictions[3] = "TABLE";
             connection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, restrictions);
             string tableName = System.IO.Path.GetFileNameWithoutExtension(path);
-            string query = string.Format("SELECT * FROM [{0}]", (object)tableName);
+            string query = string.Format("SELECT * FROM [{0}]", tableName);
             System.Data.OleDb.OleDbDataAdapter adapter = new System.Data.OleDb.OleDbDataAdapter(query, connection);
             if (CallData.Tables["calls"] != null)
             {

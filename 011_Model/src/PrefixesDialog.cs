@@ -43,7 +43,7 @@ public sealed class PrefixesDialog : System.Windows.Forms.Form {
         NumberPrefix prefix = new NumberPrefix();
         // The editor binds directly to the new rule, which joins Prefixes only on OK. A cancelled
         // rule is dropped.
-        editor.PrefixBindingSource.DataSource = ((object)(prefix));
+        editor.PrefixBindingSource.DataSource = prefix;
         if ((editor.ShowDialog() == System.Windows.Forms.DialogResult.OK)) {
             this.Prefixes.Add(prefix);
             string[] columns = new string[]{prefix.Prefix, prefix.ReplaceTo};

@@ -106,7 +106,7 @@ public sealed class CollectorService : ServiceBase
                     m_Config.Filter.IsEmpty() ? ErrorResources.GetErrorText08() : ErrorResources.GetErrorText09());
                 Logger.LogStatusFormat<string>(ErrorResources.GetErrorText10(), m_Config.TextLogPath);
                 Logger.LogStatus(m_Config.AggregateType == FlowCollectorConfig.AggregatorTypeEnum.FlansysDatabase
-                    ? string.Format(ErrorResources.GetErrorText22(), (object)m_Config.MaxRecordsInBuffer)
+                    ? string.Format(ErrorResources.GetErrorText22(), m_Config.MaxRecordsInBuffer)
                     : ErrorResources.GetErrorText12());
             }
         }

@@ -33,7 +33,7 @@ internal sealed class IpcListener
                 if (data != null)
                 {
                     if (data != string.Empty)
-                        this.channelHandler(data, (object)null);
+                        this.channelHandler(data, null);
                 }
             }
         }
@@ -45,7 +45,7 @@ internal sealed class IpcListener
 
     public void Start()
     {
-        this.readThread.Start((object)this.channel);
+        this.readThread.Start(this.channel);
     }
 
     public void Stop()

@@ -24,7 +24,7 @@ public sealed class Ledger
 
     public string LoadRecords(SqlConnection connection)
     {
-        SqlDataReader reader = (SqlDataReader)null;
+        SqlDataReader reader = null;
         string query = "SELECT TimeCreated,Version,UrgencyLevel,IP, ZmienKursuUrgency FROM udf_GetCurrency() ORDER BY TimeCreated ASC";
         try
         {

@@ -12,7 +12,7 @@ using System.Threading;
 /// </summary>
 internal sealed class PipeServer
 {
-    private PipeMessageHandler messageHandler = (PipeMessageHandler)null;
+    private PipeMessageHandler messageHandler = null;
     private string pipeName;
     private Thread listenThread;
     private bool running;
@@ -120,14 +120,14 @@ internal sealed class PipeServer
                 }
                 PipeClient newClient = new PipeClient();
                 newClient.Handle = handle;
-                Monitor.Enter((object)(this.clients));
+                Monitor.Enter(this.clients);
                 try
                 {
                     this.clients.Add(newClient);
                 }
                 finally
                 {
-                    Monitor.Exit((object)(this.clients));
+                    Monitor.Exit(this.clients);
                 }
                 new Thread(new ParameterizedThreadStart(state =>
                 {
@@ -164,16 +164,16 @@ internal sealed class PipeServer
                     client.Stream.Close();
                     client.Handle.Close();
                     List<PipeClient> list;
-                    Monitor.Enter((object)(list = this.clients));
+                    Monitor.Enter(list = this.clients);
                     try
                     {
                         this.clients.Remove(client);
                     }
                     finally
                     {
-                        Monitor.Exit((object)list);
+                        Monitor.Exit(list);
                     }
-                })).Start((object)newClient);
+                })).Start(newClient);
             }
         }
         catch (ThreadAbortException)

@@ -35,7 +35,7 @@ internal sealed class Reading2
 
     public override string ToString()
     {
-        return string.Format("{0} {1} - {2}", (object)this.Kind, (object)NetworkByteHelper.UInt32ToIpString(this.StartTime), (object)NetworkByteHelper.UInt32ToIpString(this.EndTime));
+        return string.Format("{0} {1} - {2}", this.Kind, NetworkByteHelper.UInt32ToIpString(this.StartTime), NetworkByteHelper.UInt32ToIpString(this.EndTime));
     }
 
     public sealed class ReadingDistanceComparer : IComparer<Reading2>

@@ -104,7 +104,7 @@ public sealed partial class SyncManager
     private void StartTimers()
     {
         // Due time 0 runs maintenance right away, then every hour.
-        this.maintenanceTimer = new System.Threading.Timer(new TimerCallback(this.RunMaintenance), (object)null, 0, 3600000);
+        this.maintenanceTimer = new System.Threading.Timer(new TimerCallback(this.RunMaintenance), null, 0, 3600000);
         // The flush interval is read once here, so changing IntervalMs later does not change the
         // timer.
         this.flushTimer = new System.Timers.Timer((double)this.GetIntervalMs());
@@ -134,7 +134,7 @@ public sealed partial class SyncManager
                 connection.Open();
                 SqlCommand command = StoredProcedureFactory.CreateStoredProcedureCommand(connection, "usp_DeleteOldPartitions_SC", true);
                 // The current time is sent as the oldest partition date to keep.
-                command.Parameters["@oldestPartitionDT"].Value = (object)new SqlDateTime(DateTime.Now);
+                command.Parameters["@oldestPartitionDT"].Value = new SqlDateTime(DateTime.Now);
                 object result = command.ExecuteScalar();
                 // Full maintenance runs only when the delete procedure returns a value that parses
                 // as true; other text makes bool.Parse throw into the catch.
@@ -203,9 +203,9 @@ public sealed partial class SyncManager
                 {
                     connection.Open();
                     SqlCommand command = StoredProcedureFactory.CreateStoredProcedureCommand(connection, "usp_IPNMSB2_SET_IPv4_SC", true);
-                    command.Parameters["@starts"].Value = (object)address;
-                    command.Parameters["@startsStr"].Value = (object)NetworkByteHelper.UInt32ToIpString(address);
-                    command.Parameters["@ipidentifier"].Value = (object)1;
+                    command.Parameters["@starts"].Value = address;
+                    command.Parameters["@startsStr"].Value = NetworkByteHelper.UInt32ToIpString(address);
+                    command.Parameters["@ipidentifier"].Value = 1;
                     command.ExecuteNonQuery();
                     // The first parameter is read as the new id after execution; the cache is not
                     // locked, so concurrent callers can both register the same address.
@@ -238,11 +238,10 @@ public sealed partial class SyncManager
                 {
                     connection.Open();
                     SqlCommand command = StoredProcedureFactory.CreateStoredProcedureCommand(connection, "usp_AppPorts_INSERT_SC", true);
-                    command.Parameters["@porttype"].Value = (object)portType;
+                    command.Parameters["@porttype"].Value = portType;
                     SqlParameter nameParameter = command.Parameters["@portnazwa"];
-                    nameParameter.Value = (object)
-                      ("App_Port_" + portType + "_" + NetworkByteHelper.UInt32ToIpString(port) + "_");
-                    command.Parameters["@starts"].Value = (object)port;
+                    nameParameter.Value = "App_Port_" + portType + "_" + NetworkByteHelper.UInt32ToIpString(port) + "_";
+                    command.Parameters["@starts"].Value = port;
                     command.ExecuteNonQuery();
                     this.appPorts.Add(key, true);
                 }

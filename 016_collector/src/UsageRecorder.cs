@@ -160,7 +160,7 @@ public sealed partial class UsageRecorder
 
             Thread tmp_thrtTrans = new Thread(new ParameterizedThreadStart(WriteCharges));
             tmp_thrtTrans.Name = "DbUpdate"; tmp_thrtTrans.IsBackground = true;
-            tmp_thrtTrans.Start((object)tmp_y);
+            tmp_thrtTrans.Start(tmp_y);
         }
     }
     // -----------------------/

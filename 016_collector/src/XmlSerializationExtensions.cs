@@ -62,13 +62,13 @@ public static class XmlSerializationExtensions
 	{
 		XmlSerializer xmlSerializer = new XmlSerializer(typeof(T));
 		MemoryStream stream = new MemoryStream(Encoding.UTF8.GetBytes(xml));
-		return (T)((object)xmlSerializer.Deserialize(stream));
+		return (T)xmlSerializer.Deserialize(stream);
 	}
 
 	public static T LoadFromFile<T>(this T value, string path)
 	{
 		XmlSerializer xmlSerializer = new XmlSerializer(typeof(T));
 		MemoryStream stream = new MemoryStream(File.ReadAllBytes(path));
-		return (T)((object)xmlSerializer.Deserialize(stream));
+		return (T)xmlSerializer.Deserialize(stream);
 	}
 }
