@@ -454,12 +454,12 @@ public sealed class FlowFileWriter
                                 {
                                     FlowTemplate tempCreate = null;
                                     var templKey = new TemplateEntry();
-                                    templKey.Type = setHeader.flowsetID;
+                                    templKey.TemplateId = setHeader.flowsetID;
                                     // Templates are keyed by exporter address, Word4 value and
                                     // template ID, so two exporters that use the same template ID
                                     // do not overwrite each other.
-                                    templKey.Offset = NetworkByteHelper.IpAddressToUInt32(iPAddress);
-                                    templKey.Length = nfPackHeader1.Word4;
+                                    templKey.ExporterAddress = NetworkByteHelper.IpAddressToUInt32(iPAddress);
+                                    templKey.SourceId = nfPackHeader1.Word4;
 
                                     if (templates.TryGetValue(templKey, out tempCreate))
                                     {
@@ -542,9 +542,9 @@ public sealed class FlowFileWriter
                                             parsedLength += templateHeader.fieldCount * Marshal.SizeOf(typeof(NFStructures.V9TemplateField));
 
                                             var templKey = new TemplateEntry();
-                                            templKey.Type = templateHeader.templateId;
-                                            templKey.Offset = NetworkByteHelper.IpAddressToUInt32(iPAddress);
-                                            templKey.Length = nfPackHeader1.Word4;
+                                            templKey.TemplateId = templateHeader.templateId;
+                                            templKey.ExporterAddress = NetworkByteHelper.IpAddressToUInt32(iPAddress);
+                                            templKey.SourceId = nfPackHeader1.Word4;
 
                                             lock (templates)
                                             {
@@ -618,9 +618,9 @@ public sealed class FlowFileWriter
                                 try
                                 {
                                     var templKey = new TemplateEntry();
-                                    templKey.Type = setHeader.setId;
-                                    templKey.Offset = NetworkByteHelper.IpAddressToUInt32(iPAddress);
-                                    templKey.Length = ipfixHeader.Word3;
+                                    templKey.TemplateId = setHeader.setId;
+                                    templKey.ExporterAddress = NetworkByteHelper.IpAddressToUInt32(iPAddress);
+                                    templKey.SourceId = ipfixHeader.Word3;
 
                                     Batch tempCreate = null;
                                     if (ipfix_templates.TryGetValue(templKey, out tempCreate))
@@ -694,9 +694,9 @@ public sealed class FlowFileWriter
                                         parsedLength += batch.GetSecondaryCount() * 4;
 
                                         var templKey = new TemplateEntry();
-                                        templKey.Type = templateHeader.templateId;
-                                        templKey.Offset = NetworkByteHelper.IpAddressToUInt32(iPAddress);
-                                        templKey.Length = ipfixHeader.Word3;
+                                        templKey.TemplateId = templateHeader.templateId;
+                                        templKey.ExporterAddress = NetworkByteHelper.IpAddressToUInt32(iPAddress);
+                                        templKey.SourceId = ipfixHeader.Word3;
 
                                         lock (ipfix_templates)
                                         {

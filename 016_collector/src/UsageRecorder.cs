@@ -109,9 +109,9 @@ public sealed partial class UsageRecorder
                 throw new Exception("Clearing object markup list (db) in database failed.");
             #endregion
             #region Clear Site Storage and UCSpace Database
-            string tmp_connStr = ledger.LoadRecords(dbConnection);
-            if (tmp_connStr != string.Empty)
-                throw new Exception(@"Trying to connect to site storage and ucspace databases failed: " + tmp_connStr);
+            string tmp_loadError = ledger.LoadRecords(dbConnection);
+            if (tmp_loadError != string.Empty)
+                throw new Exception(@"Trying to connect to site storage and ucspace databases failed: " + tmp_loadError);
             #endregion
 
             statisticsStore.SetConnection(dbConnection);
@@ -166,9 +166,9 @@ public sealed partial class UsageRecorder
     // -----------------------/
     public void CheckFees()
     {
-        string tmp_connStr = ledger.LoadRecords(dbConnection);
-        if (tmp_connStr != string.Empty)
-            Logger.LogErrorFormat("Trying to connect to site storage and ucspace databases failed: {0}", tmp_connStr);
+        string tmp_loadError = ledger.LoadRecords(dbConnection);
+        if (tmp_loadError != string.Empty)
+            Logger.LogErrorFormat("Trying to connect to site storage and ucspace databases failed: {0}", tmp_loadError);
     }
     // -----------------------/
     #region Accessors

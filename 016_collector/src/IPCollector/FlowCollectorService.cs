@@ -414,9 +414,9 @@ internal struct TwoWordBlock
 /// </summary>
 public struct TemplateEntry
 {
-	public ushort Type;
-	public uint Offset;
-	public uint Length;
+	public ushort TemplateId;
+	public uint ExporterAddress;
+	public uint SourceId;
 }
 
 public struct IndexedCountBlock
