@@ -157,8 +157,8 @@ public sealed class GridExporter
                     try
                     {
                         // Midnight values get the date-only style s22, and this test comes first.
-                        // Year 1899 values get the time-only style s21. Anything else gets s23,
-                        // for example "2009-07-20 15:02:25" becomes "2009-07-20T15:02:25".
+                        // Year 1899 values get the time-only style s21. Anything else gets s23.
+                        // Every value is written with the T separator, e.g. "2009-07-20T15:02:25".
                         if (type == typeof(System.DateTime))  
                         {   // resultat 2009-07-20T15:02:25.723
                             string value=((DateTime)val).ToString("yyyy-MM-dd'T'HH:mm:ss");
@@ -168,10 +168,7 @@ public sealed class GridExporter
                                 if  (value.Contains("1899"))
                                     res=string.Format("<Cell ss:StyleID=\"s21\"><Data ss:Type=\"DateTime\">{0}</Data></Cell>", value);
                                 else
-                                {
-                                    value =value.Replace(" ","T");
                                     res=string.Format("<Cell ss:StyleID=\"s23\"><Data ss:Type=\"DateTime\">{0}</Data></Cell>", value);
-                                }
                         }
                         else
                             if (type == typeof(System.TimeSpan))
