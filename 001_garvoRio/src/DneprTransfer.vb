@@ -137,9 +137,14 @@ Public Class DneprTransfer
             Do While k >= 0
                 ' Takes the text between the previous CR and this one, without either CR. For "ab"
                 ' CR "cd" CR: k=2 gives Substring(0,2)="ab", then k=5 gives Substring(3,2)="cd".
-                ' ProcessLine returns the line's length, so CallCounter adds up characters of
-                ' stored lines rather than counting calls.
-                CallCounter += ProcessLine(CurBuffer.Substring(LastEndOfLine + 1, k - 1 - LastEndOfLine))
+                ' ProcessLine returns 1 for a stored line, so CallCounter counts calls. A line that
+                ' fails is recorded in the last error and skipped.
+                Try
+                    CallCounter += ProcessLine(CurBuffer.Substring(LastEndOfLine + 1, k - 1 - LastEndOfLine))
+                Catch ex As Exception
+                    pLastErrorCode = Err.Number
+                    pLastErrorDescription = ex.Message
+                End Try
 
                 LastEndOfLine = k
                 SearchStart = k + 1
@@ -243,7 +248,7 @@ Public Class DneprTransfer
             TrunkID = CInt(s(27))
 
             ' Parameters persist on the command, so a route outside 1-4 with a trunk other than 16
-            ' leaves these four fields as the previous line set them.
+            ' clears these four fields.
             If RouteID = 4 Or TrunkID = 16 Then
                 CType(.Item("@CLID"), ADODB.Parameter).Value = s(9)
                 CType(.Item("@Originator"), ADODB.Parameter).Value = GetLineString(s(16), s(17))
@@ -264,6 +269,11 @@ Public Class DneprTransfer
                 CType(.Item("@Originator"), ADODB.Parameter).Value = s(9)
                 CType(.Item("@Terminator"), ADODB.Parameter).Value = s(11)
                 CType(.Item("@Dialnumber"), ADODB.Parameter).Value = ""
+            Else
+                CType(.Item("@CLID"), ADODB.Parameter).Value = ""
+                CType(.Item("@Originator"), ADODB.Parameter).Value = ""
+                CType(.Item("@Terminator"), ADODB.Parameter).Value = ""
+                CType(.Item("@Dialnumber"), ADODB.Parameter).Value = ""
             End If
 
             CType(.Item("@ParentCallID"), ADODB.Parameter).Value = DBNull.Value
@@ -271,7 +281,7 @@ Public Class DneprTransfer
 
         SendCallToServer(cmdAddCall, Me.ModuleEvents, Me.pLastRecordset)
 
-        Return CInt(Len(CurrentLine))
+        Return 1
 
     End Function
 
