@@ -48,6 +48,7 @@ Module modMain
                 If cmdAddCall.Parameters("@returncall").Value Then
                     rs = cmdAddCall.Execute(, , ADODB.CommandTypeEnum.adCmdStoredProc)
                     res = rs.Fields(0).Value
+                    rs.Close()
                 Else
                     cmdAddCall.Execute(, , ADODB.ExecuteOptionEnum.adExecuteNoRecords + ADODB.CommandTypeEnum.adCmdStoredProc)
                     res = cmdAddCall.Parameters("@callid").Value
