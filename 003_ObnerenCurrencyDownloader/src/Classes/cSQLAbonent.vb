@@ -123,6 +123,7 @@ Namespace Classes
             ' language setting. Any error leaves the result at 0.
             rec = GetRecordset("SELECT COUNT(ID) FROM ab_mc_abonents WHERE Getdate() BETWEEN ISNULL(ConnectDate,'19000101') AND ISNULL(DisconnectDate,'30000101')")
             CalculateAmount = rec.GetInt32(0)
+            rec.Close()
         End Function
 
         Function Delete(ByVal id As Integer) As Boolean
