@@ -1,6 +1,6 @@
 Namespace Classes
 ''' <summary>
-''' Subscriber account calls. Every method resumes past errors, so failures show up only as default
+''' Subscriber account calls. Every method except GetDebt resumes past errors, so failures show up only as default
 ''' results.
 ''' </summary>
 Class cSQLAccounts
@@ -113,13 +113,12 @@ Class cSQLAccounts
     End Function
 
     Public Function GetDebt(ByVal CurrentAbonentID As Integer, ByVal FirstDayOfMonth As Date) As Decimal
-        On Error Resume Next
+        On Error GoTo 0
         Dim cmd As SqlClient.SqlCommand = NewCommand("ab_accounts_getdebt", True)
         cmd.Parameters("@abonentid").Value = CurrentAbonentID
         cmd.Parameters("@todate").Value = FirstDayOfMonth
         cmd.ExecuteNonQuery()
-        ' If @debt comes back NULL or the call fails, the conversion error is skipped and the
-        ' result is 0.
+        ' If @debt comes back NULL or the call fails, the error is raised to the caller.
         Return (cmd.Parameters("@debt").Value)
         cmd = Nothing
     End Function
@@ -162,9 +161,8 @@ Class cSQLAccounts
         cmd.Parameters("@abonentid").Value = Abonentid
         cmd.Parameters("@recdate").Value = RecDate
         cmd.ExecuteNonQuery()
-        ' True is set on every path, including after an error in ExecuteNonQuery, so the result
-        ' says nothing about success.
-        WriteServices = True
+        ' False is set if ExecuteNonQuery raised an error, so the result reflects success.
+        WriteServices = (Err.Number = 0)
         cmd = Nothing
     End Function
 
@@ -174,8 +172,8 @@ Class cSQLAccounts
         cmd.Parameters("@pbxid").Value = pbxid
         cmd.Parameters("@recdate").Value = RecDate
         cmd.ExecuteNonQuery()
-        ' Reached even when execution failed, because errors resume at the next line.
-        Return True
+        ' Reached even when execution failed, because errors resume at the next line, so the error state is checked.
+        Return (Err.Number = 0)
         cmd = Nothing
     End Function
 
