@@ -130,8 +130,8 @@ Friend Class cSQLDN
     Function IsExist2(ByVal PBXID As Integer, ByVal DN As String, ByVal DateFrom As Date, ByVal DateTo As Date, ByVal AbonentId As Integer) As Boolean
         Dim cmd As System.Data.SqlClient.SqlCommand
 
-        If IsDBNull(DateFrom) Then DateFrom = DateSerial(1900, 1, 1)
-        If IsDBNull(DateTo) Then DateTo = DateSerial(3000, 1, 1)
+        If DateFrom = #12:00:00 AM# Then DateFrom = DateSerial(1900, 1, 1)
+        If DateTo = #12:00:00 AM# Then DateTo = DateSerial(3000, 1, 1)
         cmd = NewCommand("ab_mc_dnisexist2", True)
         cmd.Parameters("@PBXID").Value = PBXID
         cmd.Parameters("@abonentid").Value = AbonentId
