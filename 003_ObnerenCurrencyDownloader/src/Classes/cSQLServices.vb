@@ -6,7 +6,7 @@ Class cSQLServices
 	Public Function Add(ByVal Name As String) As Integer
 		' Errors are swallowed; a failed call returns 0 rather than raising.
 		On Error Resume Next
-		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_planeadd", True)
+		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_serviceadd", True)
 		cmd.Parameters("@name").Value = Name
 		cmd.ExecuteNonQuery()
 		Return cmd.Parameters(0).Value
@@ -15,7 +15,7 @@ Class cSQLServices
 	
 	Public Function Delete(ByVal id As Integer) As Boolean
 		On Error Resume Next
-		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_planedelete", True)
+		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_servicedelete", True)
 		cmd.Parameters("@id").Value = id
 		cmd.ExecuteNonQuery()
 		Return (CInt(cmd.Parameters(0).Value) <> 0)
@@ -30,13 +30,13 @@ Class cSQLServices
 	End Function
 	
 	Public Function List() As SqlClient.SqlDataReader
-		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_planelist", True)
+		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_servicelist", True)
 		Return cmd.ExecuteReader
 	End Function
 	
 	Public Function Save(ByVal id As Integer, ByVal Name As String, ByVal Description As String) As Boolean
 		On Error Resume Next
-		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_planesave", True)
+		Dim cmd As SqlClient.SqlCommand = NewCommand("ab_mc_servicesave", True)
 		cmd.Parameters("@id").Value = id
 		cmd.Parameters("@name").Value = Name
 		cmd.Parameters("@description").Value = Description
