@@ -5,14 +5,14 @@ Imports System.Runtime.Serialization.Formatters.Soap
 <Serializable(), System.Xml.Serialization.XmlRoot("CurrencyItem")> _
 Public Class CurrencyItem
 
-    <NonSerialized()> Private pUrl As String = ""
-    <NonSerialized()> Private pCurrencyCode As String = ""
-    <NonSerialized()> Private pStartkey1 As String = ""
-    <NonSerialized()> Private pStartkey2 As String = ""
-    <NonSerialized()> Private pRegExMatch As String = ""
-    <NonSerialized()> Private pEndKey As String = ""
-    <NonSerialized()> Private pFloatingPointChar As String = "."
-    <NonSerialized()> Private pFactor As Double = 1
+    Private pUrl As String = ""
+    Private pCurrencyCode As String = ""
+    Private pStartkey1 As String = ""
+    Private pStartkey2 As String = ""
+    Private pRegExMatch As String = ""
+    Private pEndKey As String = ""
+    Private pFloatingPointChar As String = "."
+    Private pFactor As Double = 1
 
 
     Public Property Url() As String
@@ -131,7 +131,7 @@ Public Class CurrencyItem
             End Try
         End With
         idx2 = InStr(1, buf, Me.Startkey1, CompareMethod.Text) + Len(Me.Startkey1) - 1
-        idx2 = InStr(idx2, buf, Me.Startkey2, CompareMethod.Text) + Len(Me.Startkey2) - 1
+        idx2 = InStr(Math.Max(idx2, 1), buf, Me.Startkey2, CompareMethod.Text) + Len(Me.Startkey2) - 1
 
         If Me.RegExMatch <> Nothing AndAlso Me.RegExMatch.Length > 0 Then
             Return CDec(Replace(System.Text.RegularExpressions.Regex.Match(buf, Me.RegExMatch).Value, Me.FloatingPointChar, System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator)) * CDec(Me.Factor)
