@@ -128,10 +128,10 @@ Public Class CurrencySettings
 
     Public Shared Function FromFile(ByVal Filename As String) As CurrencySettings
         Dim xs As New XmlSerializer(GetType(CurrencySettings))
-        Dim fs As New FileStream(Filename, FileMode.Open)
-
-        Dim Value As CurrencySettings = xs.Deserialize(fs)
-        fs.Close()
+        Dim Value As CurrencySettings
+        Using fs As New FileStream(Filename, FileMode.Open)
+            Value = xs.Deserialize(fs)
+        End Using
         Value.FileName = Filename
         Return Value
     End Function
