@@ -51,6 +51,7 @@ Public Class frmConfig
                 lstItems.SelectedItems(0).Text = itm.CurrencyCode
                 lstItems.SelectedItems(0).SubItems.AddRange(s)
             End If
+            frm.Dispose()
         End If
     End Sub
 
@@ -67,6 +68,7 @@ Public Class frmConfig
             lvi.Selected = True
             lvi = Nothing
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub mnuDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
