@@ -14,9 +14,10 @@ Module modMain
         Dim strDirectory As String = "Shared"
         If Environment.GetCommandLineArgs.Length > 2 Then strDirectory = Environment.GetCommandLineArgs(2)
         Try
-            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SOFTWARE\QuataRo\{0}\Culture", strDirectory), False)
-            Dim strCulture As String = key.GetValue("", "en", RegistryValueOptions.None).ToString()
-            My.Application.ChangeUICulture(strCulture)
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SOFTWARE\QuataRo\{0}\Culture", strDirectory), False)
+                Dim strCulture As String = key.GetValue("", "en", RegistryValueOptions.None).ToString()
+                My.Application.ChangeUICulture(strCulture)
+            End Using
         Catch
         End Try
 
@@ -49,7 +50,7 @@ Module modMain
             End If
         End While
         dlg.Dispose()
-        Environment.Exit(1)
+        Environment.Exit(Environment.ExitCode)
     End Sub
 
 End Module
