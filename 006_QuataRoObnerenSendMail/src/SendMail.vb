@@ -49,9 +49,13 @@ Public Class MailerConfiguration
     Public Shared Function FromFile(ByVal Name As String) As MailerConfiguration
         Dim FileName As String = Path.Combine(AppPaths.GetDataFolder(), Name + ".xml")
         Dim x As New XmlSerializer(GetType(MailerConfiguration))
-        Dim filestream As New FileStream(FileName, FileMode.Open)
-        Dim RetVal As MailerConfiguration = CType(x.Deserialize(filestream), MailerConfiguration)
-        filestream.Dispose()
+        Dim filestream As New FileStream(FileName, FileMode.Open, FileAccess.Read)
+        Dim RetVal As MailerConfiguration
+        Try
+            RetVal = CType(x.Deserialize(filestream), MailerConfiguration)
+        Finally
+            filestream.Dispose()
+        End Try
         Return RetVal
     End Function
 End Class
