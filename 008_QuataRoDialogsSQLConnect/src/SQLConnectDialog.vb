@@ -225,10 +225,12 @@ Public Class SQLConnectDialog
 
     Private Sub SQLServersListWorkerDoWork()
         Dim list As Object
+        Dim errorMessage As String = Nothing
         Try
             list = SQLConnectionHelper.EnumerateServers(True)
         Catch ex As Exception
             list = Nothing
+            errorMessage = ex.Message
         End Try
 
         ' A worker applies its result only while it is still the current thread. Cancel, closing
@@ -245,6 +247,11 @@ Public Class SQLConnectDialog
                                   cmbSQLServer.Items.AddRange(DirectCast(list, List(Of String)).ToArray)
                               End If
                               cmbSQLServer.DroppedDown = True
+                          Else
+                              cmbSQLServer.Items.Clear()
+                              If errorMessage IsNot Nothing Then
+                                  MessageBox.Show(errorMessage, My.Resources.SQLConnect.ErrorCaption)
+                              End If
                           End If
                       End Sub)
             SetControlsEnabled(True)
@@ -317,6 +324,7 @@ Public Class SQLConnectDialog
         Dim ConnectionInfo = DirectCast(param, SqlClient.SqlConnectionStringBuilder)
         Dim myConnection As New SqlClient.SqlConnection(ConnectionInfo.ConnectionString)
         Dim list As List(Of String)
+        Dim errorMessage As String = Nothing
 
         Try
             myConnection.Open()
@@ -324,6 +332,9 @@ Public Class SQLConnectDialog
             myConnection.Close()
         Catch ex As Exception
             list = Nothing
+            errorMessage = ex.Message
+        Finally
+            myConnection.Dispose()
         End Try
 
         ' Only the thread still recorded in CurrentThread may change the list. Results from a
@@ -333,6 +344,11 @@ Public Class SQLConnectDialog
                           If TypeOf list Is List(Of String) AndAlso Me.SQLConnectWorker.CancellationPending = False Then
                               cmbDatabaseName.Items.Clear()
                               cmbDatabaseName.Items.AddRange(list.ToArray)
+                          ElseIf list Is Nothing Then
+                              cmbDatabaseName.Items.Clear()
+                              If errorMessage IsNot Nothing Then
+                                  MessageBox.Show(String.Format(My.Resources.SQLConnect.CannotConnectTo, ConnectionInfo.DataSource, errorMessage), My.Resources.SQLConnect.ErrorCaption)
+                              End If
                           End If
                       End Sub)
             SetControlsEnabled(True)
