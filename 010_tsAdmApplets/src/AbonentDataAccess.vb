@@ -49,6 +49,7 @@ Friend NotInheritable Class AbonentDataAccess
                 .Parameters(SQL_PARAM_NUMSUBSECTION).Value = abondetail.GetSortOrder()
                 .ExecuteNonQuery()
             End With
+            Return abondetail.GetId()
         Else
             If (Me.cmdInsAbon Is Nothing) Then
                 Me.cmdInsAbon = MSSQL.NewCommand(connection, SQL_ABON_INSERTLONGNUMBERS, True)
