@@ -30,7 +30,7 @@ Friend NotInheritable Class AxFocusHost
         If color <= Int32.MaxValue Then
             Return CInt(color)
         Else
-            Return CInt(color - 4294967296UL)
+            Return CInt(CLng(color) - 4294967296L)
         End If
     End Function
 
@@ -125,8 +125,8 @@ Friend NotInheritable Class AxFocusHost
 #End Region
 
     ''' <summary>
-    ''' Acts only on Tab at the first or last selectable control, or inside one of them. It wraps
-    ''' focus forward when the last control is active and backward otherwise. The user control needs
+    ''' Acts only on Tab at the first or last selectable control, or inside one of them. It moves
+    ''' focus forward on Tab and backward on Shift+Tab, wrapping at the ends. The user control needs
     ''' at least one selectable control, or Contains is called on Nothing.
     ''' </summary>
     Friend Shared Sub HandleTabKey(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
@@ -146,7 +146,7 @@ Friend NotInheritable Class AxFocusHost
         Loop
 
         If ctrl Is last OrElse ctrl Is first OrElse last.Contains(ctrl) OrElse first.Contains(ctrl) Then
-            uc.SelectNextControl(ctrl, last Is uc.ActiveControl, True, True, True)
+            uc.SelectNextControl(ctrl, Not e.Shift, True, True, True)
         End If
     End Sub
 
