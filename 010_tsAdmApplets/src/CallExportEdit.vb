@@ -326,7 +326,7 @@ Public Class CallExportEdit
 
             Try
                 'Escríbe la configuración en el archivo XML
-                mSettings.ToFile("ExportScripts")
+                mSettings.ToFile(CALL_EXPORT_SETTINGS_FILENAME)
                 Me.mChanged = False
             Catch ex As Exception
                 MessageBox.Show(String.Format("An error has occurred while saving settings.{0}", ex.Message))
