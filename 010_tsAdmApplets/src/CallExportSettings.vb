@@ -65,7 +65,7 @@ Imports System.Xml.Serialization
 
         ' A missing file (the first run) gives the default settings.
         If Not File.Exists(L_FILEPATH) Then Return New CallExportSettings With {.Items = New List(Of CallItem)}
-        Using L_STREAM As FileStream = New FileStream(L_FILEPATH, FileMode.Open)
+        Using L_STREAM As FileStream = New FileStream(L_FILEPATH, FileMode.Open, FileAccess.Read)
             Dim L_ACN As CallExportSettings
             Try
 
