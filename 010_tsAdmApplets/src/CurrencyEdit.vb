@@ -424,8 +424,8 @@ Public Class CurrencyEdit
                 ActivateInPlaceEdit()
 
                 oDA = Nothing
-            Catch
-
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
 
@@ -462,8 +462,9 @@ Public Class CurrencyEdit
 
                             ' Remove the deleted objects from the list
                             lstCurrencyNames.RemoveObjects(itemsToDelete)
-                        Catch
-
+                        Catch ex As Exception
+                            lstCurrencyNames.RemoveObjects(itemsToDelete)
+                            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     End Using
                 End If
@@ -502,8 +503,8 @@ Public Class CurrencyEdit
                     End If
                 End Using
             End If
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -525,8 +526,8 @@ Public Class CurrencyEdit
 
                     oDA = Nothing
 
-                Catch
-
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End Using
         End If
@@ -677,16 +678,28 @@ Public Class CurrencyEdit
     End Sub
 
     ''' <summary>
-    ''' A new bold Font is created for each row matching mintMainID.
+    ''' One bold Font, created on first use, is shared by each row matching mintMainID.
     ''' </summary>
     Private Sub lstCurrencyNames_FormatRow(ByVal sender As Object, ByVal e As BrightIdeasSoftware.FormatRowEventArgs) Handles lstCurrencyNames.FormatRow
 
         Dim oCurrency As Obneren.DAL.CurrencyName = CType(e.Model, Obneren.DAL.CurrencyName)
 
         If (oCurrency.ID = mintMainID) Then
-            e.Item.Font = New Drawing.Font(e.Item.Font, FontStyle.Bold)
+            If (mfntMainBold Is Nothing) Then
+                mfntMainBold = New Drawing.Font(e.Item.Font, FontStyle.Bold)
+            End If
+            e.Item.Font = mfntMainBold
         End If
 
+    End Sub
+
+    Private mfntMainBold As Drawing.Font
+
+    Private Sub Me_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        If (mfntMainBold IsNot Nothing) Then
+            mfntMainBold.Dispose()
+            mfntMainBold = Nothing
+        End If
     End Sub
 #End Region
 

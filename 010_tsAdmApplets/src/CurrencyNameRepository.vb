@@ -41,7 +41,7 @@ Friend NotInheritable Class CurrencyNameRepository
         End Try
     End Function
     ''' <summary>
-    ''' Any exception is caught, and the function then returns 0, the default Integer value.
+    ''' Errors are passed to the caller.
     ''' </summary>
     Public Function ProcessCurrencyName(ByVal tarifID As Integer) As Integer
         Try
@@ -50,7 +50,7 @@ Friend NotInheritable Class CurrencyNameRepository
             cmd.ExecuteNonQuery()
             Return CInt(cmd.Parameters(0).Value)
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
