@@ -37,7 +37,7 @@ Friend NotInheritable Class CurrencyNameRepository
             cmd.CommandType = CommandType.Text
             Return CInt(cmd.ExecuteScalar())
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
     ''' <summary>
