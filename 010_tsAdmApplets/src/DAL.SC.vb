@@ -37,7 +37,9 @@ Friend NotInheritable Class DepartmentRepository
                 Try
                     cmd = MSSQL.NewCommand(mDB, "scnsListSLT", True)
                     With cmd
-                        .Parameters("@regid").Value = objParent.ID
+                        If objParent IsNot Nothing Then
+                            .Parameters("@regid").Value = objParent.ID
+                        End If
                         .Parameters("@ParentID").Value = 0
                     End With
                     Using dr As SqlDataReader = cmd.ExecuteReader()
