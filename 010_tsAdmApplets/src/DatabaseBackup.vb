@@ -438,6 +438,8 @@ Partial Public Class DatabaseBackup
     End Class
 
     Private Sub cmdCreateBackup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreateBackup.Click, mnuFullBackup.Click, mnuDiffBackup.Click
+        If pBackupThread IsNot Nothing Then Exit Sub
+
         Dim oSave As New SaveFileDialog
 
         With oSave
