@@ -60,6 +60,7 @@ Friend NotInheritable Class DatabaseUserRepository
         qry.CommandText = "USE [master]; ALTER LOGIN [{0}] WITH PASSWORD=N'{1}' , CHECK_POLICY=OFF , CHECK_EXPIRATION=OFF"
         qry.CommandText = String.Format(qry.CommandText, QuoteIdentifier(user.Login), QuoteLiteral(user.Password))
         qry.ExecuteNonQuery()
+        Return True
     End Function
 
     Public Sub CreateDatabaseUser(user As DatabaseUser)
@@ -77,7 +78,7 @@ Friend NotInheritable Class DatabaseUserRepository
         Try
             qry.ExecuteNonQuery()
         Catch e As SqlException
-            If e.ErrorCode <> -2146232060 Then
+            If e.Number <> 15025 AndAlso Not user.Login.Contains("\") Then
                 Throw e
             End If
         End Try
