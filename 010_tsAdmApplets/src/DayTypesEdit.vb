@@ -383,7 +383,8 @@ Partial Public Class DayTypesEdit
                         End With
                     End If
                 End Using
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
             End Try
         End Using
     End Sub
@@ -407,12 +408,14 @@ Partial Public Class DayTypesEdit
                             For Each objDayType In Me._tlvDayTypes.SelectedObjects
                                 ' Only rows whose Delete returned True are removed from the list.
                                 ' The list is changed once, after the loop finishes; if an
-                                ' exception stops the loop, no rows are removed from it.
+                                ' exception stops the loop, the rows deleted so far are removed in the Catch.
                                 If objDataAccessObject.Delete(objDayType) Then arrToRemove.Add(objDayType)
                             Next
                             objDataAccessObject = Nothing
                             Me.lstDayTypes.RemoveObjects(arrToRemove)
-                        Catch
+                        Catch ex As Exception
+                            Me.lstDayTypes.RemoveObjects(arrToRemove)
+                            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                         End Try
                     End Using
                 End If
@@ -448,7 +451,8 @@ Partial Public Class DayTypesEdit
                     End If
                 End Using
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
         End Try
     End Sub
 

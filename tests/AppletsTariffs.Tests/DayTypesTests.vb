@@ -14,7 +14,7 @@ Public Class DayTypesTests
     ''' <summary>
     ''' The page takes its year from its key (tree_&lt;year&gt;). Its toolbar stops at its hidden captions, so the user adds
     ''' a day type through the list's context menu: the dialog binds the new day type and its name goes to Description.
-    ''' (Storing it then stops at the hidden procedure name in DateModifierRepository.Insert.)
+    ''' (Storing it then stops at the hidden procedure name in DateModifierRepository.Insert, and the page shows that error.)
     ''' </summary>
     <Fact>
     Public Sub Add_BindsTheNewDayTypeOfTheYearShown()
@@ -28,11 +28,19 @@ Public Class DayTypesTests
             Assert.Equal(2026, applet.GetType().GetField("_CurrentYear", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(applet))
 
             Dim added As tsAdmApplets.Obneren.DAL.DateModifier = Nothing
+            Dim reported As Boolean = False
             Using user As New Timer With {.Interval = 300}
                 AddHandler user.Tick, Sub()
+                                          ' After OK the store stops at its hidden procedure name: the user closes the error it shows.
+                                          If added IsNot Nothing Then
+                                              For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot host AndAlso Not TypeOf x Is tsAdmApplets.frmDayType).ToList()
+                                                  f.Close()
+                                                  reported = True
+                                              Next
+                                              Return
+                                          End If
                                           Dim dialog = Application.OpenForms.OfType(Of tsAdmApplets.frmDayType).FirstOrDefault()
                                           If dialog Is Nothing Then Return
-                                          user.Stop()
                                           dialog.Controls.Find("txtName", True).Single().Text = "Founders day"
                                           dialog.ValidateChildren()
                                           Dim source = DirectCast(dialog.GetType().GetMethod("GetDataItemSource", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, Nothing), BindingSource)
@@ -43,6 +51,7 @@ Public Class DayTypesTests
                 DirectCast(applet.GetType().GetProperty("mnuAdd", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(applet), ToolStripItem).PerformClick()
             End Using
             Assert.Equal("Founders day", added.Description)
+            Assert.True(reported)
         Finally
             host.Close()
         End Try
