@@ -238,7 +238,8 @@ Partial Public Class IPCollectorEdit
         config.CompressionMode = System.Enum.Parse(GetType(FlowCollectorConfig.CompressionModeEnum), cmbCompressionMode.SelectedItem.ToString())
         config.NewLogPeriod = System.Enum.Parse(GetType(FlowCollectorConfig.NewLogPeriodEnum), cmbNewLogPeriod.SelectedItem.ToString())
         config.RespectTimeZone = chkRespectTimeZone.Checked
-        config.DatabaseFlushInterval = Convert.ToInt32(txtDatabaseSaveInterval.Text)
+        Dim flushInterval As Integer
+        If Integer.TryParse(txtDatabaseSaveInterval.Text, flushInterval) Then config.DatabaseFlushInterval = flushInterval
         Dim resOK As Boolean = QuataRo.Shared.Components.SerializeExtensions.Serializer.ToXMLFile(config, configFilePath)
 
         If resOK = False Then
