@@ -434,7 +434,8 @@ Imports BrightIdeasSoftware
                     End With
                 End Using
 
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
 
@@ -459,9 +460,8 @@ Imports BrightIdeasSoftware
 
                         For Each oNetwork As tsAdmApplets.Obneren.DAL.IPNetwork In mList.SelectedObjects
                             ' Only rows the repository reports as deleted leave the list. If a
-                            ' later delete throws, this loop stops and RemoveObjects is not
-                            ' reached, so rows already deleted stay visible until the next
-                            ' refresh.
+                            ' later delete throws, this loop stops and the rows already deleted
+                            ' are removed from the list before the error is shown.
                             If oNetworks.DeleteNetwork(oNetwork) Then
                                 aToDelete.Add(oNetwork)
                             End If
@@ -469,7 +469,9 @@ Imports BrightIdeasSoftware
                         oNetworks = Nothing
                         lstDayTypes.RemoveObjects(aToDelete)
 
-                    Catch
+                    Catch ex As Exception
+                        lstDayTypes.RemoveObjects(aToDelete)
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
 
                 End Using
@@ -533,7 +535,8 @@ Imports BrightIdeasSoftware
                 End With
             End If
 
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
