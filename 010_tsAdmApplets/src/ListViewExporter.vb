@@ -50,7 +50,7 @@ Friend NotInheritable Class ListViewExporter
                 For j As Integer = 0 To LVI.SubItems.Count - 1
                     ' Subitem j is matched to column j for the width check.
                     If bExportAll = True Or lvw.Columns(j).Width > 0 Then
-                        sLine = sLine + IIf(IsNumeric(LVI.SubItems(j).Text), LVI.SubItems(j).Text & vbTab, sTextQualifier & LVI.SubItems(j).Text & sDelimimiter)
+                        sLine = sLine + IIf(IsNumeric(LVI.SubItems(j).Text), LVI.SubItems(j).Text & vbTab, sTextQualifier & Replace(LVI.SubItems(j).Text, """", """""") & sDelimimiter)
                     End If
                 Next j
                 sContents = sContents & AddString(sLine, 1) & vbCrLf
@@ -61,13 +61,15 @@ Friend NotInheritable Class ListViewExporter
             If (fpath.Exists() = True) Then
                 fpath.Delete()
             End If
-            Dim myFile = New IO.FileStream(sFilePath, IO.FileMode.CreateNew, IO.FileAccess.Write)
+            Using myFile As New IO.FileStream(sFilePath, IO.FileMode.CreateNew, IO.FileAccess.Write)
 
-            Dim writer As New IO.StreamWriter(myFile)
-            writer.Write(sContents)
-            writer.Flush()
-            writer.Close()
-            myFile.Close()
+                Using writer As New IO.StreamWriter(myFile)
+                    writer.Write(sContents)
+                    writer.Flush()
+                    writer.Close()
+                End Using
+                myFile.Close()
+            End Using
             Return "Файл сохранен в " & sFilePath
         Catch ex As Exception
             ' Errors are returned as message text rather than thrown, so callers get a string
