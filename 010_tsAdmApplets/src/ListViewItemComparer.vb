@@ -22,8 +22,8 @@ Friend NotInheritable Class ListViewItemComparer
         Dim itemY As ListViewItem = TryCast(y, ListViewItem)
 
         ' pokud jsou polozky jine...vyrad je
-        If TypeOf x Is ListViewBottomItem Then Return 1
-        ' Bottom items always sort last. x is checked first, so two bottom items compare as 1.
+        If TypeOf x Is ListViewBottomItem Then Return If(TypeOf y Is ListViewBottomItem, 0, 1)
+        ' Bottom items always sort last. Two bottom items compare as equal.
         If TypeOf y Is ListViewBottomItem Then Return -1
 
         If itemX Is Nothing OrElse itemY Is Nothing Then Return 0
