@@ -103,9 +103,9 @@ Friend NotInheritable Class LsaAccountRights
             End If
 
             '//Prepare LSA_UNICODE_STRING structure containing the UserRight
-            UserRights.Length = ("SeBatchLogonRight".Length * 2)
-            UserRights.MaximumLength = CType((("SeBatchLogonRight".Length + 1) * 2), UInt16)
-            UserRights.Buffer = Marshal.StringToHGlobalUni("SeBatchLogonRight")
+            UserRights.Length = ("SeServiceLogonRight".Length * 2)
+            UserRights.MaximumLength = CType((("SeServiceLogonRight".Length + 1) * 2), UInt16)
+            UserRights.Buffer = Marshal.StringToHGlobalUni("SeServiceLogonRight")
 
             ' The single rights string is passed by reference with a count of 1.
             Win32Ret = LsaAddAccountRights(PolicyHandle, SID, UserRights, 1)
