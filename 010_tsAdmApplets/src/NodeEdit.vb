@@ -453,7 +453,7 @@ Partial Public Class NodeEdit
                     oConn.Open()
                     Dim oPBXs As New PbxRepository(oConn)
                     ' The tree entry is removed only while the PBX still exists; database errors
-                    ' are swallowed silently.
+                    ' are shown in a message box.
                     If oPBXs.PbxExists(iID) Then
                         mSettings.RemoveTreeSubitem("pbxedt:" & iID)
                         mSettings.SelectNode(("vdir:root"))
@@ -461,7 +461,8 @@ Partial Public Class NodeEdit
                         MessageBox.Show(ResourceStrings.GetText082())
                     End If
                     oPBXs = Nothing
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message)
                 End Try
             End Using
         End If
@@ -489,7 +490,8 @@ Partial Public Class NodeEdit
                 oPBXs = Nothing
 
 
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
         End Using
 
