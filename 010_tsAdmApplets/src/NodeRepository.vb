@@ -35,7 +35,7 @@ Friend NotInheritable Class NodeRepository
             Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(_connection, "tsp_NodeGetAll", True)
 
             With cmd
-                .Parameters("id").Value = id
+                .Parameters("@id").Value = id
                 Using reader As SqlClient.SqlDataReader = .ExecuteReader
                     If reader.Read Then
                         Dim res As New Node(reader)
