@@ -8,8 +8,8 @@ Friend NotInheritable Class PlaneSelectionDialog
         m_SelectedPlane = value
     End Sub
     Public Sub LoadPlanes(ByVal strConn As String)
-        ' Failure to open or load is swallowed, so the list keeps its previous contents and
-        ' callers get no error.
+        ' Failure to open or load is shown in a message box; the list keeps its previous
+        ' contents.
         Using cn As New SqlClient.SqlConnection(strConn)
             Try
                 cn.Open()
@@ -19,7 +19,8 @@ Friend NotInheritable Class PlaneSelectionDialog
                 ' Selecting the first row raises SelectionChanged, which enables the OK button
                 ' without a user click.
                 If lstProviders.Items.Count > 0 Then lstProviders.SelectedIndex = 0
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
