@@ -18,7 +18,7 @@ Friend Class ProviderPickerForm
     End Sub
 
     ''' <summary>
-    ''' Any exception during loading is swallowed and the list is left empty. The providers are read
+    ''' Any exception during loading is shown in a message box. The providers are read
     ''' into a list before the connection closes.
     ''' </summary>
     Public Sub LoadProviders(ByVal connString As String, ByVal EmptyItem As Boolean)
@@ -39,6 +39,7 @@ Friend Class ProviderPickerForm
                 End If
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
