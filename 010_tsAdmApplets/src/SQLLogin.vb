@@ -132,7 +132,9 @@ Public Class SQLLogin
             ' A missing registry key makes OpenSubKey return Nothing. The exception that follows
             ' is swallowed and the UI culture stays unchanged. "en-GB" applies only when the key
             ' exists but has no default value.
-            LanguageResult = Registry.LocalMachine.OpenSubKey("SOFTWARE\Velnotix\Obneren", False).GetValue("", "en-GB", RegistryValueOptions.None).ToString()
+            Using LanguageKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Velnotix\Obneren", False)
+                LanguageResult = LanguageKey.GetValue("", "en-GB", RegistryValueOptions.None).ToString()
+            End Using
             My.Application.ChangeUICulture(LanguageResult)
         Catch ex As Exception
         End Try
@@ -194,11 +196,16 @@ Public Class SQLLogin
                                                                         rfc1.GetBytes(CInt(aes.BlockSize / 8))), CryptoStreamMode.Read)
 
             ReDim decryptedBytes(encryptedBytes.Length)
-            csDecrypt.Read(decryptedBytes, 0, encryptedBytes.Length)
+            Dim totalRead As Integer = 0
+            Dim bytesRead As Integer
+            Do
+                bytesRead = csDecrypt.Read(decryptedBytes, totalRead, decryptedBytes.Length - totalRead)
+                totalRead += bytesRead
+            Loop While bytesRead > 0
             csDecrypt.Close()
             msDecrypt.Close()
 
-            Return System.Text.Encoding.UTF8.GetString(decryptedBytes)
+            Return System.Text.Encoding.UTF8.GetString(decryptedBytes, 0, totalRead)
         Catch ex As System.Reflection.TargetInvocationException
             Return EncryptedString
         End Try
