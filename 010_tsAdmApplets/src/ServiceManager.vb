@@ -115,8 +115,9 @@ Friend Module ServiceManager
                 ' The description is written straight into the service's registry key. That key
                 ' must already exist after CreateService, or SetValue throws.
                 If Not Description Is Nothing Then
-                    Dim objRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", ServiceName), True)
-                    objRegKey.SetValue("Description", Description)
+                    Using objRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", ServiceName), True)
+                        objRegKey.SetValue("Description", Description)
+                    End Using
                 End If
 
                 'Success? Then return True
@@ -222,8 +223,9 @@ Friend Module ServiceManager
         Try
             ' Returns the key's Description value. A missing key throws on GetValue and yields
             ' String.Empty.
-            Dim objRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", ServiceName), True)
-            Return objRegKey.GetValue("Description")
+            Using objRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", ServiceName), True)
+                Return objRegKey.GetValue("Description")
+            End Using
         Catch
             Return String.Empty
         End Try
@@ -243,7 +245,7 @@ Friend Module ServiceManager
     End Function
 
     Public Function StartServiceByName(ByVal ServName As String) As Boolean
-        Dim ctrl = New ServiceController(ServName)
+        Using ctrl = New ServiceController(ServName)
         Try
             ' True means only that the start request was accepted. Use WaitForServiceStatus to
             ' know the service reached Running.
@@ -252,20 +254,22 @@ Friend Module ServiceManager
         Catch ex As Exception
             Return False
         End Try
+        End Using
     End Function
 
     Public Function StopServiceByName(ByVal ServName As String) As Boolean
-        Dim ctrl = New ServiceController(ServName)
+        Using ctrl = New ServiceController(ServName)
         Try
             ctrl.Stop()
             Return True
         Catch ex As Exception
             Return False
         End Try
+        End Using
     End Function
 
     Public Function WaitForServiceStatus(ByVal serviceName As String, ByVal status As ServiceControllerStatus) As Boolean
-        Dim ctrl As New ServiceController(serviceName)
+        Using ctrl As New ServiceController(serviceName)
 
         Try
             ' Waits at most 10 seconds. A timeout or missing service returns False.
@@ -274,6 +278,7 @@ Friend Module ServiceManager
         Catch ex As Exception
             Return False
         End Try
+        End Using
     End Function
 
     Public Function GetStatusDescription(ByVal Status As System.ServiceProcess.ServiceControllerStatus) As String
