@@ -335,8 +335,9 @@ Public Class ServicesLogEdit
 			Using (fs)
 				If (pAppend) Then
 					' A file shorter than fLogSize was cleared or replaced, so appending from the
-					' old offset would be wrong and the whole view is reloaded instead.
-					If (fs.Length >= fLogSize) Then
+					' old offset would be wrong and the whole view is reloaded instead. The view is
+					' also reloaded when appending would make it longer than fMaxLogSize.
+					If (fs.Length >= fLogSize) AndAlso (txtLog.TextLength + (fs.Length - fLogSize) <= fMaxLogSize) Then
 						fs.Seek(fLogSize, SeekOrigin.Begin)
 					Else
 						If fs.Length > fMaxLogSize Then
@@ -350,7 +351,7 @@ Public Class ServicesLogEdit
 					End If
 				End If
 
-				ReDim incr(fs.Length - fs.Position)
+				ReDim incr(fs.Length - fs.Position - 1)
 				fs.Read(incr, 0, incr.Length)
 				' The next append starts here, so this must stay the file length and not the
 				' number of bytes shown.
