@@ -17,6 +17,7 @@ Friend NotInheritable Class TarifSettingRepository
         If rconn Is Nothing Then Throw New Exception(ERR_NO_CONNECTION)
 
         Dim Cmd As New SqlClient.SqlCommand(String.Empty, rconn)
+        Cmd.CommandType = CommandType.StoredProcedure
         ' A value selects the by-name query with @ID. Nothing selects the query for all settings.
         If _nr.HasValue Then
             Cmd.CommandText = "tarif_select_ByTarifName"
