@@ -167,8 +167,8 @@ Public Class TelephonesEdit
             OnValidating(cancel)
             ' A cancelled validation puts focus back on the active child. Validated is raised only
             ' when validation was not cancelled.
-            If cancel.Cancel AndAlso Me.ActiveControl IsNot Nothing Then
-                Me.ActiveControl.Focus()
+            If cancel.Cancel Then
+                If Me.ActiveControl IsNot Nothing Then Me.ActiveControl.Focus()
             Else
                 OnValidated(e)
             End If
