@@ -398,7 +398,7 @@ Public Class TelephonesTEdit
                     Dim iTelephoneID As Int32
 
                     ' The new code takes the zone of this lookup. If the lookup returns Nothing,
-                    ' the empty Catch below swallows the error and no row is added.
+                    ' the Catch below reports the error and no row is added.
                     iZoneID = .FindTelephoneCode(m_ProviderID).ID
                     iTelephoneID = .InsertTelephoneCode(m_ProviderID, String.Empty, iZoneID, String.Empty, 1, Nothing, -1)
 
@@ -412,7 +412,8 @@ Public Class TelephonesTEdit
                     ' whatever is typed as Description.
                     eGotoTree()
                 End With
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(String.Format(ResourceStrings.GetText088(), ex.Message), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
@@ -432,17 +433,18 @@ Public Class TelephonesTEdit
                                 'Rimuove gli elementi selezionati
                                 For Each oTariff As Obneren.DAL.TelephoneCode In treTelephones.SelectedObjects
                                     ' Only rows the repository reports as deleted are taken off
-                                    ' the list. If a delete throws, the loop stops and
-                                    ' RemoveObjects is skipped, so rows already deleted stay
-                                    ' listed until the next refresh.
+                                    ' the list. If a delete throws, the loop stops and the
+                                    ' Catch takes the rows already deleted off the list and
+                                    ' reports the error.
                                     If .DeleteTelephoneCodeById(oTariff.ID) = True Then
                                         oList.Add(oTariff)
                                     End If
                                 Next
                             End With
                             lstTelephones.RemoveObjects(oList)
-                        Catch
-                            'Exception: Resta vuoto
+                        Catch ex As Exception
+                            lstTelephones.RemoveObjects(oList)
+                            MessageBox.Show(String.Format(ResourceStrings.GetText088(), ex.Message), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     End Using
                 End If
@@ -472,7 +474,7 @@ Public Class TelephonesTEdit
                             'Aggiorna il Telefono nel database 
                             Using cnT As New SqlConnection(m_ConnectionString)
                                 ' Open is outside the inner Try, so a connection failure leaves
-                                ' the loop and is ignored by the outer Catch.
+                                ' the loop and is reported by the outer Catch.
                                 cnT.Open()
                                 With New TelephoneCodeRepository(cnT)
                                     Try
@@ -504,8 +506,9 @@ Public Class TelephonesTEdit
                 End Using
             ElseIf treTelephones.SelectedObjects.Count > 1 Then
             End If
-        Catch
-            'Se ci sono errori ignora l'operazione
+        Catch ex As Exception
+            'Se ci sono errori segnala e annulla l'operazione
+            MessageBox.Show(String.Format(ResourceStrings.GetText088(), ex.Message), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
