@@ -59,7 +59,7 @@ Friend NotInheritable Class UserRepository
     Public Function GetPermissionIds(ByVal user As DatabaseUser, ByVal what As enumPermissionType) As List(Of Integer)
         Dim result As New List(Of Integer)
 
-        ' Any failure returns the IDs gathered so far, possibly none.
+        ' A failure of the query is passed on to the caller.
         Try
             Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, "spGetUserRecords", True)
 
@@ -85,6 +85,7 @@ Friend NotInheritable Class UserRepository
             End Try
 
         Catch
+            Throw
         End Try
 
 
@@ -105,7 +106,7 @@ Friend NotInheritable Class UserRepository
     Public Function ChangePassword(ByVal user As DatabaseUser, ByVal program As String) As Boolean
         Dim result As Boolean
 
-        With MSSQL.NewCommand(_sqlcon, "spAddUserRecord()", False)
+        With MSSQL.NewCommand(_sqlcon, "spAddUserRecord", False)
             Try
                 With .Parameters.Add(New SqlParameter("@ReturnValue", SqlDbType.Int))
                     .Direction = ParameterDirection.ReturnValue
@@ -130,7 +131,7 @@ Friend NotInheritable Class UserRepository
     Public Function UpdatePassword(ByVal user As DatabaseUser, ByVal program As String) As Boolean
         Dim result As Boolean
 
-        With MSSQL.NewCommand(_sqlcon, "spDeleteUserRecord()", False)
+        With MSSQL.NewCommand(_sqlcon, "spDeleteUserRecord", False)
             Try
                 With .Parameters.Add(New SqlParameter("@ReturnValue", SqlDbType.Int))
                     .Direction = ParameterDirection.ReturnValue
@@ -210,7 +211,7 @@ Friend NotInheritable Class UserRepository
         ' With no matching row the function ends without Return and yields False.
         Using rdr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.SingleRow)
             If rdr.Read() Then
-                Return CBool(rdr(0))
+                Return Not CBool(rdr(0))
             End If
         End Using
     End Function
