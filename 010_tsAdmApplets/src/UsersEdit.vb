@@ -295,7 +295,7 @@ Partial Public Class UsersEdit
                 Else
                     x.optWindowsAuth.Enabled = False
                     x.optSqlAuth.Enabled = False
-                    If usr.Login.Contains("Master") Then
+                    If usr.Login.Contains("\") Then
                         x.optWindowsAuth.Checked = True
                     Else
                         x.optSqlAuth.Checked = True
@@ -405,7 +405,7 @@ Partial Public Class UsersEdit
     End Sub
     ''' <summary>
     ''' Needs a selected node; the selection handler disables delete otherwise. Errors are
-    ''' swallowed, and the list only changes when DropDatabaseUser returns True.
+    ''' shown in a message box, and the list only changes when DropDatabaseUser returns True.
     ''' </summary>
     Private Sub DeleteUser()
         Dim appUsr As DatabaseUser = CType(lstUsers.SelectedNode.Tag, DatabaseUser)
@@ -422,6 +422,7 @@ Partial Public Class UsersEdit
                     End With
                 End If
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
         End Using
     End Sub
