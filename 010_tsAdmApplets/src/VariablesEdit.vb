@@ -296,11 +296,12 @@ Public Class VariablesEdit
         Using lConnection As New SqlConnection(lConnectionString)
             Try
                 lConnection.Open()
-                ' If opening the connection or loading fails, the error is swallowed and the list
+                ' If opening the connection or loading fails, the error is shown and the list
                 ' and dbProperties keep their previous contents.
                 dbProperties = PlaneDataAccess.GetDbProperties(lConnection)
                 Me.lstVariables.SetObjects(dbProperties)
             Catch x As Exception
+                MsgBox(x.ToString)
             End Try
         End Using
     End Sub
@@ -320,11 +321,12 @@ Public Class VariablesEdit
                 Try
                     oConnection.Open()
                     ' The list and dbProperties are updated only after SaveKeyValue returns
-                    ' without throwing. Any exception ends the add silently.
+                    ' without throwing. Any exception ends the add with a message.
                     PlaneDataAccess.SaveKeyValue(oConnection, Property1.Key, Property1.Value)
                     Me.lstVariables.AddObject(Property1)
                     dbProperties.Add(Property1)
-                Catch
+                Catch x As Exception
+                    MsgBox(x.ToString)
                 End Try
             End Using
         End If
@@ -349,7 +351,8 @@ Public Class VariablesEdit
                             Me.lstVariables.RemoveObject(Variable)
                             dbProperties.Remove(Variable)
                         End If
-                    Catch
+                    Catch x As Exception
+                        MsgBox(x.ToString)
                     End Try
                 End Using
             End If
@@ -397,6 +400,7 @@ Public Class VariablesEdit
     ''' Finish editing the ListView by updating the Variable
     ''' </summary>
     Private Sub lstVariables_CellEditFinishing(ByVal sender As Object, ByVal e As BrightIdeasSoftware.CellEditEventArgs) Handles lstVariables.CellEditFinishing
+        If e.Cancel Then Return
         Dim dataAccess As New PlaneDataAccess()
         Using oConnection As New SqlConnection(lConnectionString)
             Try
