@@ -6,6 +6,7 @@ Friend NotInheritable Class DelimitedPairs
     ''' The text is split on pipes. For example, "a|1|b|2" gives a→1 and b→2.
     ''' </summary>
     Public Sub New(ByVal dd As String)
+        RawText = dd
         Pairs = New Dictionary(Of String, String)
         Dim aa() As String = dd.Split("|"c)
         ' An odd piece count leaves Pairs empty, and a repeated key makes Add throw.
