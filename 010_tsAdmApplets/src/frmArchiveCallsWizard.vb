@@ -97,11 +97,11 @@ Partial Public Class frmArchiveCallsWizard
             If optCustom.Checked Then
 
                 If Me.dtaFrom.Checked Then
-                    filter &= String.Format(" AND [date] >= '{0}'", dtaFrom.Value)
+                    filter &= String.Format(" AND [date] >= '{0}'", dtaFrom.Value.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 End If
 
                 If Me.dtaTo.Checked Then
-                    filter &= String.Format(" AND [date] <= '{0}'", dtaTo.Value)
+                    filter &= String.Format(" AND [date] <= '{0}'", dtaTo.Value.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 End If
 
             ElseIf optPreviousMonth.Checked Then
@@ -126,6 +126,7 @@ Partial Public Class frmArchiveCallsWizard
 
 
                     TaskThread = New System.Threading.Thread(AddressOf WorkerBackup)
+                    TaskThread.CurrentUICulture = Threading.Thread.CurrentThread.CurrentUICulture
                     Dim param As New ArchiveWorkArgs
                     param.Filter = filter
 
@@ -317,6 +318,7 @@ Partial Public Class frmArchiveCallsWizard
                 Me.Invoke(New UiCallback(AddressOf ArchiveStart))
 
                 TaskThread = New System.Threading.Thread(AddressOf WorkerBackup)
+                TaskThread.CurrentUICulture = Threading.Thread.CurrentThread.CurrentUICulture
                 Dim param As New ArchiveWorkArgs
                 param.Filter = Params.Filter
 
@@ -379,7 +381,7 @@ Partial Public Class frmArchiveCallsWizard
                     cmd = MSSQL.NewCommand(con, StringResolver.DecodeString(1237673985), True)
                 End If
 
-                Dim zip As New Ionic.Zip.ZipInputStream(Params.FileName)
+                Using zip As New Ionic.Zip.ZipInputStream(Params.FileName)
                 Dim entry As Ionic.Zip.ZipEntry = zip.GetNextEntry()
                 While entry IsNot Nothing
                     ' Only the first entry named calls.csv is read; Exit While stops scanning the
@@ -454,6 +456,7 @@ Partial Public Class frmArchiveCallsWizard
                     End If
                     entry = zip.GetNextEntry()
                 End While
+                End Using
             End Using
         Catch exc As Exception
             ErrorOccured = True
