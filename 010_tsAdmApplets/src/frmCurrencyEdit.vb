@@ -66,7 +66,8 @@ Public Class frmCurrencyEdit
                             End If
                         End If
                     End Using
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show(String.Format(ResourceStrings.GetText052(), ex.Message))
                 End Try
             End If
         End Using
@@ -116,8 +117,8 @@ Public Class frmCurrencyEdit
 
                         End If
                     End Using
-                Catch
-                    'do nothing
+                Catch ex As Exception
+                    MessageBox.Show(String.Format(ResourceStrings.GetText052(), ex.Message))
                 End Try
             End Using
         Else
@@ -147,7 +148,9 @@ Public Class frmCurrencyEdit
                         ' Removal happens after the loop because removing rows inside it would
                         ' change SelectedObjects while it is being enumerated.
                         lstRates.RemoveObjects(items)
-                    Catch
+                    Catch ex As Exception
+                        lstRates.RemoveObjects(items)
+                        MessageBox.Show(String.Format(ResourceStrings.GetText052(), ex.Message))
                     End Try
                 End Using
             End If
