@@ -2,6 +2,7 @@ Imports System
 Imports System.Collections.Generic
 Imports QuataRo.Shared.Components
 Imports System.Data.SqlClient
+Imports System.Windows.Forms
 Imports tsAdmApplets.Obneren.DAL
 
 Partial Public Class frmIPNetwork
@@ -55,8 +56,10 @@ Partial Public Class frmIPNetwork
                 Next
                 daZone = Nothing
             Catch ex As Exception
-                ' Any load error is swallowed, so the dialog still opens with whichever lists were
-                ' filled.
+                ' A load error is reported and the dialog closes without saving.
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.DialogResult = DialogResult.Cancel
+                Me.Close()
                 Return
             End Try
         End Using
