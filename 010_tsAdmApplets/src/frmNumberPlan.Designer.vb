@@ -120,7 +120,7 @@ Partial Class frmNumberPlan
         resources.ApplyResources(Me.txtDNFrom, "txtDNFrom")
         Me.txtDNFrom.DefaultMaskType = CType(1, QuataRo.Shared.Components.TextBoxIP.enumMaskType)
         Me.txtDNFrom.Name = "txtDNFrom"
-        Me.txtDNFrom.Style = QuataRo.Shared.Components.TextBoxIP.enumContentStyle.IP
+        Me.txtDNFrom.Style = QuataRo.Shared.Components.TextBoxIP.enumContentStyle.DNWildcard
         '
         'lnkAdvice
         '
