@@ -34,7 +34,7 @@ Public Class frmNumberPlan
             LinkLabelHelper.SetLinkText(Me.lnkAdvice, ResourceStrings.GetText077())
         ElseIf Me.cmbType.SelectedIndex = 1 Then
             Me.txtDNFrom.Style = TextBoxIP.enumContentStyle.IP
-            Me.txtDNTo.Style = TextBoxIP.enumContentStyle.DNWildcard
+            Me.txtDNTo.Style = TextBoxIP.enumContentStyle.IP
             LinkLabelHelper.SetLinkText(Me.lnkAdvice, ResourceStrings.GetText135())
         Else
             Me.txtDNFrom.Style = TextBoxIP.enumContentStyle.Anything
