@@ -35,7 +35,7 @@ Public Class frmOperatorList
                     .Name = xmlProvider.Attributes("Name").Value,
                     .Country = xmlProvider.Attributes("Country").Value,
                     .Language = xmlProvider.Attributes("Language").Value,
-                    .UpdateDate = Date.Parse(xmlProvider.Attributes("UpdateDate").Value.ToString(Globalization.CultureInfo.InvariantCulture))
+                    .UpdateDate = Date.Parse(xmlProvider.Attributes("UpdateDate").Value, Globalization.CultureInfo.InvariantCulture)
                 })
             Next
         Catch
