@@ -90,7 +90,8 @@ Public Class frmPlanEdit
                             End If
                         End Using
                     End If
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End With
         End Using
@@ -140,7 +141,8 @@ Public Class frmPlanEdit
                                 End If
                             End If
                         End Using
-                    Catch
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End With
             End Using
@@ -171,8 +173,10 @@ Public Class frmPlanEdit
                             Next
                             ' Removal happens after the loop so that SelectedObjects is not
                             ' changed while it is being enumerated.
+                        Catch ex As Exception
+                            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Finally
                             lstPlanServices.RemoveObjects(list)
-                        Catch
                         End Try
                     End Using
                 End If
