@@ -41,7 +41,9 @@ Public Class frmPlaneService
                 Me.dtaTo.Value = DateTime.Now
                 Me.dtaTo.Checked = False
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.cmdOK.Enabled = False
         End Try
     End Sub
 
