@@ -101,7 +101,7 @@ Partial Class frmPrefix
         resources.ApplyResources(Me.chkIsMask, "chkIsMask")
         Me.chkIsMask.Checked = True
         Me.chkIsMask.CheckState = System.Windows.Forms.CheckState.Indeterminate
-        Me.chkIsMask.DataBindings.Add(New System.Windows.Forms.Binding("Enabled", Me.DataItem, "IsMask", True))
+        Me.chkIsMask.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.DataItem, "IsMask", True))
         Me.chkIsMask.Name = "chkIsMask"
         Me.chkIsMask.UseVisualStyleBackColor = True
         '
