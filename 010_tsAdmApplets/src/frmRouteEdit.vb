@@ -172,6 +172,7 @@ Public Class frmRouteEdit
                 fDoCheck = False
 
                 CheckThread = New Threading.Thread(AddressOf DetectAcode)
+                CheckThread.Start(ItemTextBox.Text)
 
             End Using
 
@@ -277,12 +278,12 @@ Public Class frmRouteEdit
 
     Public Sub DetectAcode(ByVal LinePattern)
 
-        Dim elb As String = ResourceStrings.GetText234()
         Dim PBXOrder As Integer = Me.PBXID
 
         Dim DetectedAcode As String = String.Empty
 
         Try
+            Dim elb As String = ResourceStrings.GetText234()
 
             Using cn As New SqlClient.SqlConnection(cnString)
 
@@ -369,6 +370,7 @@ Public Class frmRouteEdit
         End Try
 
         CheckThread = New Threading.Thread(AddressOf DetectAcode)
+        CheckThread.Start(ItemTextBox.Text)
 
         fDoCheck = True
 
