@@ -107,8 +107,8 @@ Partial Public Class frmTarifEdit
                         dac.UpdateTarifSetting(ac)
 
                         dac = Nothing
-                    Catch
-
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End Using
 
@@ -124,7 +124,7 @@ Partial Public Class frmTarifEdit
     Public Sub ShowMe()
 
         Dim selSetting As TarifSetting = DirectCast(cmbRateDate.SelectedItem, TarifSetting)
-        If cmbRateDate.Items.Count > 0 Then
+        If selSetting IsNot Nothing Then
             tabMain.Enabled = True
             tsbDateEdit.Enabled = True
             tsbDateRemove.Enabled = True
@@ -173,8 +173,11 @@ Partial Public Class frmTarifEdit
                     stageDac = Nothing
                     SDAC = Nothing
 
-                Catch
-
+                Catch ex As Exception
+                    tabMain.Enabled = False
+                    olvTarifModifiers.ClearObjects()
+                    olvTarifStages.ClearObjects()
+                    MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End Using
         Else
@@ -245,6 +248,7 @@ Partial Public Class frmTarifEdit
             End If
 
         End If
+        frmD.Dispose()
     End Sub
 
     Private Sub tsbDateRemove_Click(sender As Object, e As EventArgs) Handles tsbDateRemove.Click
@@ -256,11 +260,13 @@ Partial Public Class frmTarifEdit
 
                     If sdao.DeleteTarifSetting(DirectCast(cmbRateDate.SelectedItem, TarifSetting)) Then
                         Dim selIndex As Integer = cmbRateDate.SelectedIndex
-                        ' The entry before the removed one is selected. When the first entry was
-                        ' removed the index is -1, and ShowMe is called directly for that case.
+                        ' The removed setting is unbound first so it is not saved again. The entry
+                        ' before it is selected, or the new first entry when the first was removed.
+                        ' ShowMe is called directly when the selection change did not load a setting.
+                        TarifSettingsItem.DataSource = GetType(TarifSetting)
                         Me.cmbRateDate.Items.Remove(cmbRateDate.SelectedItem)
-                        cmbRateDate.SelectedIndex = selIndex - 1
-                        If cmbRateDate.SelectedIndex = -1 Then
+                        cmbRateDate.SelectedIndex = If(selIndex > 0 OrElse cmbRateDate.Items.Count = 0, selIndex - 1, 0)
+                        If Not TypeOf TarifSettingsItem.DataSource Is TarifSetting Then
                             ShowMe()
                         End If
                     End If
@@ -306,6 +312,7 @@ Partial Public Class frmTarifEdit
 
 
         End If
+        frmD.Dispose()
     End Sub
 
     Sub ShowTarifSettings()
@@ -496,6 +503,13 @@ Partial Public Class frmTarifEdit
                     CloneExtensions.CopyTo(DirectCast(olvTarifModifiers.SelectedObject, TarifModifier), newRate)
                     frmRE.GetTarifModifierBindingSource.DataSource = newRate
                     If frmRE.ShowDialog = DialogResult.OK Then
+                        If newRate.ID <= 0 Then
+                            ' The base-rate row has no stored modifier. Its value goes into the
+                            ' setting's own Tarif, as with inline editing.
+                            DirectCast(TarifSettingsItem.DataSource, TarifSetting).Tarif = newRate.Tarif
+                            DirectCast(olvTarifModifiers.SelectedObject, TarifModifier).Tarif = newRate.Tarif
+                            olvTarifModifiers.RefreshSelectedObjects()
+                        Else
 
                         Using cn As New SqlClient.SqlConnection(_connectionString)
 
@@ -510,6 +524,7 @@ Partial Public Class frmTarifEdit
                             rdac = Nothing
 
                         End Using
+                        End If
                     End If
                 End Using
             End If
@@ -615,7 +630,7 @@ Partial Public Class frmTarifEdit
                     'Редактируется основная ставка
                     Dim mainSetting As TarifSetting = DirectCast(TarifSettingsItem.DataSource, TarifSetting)
                     Try
-                        mainSetting.Tarif = CDec(e.NewValue)
+                        mainSetting.Tarif = rate.Tarif
                     Catch
                         e.Cancel = True
                     End Try
