@@ -4,16 +4,16 @@ Public Class frmTelephone
     Public cnString As String
     Public ProviderID As Integer
     Private _ImportMode As Boolean
-    Private Sub cmbCallType_SelectionChangeCommitted(sender As Object, e As EventArgs)
+    Private Sub cmbCallType_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles cmbCallType.SelectionChangeCommitted, cmbCategory.SelectionChangeCommitted, cmbZone.SelectionChangeCommitted
         Dim telCode As TelephoneCode = CType(DataItem.DataSource, TelephoneCode)
         telCode.CallType = CType(cmbCallType.SelectedItem, CallTypeEnum)
 
-        telCode.CategoryID = CType(cmbCategory.SelectedItem, Integer)
-        telCode.ZoneID = CType(cmbZone.SelectedItem, Integer)
+        If cmbCategory.SelectedItem IsNot Nothing Then telCode.CategoryID = CType(cmbCategory.SelectedItem, Category).ID
+        If cmbZone.SelectedItem IsNot Nothing Then telCode.ZoneID = CType(cmbZone.SelectedItem, Zone).ID
     End Sub
 
 
-    Private Sub frmTelephone_Load(sender As Object, e As EventArgs)
+    Private Sub frmTelephone_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Using conn As New SqlClient.SqlConnection(Me.cnString)
                 conn.Open()
@@ -47,7 +47,7 @@ Public Class frmTelephone
 
             End Using
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
