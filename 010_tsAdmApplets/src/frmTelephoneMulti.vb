@@ -19,7 +19,7 @@ Public Class frmTelephoneMulti
         End Try
     End Sub
 
-    Private Sub frmCountry_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub frmCountry_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         Try
 
@@ -72,6 +72,7 @@ Public Class frmTelephoneMulti
             End Using
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
