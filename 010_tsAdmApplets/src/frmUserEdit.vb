@@ -33,7 +33,8 @@ Public Class frmUserEdit
             Next
             lstRoles.EndUpdate()
         Catch ex As Exception
-
+            lstRoles.EndUpdate()
+            MessageBox.Show(ex.Message)
         End Try
 
 
@@ -65,7 +66,8 @@ Public Class frmUserEdit
             lstPBX.EndUpdate()
 
         Catch ex As Exception
-
+            lstPBX.EndUpdate()
+            MessageBox.Show(ex.Message)
         End Try
         Try
             Dim oMod As New TreeModel()
@@ -93,6 +95,8 @@ Public Class frmUserEdit
             lstDepartments.ExpandAll()
             lstDepartments.EndUpdate()
         Catch ex As Exception
+            lstDepartments.EndUpdate()
+            MessageBox.Show(ex.Message)
         End Try
 
 
@@ -183,7 +187,7 @@ Public Class frmUserEdit
     End Sub
 
     Private Sub nodeEquipmentType_IsVisibleValueNeeded(ByVal sender As Object, ByVal e As QuataRo.Controls.Tree.NodeControls.NodeControlValueEventArgs) Handles NodeDepartmentsCheck.IsVisibleValueNeeded, nodeEquipmentCheck.IsVisibleValueNeeded
-        If TypeOf CType(e, QuataRo.Controls.Tree.NodeControls.NodeEventArgs).Node.Tag Is Obneren.DAL.Node Then
+        If TypeOf CType(CType(e, QuataRo.Controls.Tree.NodeControls.NodeEventArgs).Node.Tag, Node).Tag Is Obneren.DAL.Node Then
             e.Value = False
         End If
     End Sub
@@ -233,7 +237,7 @@ Public Class frmUserEdit
 
         ' Copies the login into the database user only while that box is empty, so a user name set
         ' by the caller or typed earlier is never overwritten.
-        If sender Is txtLogin And txtDatabaseUser.TextLength = 0 And txtLogin.TextLength > 0 Then
+        If sender Is txtLogin And Not txtLogin.Focused And txtDatabaseUser.TextLength = 0 And txtLogin.TextLength > 0 Then
             txtDatabaseUser.Text = txtLogin.Text
         End If
 
