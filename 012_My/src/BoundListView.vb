@@ -191,7 +191,7 @@ Public NotInheritable Class BoundListView
     Private Function CreateItem(ByVal item As Object) As ListViewItem
         Dim values(Me._properties.Count - 1) As String
         For i As Integer = 0 To values.Length - 1
-            values(i) = Me._properties(i).GetValue(item).ToString()
+            values(i) = Convert.ToString(Me._properties(i).GetValue(item))
         Next
         Return New ListViewItem(values)
     End Function
@@ -279,7 +279,9 @@ Public NotInheritable Class BoundListView
         ' The manager's list may have been replaced, so ListChanged is moved to the new list
         ' before refilling.
         If Not Object.ReferenceEquals(Me._bindingList, Me._currencyManager.List) Then
-            RemoveHandler Me._bindingList.ListChanged, AddressOf Me.BindingList_ListChanged
+            If Me._bindingList IsNot Nothing Then
+                RemoveHandler Me._bindingList.ListChanged, AddressOf Me.BindingList_ListChanged
+            End If
             Me._bindingList = TryCast(Me._currencyManager.List, IBindingList)
             If Me._bindingList IsNot Nothing Then
                 AddHandler Me._bindingList.ListChanged, AddressOf Me.BindingList_ListChanged
