@@ -96,6 +96,7 @@ Friend Class frmMain
     End Sub
     Public Sub ParseDataStream(ByRef szData As String, ByVal RemoteIP As IPEndPoint)
         Dim tmpInstance As New CollectorInstance(szData, RemoteIP)
+        SyncLock modMain.CollectorInstances
         If modMain.CollectorInstances.ContainsKey(tmpInstance.ItemKey) Then
             With modMain.CollectorInstances(tmpInstance.ItemKey)
                 tmpInstance.IsAliveNotifyState = .IsAliveNotifyState
@@ -106,6 +107,7 @@ Friend Class frmMain
             modMain.CollectorInstances.Remove(tmpInstance.ItemKey)
         End If
         modMain.CollectorInstances.Add(tmpInstance.ItemKey, tmpInstance)
+        End SyncLock
 
         If lvMonitoring.InvokeRequired = True Then
             Me.Invoke(Sub()
@@ -138,10 +140,13 @@ Friend Class frmMain
     End Sub
     Private Sub tmrWatchman_ThatTime() Handles tmrWatchman.Elapsed
         Try
-            Dim strCulture = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\QuataRo\\Obneren\\Culture").GetValue("", "ru").ToString
-            My.Application.ChangeUICulture(strCulture)
+            Using regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\QuataRo\\Obneren\\Culture")
+                Dim strCulture = regKey.GetValue("", "ru").ToString
+                My.Application.ChangeUICulture(strCulture)
+            End Using
         Catch
         End Try
+        SyncLock modMain.CollectorInstances
         For Each CollectorInstance As CollectorInstance In modMain.CollectorInstances.Values
             If (Date.Now - CollectorInstance.LastPing).TotalMinutes > 3 Then
                 If CollectorInstance.IsAliveNotifyState = False Then
@@ -204,6 +209,7 @@ Friend Class frmMain
             Catch ex As Exception
             End Try
         Next
+        End SyncLock
     End Sub
     Private Sub StartListenUDP()
         If Not netListener Is Nothing Then netListener.Close()
@@ -231,7 +237,7 @@ Friend Class frmMain
                       Threading.Monitor.Enter(txtLog)
                       If txtLog.TextLength > 30000 Then
                           With txtLog
-                              .SelectionStart = 1
+                              .SelectionStart = 0
                               .SelectionLength = 10000
 
                               .SelectedText = String.Empty
