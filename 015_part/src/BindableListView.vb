@@ -120,6 +120,10 @@ Public NotInheritable Class BindableListView : Inherits System.Windows.Forms.Lis
                 RemoveHandler cm.MetaDataChanged, AddressOf cm_ListChanged
                 RemoveHandler cm.PositionChanged, AddressOf cm_PositionChanged
                 RemoveHandler cm.ItemChanged, AddressOf cm_ItemChanged
+                If tmpCm Is Nothing Then
+                    Me.Items.Clear()
+                    Me.Columns.Clear()
+                End If
 
             End If
             Me.cm = tmpCm
@@ -195,7 +199,7 @@ Public NotInheritable Class BindableListView : Inherits System.Windows.Forms.Lis
         Dim values(Properties.Count - 1) As String
         For i As Integer = 0 To values.Length - 1
 
-            values(i) = Properties(i).GetValue(value).ToString
+            values(i) = Convert.ToString(Properties(i).GetValue(value))
 
         Next i
 
@@ -231,6 +235,7 @@ Public NotInheritable Class BindableListView : Inherits System.Windows.Forms.Lis
             Case ListChangedType.ItemMoved
                 Me.BeginUpdate()
                 Dim lvi As ListViewItem = Me.Items.Item(e.OldIndex)
+                Me.Items.RemoveAt(e.OldIndex)
                 Me.Items.Insert(e.NewIndex, lvi)
                 Me.EndUpdate()
 
@@ -289,7 +294,7 @@ Public NotInheritable Class BindableListView : Inherits System.Windows.Forms.Lis
             ' The schema for the DataSource changed. Check for a new IBindingList.
             If Not Object.ReferenceEquals(BindingList, cm.List) Then
 
-                RemoveHandler BindingList.ListChanged, AddressOf BindingList_ListChanged
+                If BindingList IsNot Nothing Then RemoveHandler BindingList.ListChanged, AddressOf BindingList_ListChanged
                 BindingList = TryCast(cm.List, IBindingList)
                 If BindingList IsNot Nothing Then AddHandler BindingList.ListChanged, AddressOf BindingList_ListChanged
 
