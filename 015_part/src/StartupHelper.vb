@@ -9,7 +9,9 @@ Module StartupHelper
             Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
             ' GetValue with String.Empty reads the key's default value, or "en" if it is absent. A
             ' missing key makes the call throw, so the culture stays unchanged.
-            p = regKey.OpenSubKey("Software\PriroVik").GetValue(String.Empty, "en", Microsoft.Win32.RegistryValueOptions.None).ToString
+            Using subKey As Microsoft.Win32.RegistryKey = regKey.OpenSubKey("Software\PriroVik")
+                p = subKey.GetValue(String.Empty, "en", Microsoft.Win32.RegistryValueOptions.None).ToString
+            End Using
             My.Application.ChangeUICulture(p)
         Catch
         End Try
@@ -66,7 +68,8 @@ Module StartupHelper
                     s.Dispose()
                 End If
             End Using
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
 
