@@ -46,8 +46,8 @@ Public Class LanguageExtender
 
             Using cn As New SqlConnection(ConnectionString)
                 cn.Open()
-                ' Any exception from opening, binding or executing is swallowed. ItemAdded is
-                ' still raised whether or not the row was written.
+                ' Any exception from opening, binding or executing raises Error. ItemAdded is still
+                ' raised, so that the cancel an Error listener asks for reaches the script.
                 With cmdAddCall
                     .Connection = cn
 
@@ -91,6 +91,7 @@ Public Class LanguageExtender
                 End With
             End Using
         Catch ex As Exception
+            RaiseEvent [Error](Err.Number, ex.Message)
         End Try
 
         ' Cancel starts False. A listener that sets it True makes IsCancelling True, which the
@@ -247,10 +248,11 @@ Public Class LanguageExtender
                 End With
             End Using
         Catch ex As Exception
-
+            RaiseEvent [Error](Err.Number, ex.Message)
         End Try
 
-        ' Raised even when the insert above failed and its exception was swallowed.
+        ' Also raised after a failed insert, so that the cancel an Error listener asks for
+        ' reaches the script.
         RaiseEvent ItemAdded(Cancel)
         If Cancel Then Me.IsCancelling = True
     End Function

@@ -77,6 +77,7 @@ Public Class ServicesProcessor
 
             si.Init(IO.File.ReadAllText(fn, System.Text.Encoding.Default), ConnectionString, PBXID)
             AddHandler si.CallAdded, AddressOf Script_ItemAdded
+            AddHandler si.ScriptError, AddressOf li_Error
 
             Dim FileIndex As Integer = 0
 

@@ -15,6 +15,7 @@ Public Class VbNetScripting
     Private IsRunning As Boolean
 
     Public Event CallAdded(ByRef Cancel As Boolean)
+    Public Event ScriptError(ByVal Number As Integer, ByVal Description As String)
 
     Public Sub New()
     End Sub
@@ -27,6 +28,7 @@ Public Class VbNetScripting
     Function Init(ByVal ScriptSource As String, ByVal ConnectionString As String, ByVal PBXID As Integer) As CompilerResults
         LanguageExtender = New LanguageExtender(ConnectionString, PBXID)
         AddHandler LanguageExtender.ItemAdded, New QuataRo.ServicesImport.IScriptHost.ItemAddedEventHandler(AddressOf OnCallAdded)
+        AddHandler LanguageExtender.[Error], AddressOf OnScriptError
 
         Dim sPath As String = IO.Path.GetDirectoryName(Application.ExecutablePath)
         If (Not sPath.EndsWith("\")) Then sPath = sPath & "\"
@@ -117,5 +119,9 @@ Public Class VbNetScripting
     ''' </summary>
     Private Sub OnCallAdded(ByRef Cancel As Boolean)
         RaiseEvent CallAdded(Cancel)
+    End Sub
+
+    Private Sub OnScriptError(ByVal Number As Integer, ByVal Description As String)
+        RaiseEvent ScriptError(Number, Description)
     End Sub
 End Class
