@@ -3,14 +3,16 @@ Imports QuataRo.Dialogs.Obneren
 Friend Class frmMain
 
     Private Sub lstFiles_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles lstFiles.DragDrop, tsToolbar.DragDrop, lnkAddFiles.DragDrop
-        ' An invalid path ends the loop; files added before it stay in the list.
+        ' An invalid path is reported and skipped; the other dropped files are still added.
         Dim strFiles() As String = e.Data.GetData(DataFormats.FileDrop)
-        Try
-            For Each s As String In strFiles
+        For Each s As String In strFiles
+            Try
+                If Not IO.File.Exists(s) Then Throw New IO.FileNotFoundException(Nothing, s)
                 lstFiles.AddObject(FileItemPresenter.FromObject(New IO.FileInfo(s)))
-            Next
-        Catch
-        End Try
+            Catch ex As Exception
+                MsgBox(String.Format(My.Resources.ImportServices.ErrorMessage, ex.Message), MsgBoxStyle.Exclamation)
+            End Try
+        Next
         SetButtonState()
     End Sub
 
