@@ -129,7 +129,7 @@ Public Class CurrencySettings
     Public Shared Function FromFile(ByVal Filename As String) As CurrencySettings
         Dim xs As New XmlSerializer(GetType(CurrencySettings))
         Dim Value As CurrencySettings
-        Using fs As New FileStream(Filename, FileMode.Open)
+        Using fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
             Value = xs.Deserialize(fs)
         End Using
         Value.FileName = Filename

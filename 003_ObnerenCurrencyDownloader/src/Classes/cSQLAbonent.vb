@@ -180,9 +180,8 @@ Namespace Classes
             cmd.Parameters("@disconnectdate").Value = DisconnectionDate
             cmd.ExecuteNonQuery()
 
-            ' This returns True even when the execute failed, because errors are skipped. It does
-            ' not confirm the write.
-            SaveConnectionDate = True
+            ' False is set if ExecuteNonQuery raised an error, so the result reflects success.
+            SaveConnectionDate = (Err.Number = 0)
         End Function
 
         Function AllAbonents() As System.Data.SqlClient.SqlDataReader

@@ -1,6 +1,6 @@
 Namespace Classes
 ''' <summary>
-''' Subscriber account calls. Every method except GetDebt resumes past errors, so failures show up only as default
+''' Subscriber account calls. Every method except GetDebt and GetPayment resumes past errors, so failures show up only as default
 ''' results.
 ''' </summary>
 Class cSQLAccounts
@@ -124,12 +124,12 @@ Class cSQLAccounts
     End Function
 
     Public Function GetPayment(ByVal CurrentAbonentID As Integer, ByVal FirstDayOfMonth As Date) As Decimal
-        On Error Resume Next
+        On Error GoTo 0
         Dim cmd As SqlClient.SqlCommand = NewCommand("ab_accounts_getpayment", True)
         cmd.Parameters("@abonentid").Value = CurrentAbonentID
         cmd.Parameters("@fromdate").Value = FirstDayOfMonth
         cmd.ExecuteNonQuery()
-        ' A NULL or unreadable @payment gives 0, which looks the same as a real zero payment.
+        ' If @payment comes back NULL or the call fails, the error is raised to the caller.
         Return (cmd.Parameters("@payment").Value)
         cmd = Nothing
     End Function
