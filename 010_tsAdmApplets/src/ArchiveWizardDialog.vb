@@ -34,10 +34,9 @@ Public Class AppletState
         Dim FileName As String = IO.Path.Combine(ObnerenCommonPath.GetObnerenLocalFolder, Name & ".xml")
         Dim XmlSerializer = New Xml.Serialization.XmlSerializer(GetType(AppletState))
         ' FileMode.Open throws when the file does not exist, and nothing here catches it.
-        Dim XmlStream = New IO.FileStream(FileName, IO.FileMode.Open)
-        Dim Res As AppletState = XmlSerializer.Deserialize(XmlStream)
-        XmlStream.Dispose()
-        Return Res
+        Using XmlStream = New IO.FileStream(FileName, IO.FileMode.Open)
+            Return XmlSerializer.Deserialize(XmlStream)
+        End Using
     End Function
 
 #End Region

@@ -101,10 +101,9 @@ End Class
         Dim s As XmlSerializer = New XmlSerializer(GetType(ListViewState))
         ' FileMode.Open throws when no layout has been saved yet; the restore methods in this
         ' class catch that.
-        Dim rs As FileStream = New FileStream(filename, FileMode.Open)
-
-        FromFile = CType(s.Deserialize(rs), ListViewState)
-        rs.Dispose()
+        Using rs As FileStream = New FileStream(filename, FileMode.Open)
+            FromFile = CType(s.Deserialize(rs), ListViewState)
+        End Using
 
     End Function
 

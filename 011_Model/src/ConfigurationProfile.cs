@@ -63,10 +63,8 @@ public class ConfigurationProfile
             try
             {
                 XmlSerializer ser = new XmlSerializer(typeof(ConfigurationProfile));
-                TextReader tr = new StreamReader(FileName);
-                ConfigurationProfile config = (ConfigurationProfile)ser.Deserialize(tr);
-                tr.Close();
-                return config;
+                using (TextReader tr = new StreamReader(FileName))
+                    return (ConfigurationProfile)ser.Deserialize(tr);
             }
             catch
             {
