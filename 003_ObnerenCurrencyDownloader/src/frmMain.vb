@@ -155,7 +155,9 @@ Public Class frmMain
         Try
             ' Runs before InitializeComponent so the form's resources load in the chosen culture;
             ' a missing key leaves the culture unchanged.
-            My.Application.ChangeUICulture(Registry.LocalMachine.OpenSubKey("SOFTWARE\\QuataRo\\Obneren\\Culture").GetValue("", "en").ToString())
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\QuataRo\\Obneren\\Culture")
+                My.Application.ChangeUICulture(key.GetValue("", "en").ToString())
+            End Using
         Catch
             'NICHTS..        
         End Try

@@ -59,8 +59,10 @@ Public Class ArchiveWizardDialog
         Try
             ' Reads the key's default value and falls back to en-US when it is unset. A missing
             ' key throws, and the empty Catch leaves the culture unchanged.
-            Dim Language As String = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\embedding", False).GetValue(String.Empty, "en-US", RegistryValueOptions.None).ToString
-            My.Application.ChangeUICulture(Language)
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\embedding", False)
+                Dim Language As String = key.GetValue(String.Empty, "en-US", RegistryValueOptions.None).ToString
+                My.Application.ChangeUICulture(Language)
+            End Using
         Catch
         End Try
     End Sub

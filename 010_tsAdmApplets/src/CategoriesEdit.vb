@@ -18,8 +18,10 @@ Public Class CategoriesEdit
             ' Runs before InitializeComponent so the resources applied there can use the chosen
             ' culture. A missing value falls back to "en"; a missing key makes OpenSubKey return
             ' Nothing, and the exception is swallowed so the control still builds.
-            Dim lang As String = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\QuataRo\TSApplets").GetValue(String.Empty, "en", RegistryValueOptions.None).ToString
-            My.Application.ChangeUICulture(lang)
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\QuataRo\TSApplets")
+                Dim lang As String = key.GetValue(String.Empty, "en", RegistryValueOptions.None).ToString
+                My.Application.ChangeUICulture(lang)
+            End Using
 
         Catch
         End Try

@@ -11,8 +11,10 @@ Module Startup
         Try
             ' The default value of the key names the UI culture, with "en" when the value is
             ' absent. Any failure, including a missing key, keeps the current culture.
-            Dim changeCultureTo As String = Registry.LocalMachine.OpenSubKey(REG_IS4_SUBKEY).GetValue(String.Empty, "en", RegistryValueOptions.None).ToString
-            My.Application.ChangeUICulture(changeCultureTo)
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(REG_IS4_SUBKEY)
+                Dim changeCultureTo As String = key.GetValue(String.Empty, "en", RegistryValueOptions.None).ToString
+                My.Application.ChangeUICulture(changeCultureTo)
+            End Using
         Catch
         End Try
 

@@ -7,9 +7,11 @@ Friend Module StartupRunner
 	Friend Sub Run()
 		' Any failure here, such as a missing key, keeps the default culture.
 		Try
-			Dim strCulture As String = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\QuataRo\\Obneren\\Culture").GetValue("",
-			"en", Microsoft.Win32.RegistryValueOptions.None).ToString
-			My.Application.ChangeUICulture(strCulture)
+			Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\QuataRo\\Obneren\\Culture")
+				Dim strCulture As String = key.GetValue("",
+				"en", Microsoft.Win32.RegistryValueOptions.None).ToString
+				My.Application.ChangeUICulture(strCulture)
+			End Using
 		Catch
 		End Try
 
