@@ -127,7 +127,7 @@ Friend NotInheritable Class DepartmentRepository
 
     ''' <summary>
     ''' A positive ID renames the department. Otherwise it is inserted without a parent, and the new
-    ''' ID is written back into selDep. The rename branch returns 0, the Integer default.
+    ''' ID is written back into selDep. Both branches return the department's ID.
     ''' </summary>
     Public Function SaveDepartment(ByVal selDep As tsTypes.Department) As Integer
         If selDep.ID > 0 Then
@@ -137,6 +137,7 @@ Friend NotInheritable Class DepartmentRepository
                 .Parameters("@name").Value = selDep.Name
                 .ExecuteNonQuery()
             End With
+            Return selDep.ID
         Else
             Dim cmd As SqlCommand = MSSQL.NewCommand(mDB, "scnsInsert", True)
             With cmd

@@ -55,9 +55,9 @@ Friend NotInheritable Class NodeRepository
             Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(_connection, "tsp_NodeUpdate", True)
 
             With cmd.Parameters
-                .Item("id").Value = node.ID
-                .Item("name").Value = node.Name
-                .Item("description").Value = node.Description
+                .Item("@id").Value = node.ID
+                .Item("@name").Value = node.Name
+                .Item("@description").Value = node.Description
             End With
             cmd.ExecuteNonQuery()
 
@@ -65,8 +65,8 @@ Friend NotInheritable Class NodeRepository
         Else
             Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(_connection, "tsp_NodeAdd", True)
             With cmd
-                .Parameters("name").Value = node.Name
-                .Parameters("description").Value = node.Description
+                .Parameters("@name").Value = node.Name
+                .Parameters("@description").Value = node.Description
                 .ExecuteNonQuery()
                 node.ID = .Parameters(0).Value
             End With
@@ -78,13 +78,13 @@ Friend NotInheritable Class NodeRepository
         Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(_connection, "tsp_NodeUpdate", True)
 
         With cmd.Parameters
-            .Item("id").Value = id
+            .Item("@id").Value = id
             ' A Nothing argument leaves that parameter as NewCommand prepared it.
             If name IsNot Nothing Then
-                .Item("name").Value = name
+                .Item("@name").Value = name
             End If
             If description IsNot Nothing Then
-                .Item("description").Value = description
+                .Item("@description").Value = description
             End If
         End With
         cmd.ExecuteNonQuery()
@@ -97,7 +97,7 @@ Friend NotInheritable Class NodeRepository
         If id > 0 Then
             Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(_connection, "tsp_NodeDelete", True)
             With cmd
-                .Parameters("id").Value = id
+                .Parameters("@id").Value = id
                 .ExecuteNonQuery()
 
                 Return .Parameters(0).Value > 0
@@ -118,9 +118,9 @@ Friend NotInheritable Class NodeRepository
     Public Function CreateNode(ByVal name As String, ByVal description As String) As Integer
         Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(_connection, "tsp_NodeAdd", True)
         With cmd
-            .Parameters("name").Value = name
-            .Parameters("Name").Value = name
-            .Parameters("description").Value = description
+            .Parameters("@name").Value = name
+            .Parameters("@Name").Value = name
+            .Parameters("@description").Value = description
             .ExecuteNonQuery()
 
             Return .Parameters(0).Value

@@ -37,17 +37,17 @@ Friend NotInheritable Class RouteRepository
             MSSQL.NewCommand(_connection, "tsp_RouteAdd", True)
 
         With cmd
-            .Parameters("id").Value = route.ID
-            .Parameters("name").Value = route.Name
-            .Parameters("code").Value = route.AccessCode
-            .Parameters("providerid").Value = route.ProviderID
-            .Parameters("abonentid").Value = route.AbonentID
-            .Parameters("hardwareID").Value = route.HardwareID
-            .Parameters("creditType").Value = route.CreditType
-            .Parameters("credit").Value = route.Credit
-            .Parameters("isRemoteCabinet").Value = route.IsRemoteCabinet
-            .Parameters("remoteCode").Value = route.RemoteCode
-            .Parameters("providerId2").Value = route.ProviderID2
+            .Parameters("@id").Value = route.ID
+            .Parameters("@name").Value = route.Name
+            .Parameters("@code").Value = route.AccessCode
+            .Parameters("@providerid").Value = route.ProviderID
+            .Parameters("@abonentid").Value = route.AbonentID
+            .Parameters("@hardwareID").Value = route.HardwareID
+            .Parameters("@creditType").Value = route.CreditType
+            .Parameters("@credit").Value = route.Credit
+            .Parameters("@isRemoteCabinet").Value = route.IsRemoteCabinet
+            .Parameters("@remoteCode").Value = route.RemoteCode
+            .Parameters("@providerId2").Value = route.ProviderID2
 
             .ExecuteNonQuery()
             Return .Parameters(0).Value
@@ -60,7 +60,7 @@ Friend NotInheritable Class RouteRepository
         If route.ID > 0 Then
             Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, "tsp_RouteUpdateField", True)
             With cmd
-                .Parameters("id").Value = route.ID
+                .Parameters("@id").Value = route.ID
 
                 ' Tree kinds PBX, Pool and Group cannot be edited this way and return False
                 ' without calling the database.
@@ -71,15 +71,15 @@ Friend NotInheritable Class RouteRepository
                         Return False
 
                     Case DAL.Route.RouteItemKind.Route
-                        .Parameters("name").Value = value
+                        .Parameters("@name").Value = value
 
                     Case DAL.Route.RouteItemKind.Line
                         ' CInt throws on text that is not a number, so value must be numeric for
                         ' Line and InnLine.
-                        .Parameters("line").Value = CInt(value)
+                        .Parameters("@line").Value = CInt(value)
 
                     Case DAL.Route.RouteItemKind.InnLine
-                        .Parameters("innLine").Value = CInt(value)
+                        .Parameters("@innLine").Value = CInt(value)
                 End Select
 
                 .ExecuteNonQuery()
@@ -102,7 +102,7 @@ Friend NotInheritable Class RouteRepository
                 MSSQL.NewCommand(_connection, "tsp_RouteDelete", True)
 
             With cmd
-                .Parameters("id").Value = routeId
+                .Parameters("@id").Value = routeId
 
                 .ExecuteNonQuery()
 
