@@ -525,6 +525,7 @@ Partial Public Class NodesEdit
     End Sub
 
     Private Sub lstNodes_CellEditFinishing(ByVal sender As Object, ByVal e As CellEditEventArgs) Handles lstNodes.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Dim intRecCount As Integer
 
         Cursor.Current = Cursors.WaitCursor

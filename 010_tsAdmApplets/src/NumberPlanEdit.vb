@@ -457,6 +457,7 @@ Public Class NumberPlanEdit
 
 #Region "ListView Events"
     Private Sub lstDNRanges_CellEditFinishing(ByVal sender As Object, ByVal e As BrightIdeasSoftware.CellEditEventArgs) Handles lstDNRanges.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Dim objDNRange As DNRange
         Dim liDNRangeNew As DNRange
 

@@ -461,6 +461,7 @@ Public Class ProvidersEdit
     ''' its old text.
     ''' </summary>
     Private Sub provider_Renamed(ByVal sender As Object, ByVal e As CellEditEventArgs) Handles lstProviders.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
         Using connection As New SqlClient.SqlConnection(connstr)
             Try

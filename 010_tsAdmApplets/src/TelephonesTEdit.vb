@@ -520,6 +520,7 @@ Public Class TelephonesTEdit
     End Sub
 
     Private Sub LstTelephones_CellEditFinishing(sender As Object, e As BrightIdeasSoftware.CellEditEventArgs) Handles lstTelephones.CellEditFinishing
+        If e.Cancel Then Exit Sub
         Dim oValue As String
 
         Cursor.Current = Cursors.WaitCursor

@@ -16,7 +16,7 @@ Friend NotInheritable Class UserRepository
         Dim result As New List(Of String)
 
         ' Role names are the distinct Program values across all users.
-        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, "select distinct(Program) from UserAppMap", False)
+        Dim sqlcomm As SqlCommand = New SqlCommand("select distinct(Program) from UserAppMap", _sqlcon)
 
         Dim rdr As SqlDataReader = sqlcomm.ExecuteReader(CommandBehavior.SingleResult)
 
@@ -36,7 +36,7 @@ Friend NotInheritable Class UserRepository
     Public Function GetUserRoles(ByVal user As DatabaseUser) As List(Of String)
         Dim result As New List(Of String)
 
-        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, "select Program, Username from UserAppMap", False)
+        Dim sqlcomm As SqlCommand = New SqlCommand("select Program, Username from UserAppMap", _sqlcon)
 
         Dim rdr As SqlDataReader = sqlcomm.ExecuteReader(CommandBehavior.SingleResult)
 
