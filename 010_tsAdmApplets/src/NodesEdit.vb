@@ -414,7 +414,7 @@ Partial Public Class NodesEdit
 
                 objDAL = New NodeRepository(objCN)
                 ' Creates the node with default name and description texts, reads it back to build
-                ' its tree items, then selects its tree item. Errors are swallowed.
+                ' its tree items, then selects its tree item. Errors are shown in a message box.
                 intRecID = objDAL.CreateNode(ResourceStrings.GetText168(), ResourceStrings.GetText167())
 
                 objNode = objDAL.GetNodeById(intRecID)
@@ -423,15 +423,15 @@ Partial Public Class NodesEdit
                 SetupSettings.SelectNode(StringResolver.DecodeString(1237649051) & CStr(intRecID))
 
                 objDAL = Nothing
-            Catch
-
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
 
     ''' <summary>
     ''' Shared so it can be called with explicit settings and connection string; it asks for
-    ''' confirmation first and swallows all errors.
+    ''' confirmation first and shows the errors of the delete in a message box.
     ''' </summary>
     Friend Shared Sub DeleteNodeAndTreeItem(ByVal pSettings As SetupSettings, ByVal mstrCnString As String, ByVal nodeID As Integer)
 
@@ -456,8 +456,8 @@ Partial Public Class NodesEdit
 
                         objDAL = Nothing
 
-                    Catch
-
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End Using
             End If
@@ -494,8 +494,8 @@ Partial Public Class NodesEdit
                         Next
                         lstNodes.RemoveObjects(objNodesToDelete)
                         objDAL = Nothing
-                    Catch
-
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         objCN?.Dispose()
                     End Try

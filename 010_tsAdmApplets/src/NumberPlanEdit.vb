@@ -375,7 +375,8 @@ Public Class NumberPlanEdit
                         myDAO = Nothing
                     End If
                 End Using
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
@@ -404,7 +405,9 @@ Public Class NumberPlanEdit
                             myDAO = Nothing
 
                             Me.lstDNRanges.RemoveObjects(lstDNRangeStudents)
-                        Catch
+                        Catch ex As Exception
+                            Me.lstDNRanges.RemoveObjects(lstDNRangeStudents)
+                            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     End Using
                 End If
@@ -443,7 +446,8 @@ Public Class NumberPlanEdit
                     End Using
                 End If
             End Using
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

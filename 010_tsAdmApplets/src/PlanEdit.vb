@@ -347,7 +347,8 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
                 Me.RenameItem()
 
                 mObneren = Nothing
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
@@ -380,7 +381,9 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
 
                             mObneren = Nothing
                             Me.lstPlans.RemoveObjects(mItemsToRemove)
-                        Catch
+                        Catch ex As Exception
+                            Me.lstPlans.RemoveObjects(mItemsToRemove)
+                            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     End Using
                 End If

@@ -473,7 +473,8 @@ Partial Public Class PrefixEdit
 
                     End If
                 End Using
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End Using
@@ -511,8 +512,9 @@ Partial Public Class PrefixEdit
                     objManager = Nothing
                     lstPrefixes.RemoveObjects(lstItemsToDelete)
 
-                Catch
-
+                Catch ex As Exception
+                    lstPrefixes.RemoveObjects(lstItemsToDelete)
+                    MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Finally
                     objConnection.Dispose()
                 End Try

@@ -396,8 +396,9 @@ Public Class ProvidersEdit
                         Next
                         ProvidersDAL = Nothing
                         Me.lstProviders.RemoveObjects(selectedList)
-                    Catch
-
+                    Catch ex As Exception
+                        Me.lstProviders.RemoveObjects(selectedList)
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Finally
                         If Not connection Is Nothing Then connection.Dispose()
                     End Try
@@ -410,8 +411,8 @@ Public Class ProvidersEdit
 
     ''' <summary>
     ''' Asks for confirmation, then removes the provider's tree branch and moves the selection to
-    ''' the "Providers" node. If the ID is not in the database, nothing changes. Every error is
-    ''' swallowed.
+    ''' the "Providers" node. If the ID is not in the database, nothing changes. An error of the
+    ''' delete is shown in a message box.
     ''' </summary>
     Friend Shared Sub DeleteProvider(ByVal psetup As tsSettingsModule.SetupSettings, ByVal connstr As String, ByVal id As Integer)
         Try
@@ -429,8 +430,8 @@ Public Class ProvidersEdit
                         psetup.SelectNode("Providers")
                     End If
                     ProvidersDAL = Nothing
-                Catch
-
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Finally
                     If Not connection Is Nothing Then connection.Dispose()
                 End Try

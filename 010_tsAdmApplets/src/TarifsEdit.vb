@@ -543,7 +543,8 @@ Public Class TarifsEdit
                         tt = Nothing
                     End With
                 End Using
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
@@ -637,7 +638,9 @@ Public Class TarifsEdit
                         Next
                         az = Nothing
                         lstTarifs.RemoveObjects(lst1)
-                    Catch
+                    Catch ex As Exception
+                        lstTarifs.RemoveObjects(lst1)
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End Using
             End If

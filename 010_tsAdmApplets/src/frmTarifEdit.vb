@@ -480,8 +480,9 @@ Partial Public Class frmTarifEdit
 
                         olvTarifModifiers.RemoveObjects(rlist)
                         olvTarifModifiers.RefreshObjects(olvTarifModifiers.Objects)
-                    Catch
-
+                    Catch ex As Exception
+                        olvTarifModifiers.RemoveObjects(rlist)
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End Using
 
@@ -717,8 +718,9 @@ Partial Public Class frmTarifEdit
 
                         olvTarifStages.RemoveObjects(rlist)
                         olvTarifStages.RefreshObjects(olvTarifStages.Objects)
-                    Catch
-
+                    Catch ex As Exception
+                        olvTarifStages.RemoveObjects(rlist)
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End Using
 
