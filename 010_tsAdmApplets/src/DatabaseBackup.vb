@@ -451,6 +451,7 @@ Partial Public Class DatabaseBackup
         With oSave
             If .ShowDialog = DialogResult.OK Then
                 pBackupThread = New Thread(AddressOf BackupDatabase)
+                pBackupThread.CurrentUICulture = Thread.CurrentThread.CurrentUICulture
 
                 With Me
                     .lblBackupProgress.Visible = True

@@ -107,9 +107,9 @@ Partial Public Class frmArchiveCallsWizard
             ElseIf optPreviousMonth.Checked Then
                 ' Previous month means the last month up to today, not a calendar month. Run on
                 ' the 15th, it covers the 15th of the previous month through today, both written
-                ' as yyyy-MM-dd.
+                ' as yyyyMMdd.
                 Dim stmpFrom As Date = Date.Now.AddMonths(-1)
-                filter &= String.Format(" AND ([date] >= '{0}' AND [date] <= '{1}')", stmpFrom.ToString("yyyy-MM-dd"), Date.Now().ToString("yyyy-MM-dd"))
+                filter &= String.Format(" AND ([date] >= '{0}' AND [date] <= '{1}')", stmpFrom.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture), Date.Now().ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture))
             End If
             ' Keeps a space after the filter so it does not run into the text that follows it in
             ' the command.

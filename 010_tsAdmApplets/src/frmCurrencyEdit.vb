@@ -266,7 +266,7 @@ Public Class frmCurrencyEdit
             'do nothing
         End Try
     End Sub
-    Private Sub InitListView(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InitListView(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Menu labels are applied before the saved layout is restored.
             ListViewState.ApplyMenuLabels(lstRates)

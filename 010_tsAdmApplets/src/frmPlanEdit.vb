@@ -237,7 +237,7 @@ Public Class frmPlanEdit
 
     End Sub
 
-    Private Sub frmPlanEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPlanEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ListViewState.ApplyMenuLabels(Me.lstPlanServices)
 

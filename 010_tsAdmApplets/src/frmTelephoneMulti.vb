@@ -8,7 +8,7 @@ Public Class frmTelephoneMulti
     Public ProviderID As Integer
     Public Items As List(Of Integer)
 
-    Private Sub EnumOnTypeSelect(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub EnumOnTypeSelect(ByVal sender As Object, ByVal e As EventArgs) Handles cmbCallType.SelectionChangeCommitted
         Dim item As TelephoneCode = CType(DataItem.DataSource, TelephoneCode)
         Try
             ' Index 0 holds the "all" text, not an enum value, so the cast throws and is
