@@ -93,4 +93,30 @@ Public Class EquipmentTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The nodes pages' store: a node is added, read back by its ID, renamed and deleted through the procedures'
+    ''' own parameter names.
+    ''' </summary>
+    <Fact>
+    Public Sub NodeRepository_AddsReadsRenamesAndDeletesANode()
+        EnsureDatabase(Server)
+        Dim name As String = "Node " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim repository As Type = GetType(tsAdmApplets.PrefixEdit).Assembly.GetType("tsAdmApplets.NodeRepository")
+        Using cn As New SqlConnection(ConnectionString)
+            cn.Open()
+            Dim nodes As Object = Activator.CreateInstance(repository, cn)
+            Dim Run As Func(Of String, Object(), Object) = Function(method, args) repository.GetMethod(method).Invoke(nodes, args)
+            Dim NodeName As Func(Of Integer, Object) = Function(id)
+                                                           Dim node As Object = Run("GetNodeById", {id})
+                                                           Return node.GetType().GetProperty("Name").GetValue(node)
+                                                       End Function
+            Dim nodeId As Integer = CInt(Run("CreateNode", {name, "Rack 1"}))
+            Assert.Equal(name, NodeName(nodeId))
+            Assert.Equal(1, CInt(Run("UpdateNodeFields", {nodeId, name & " renamed", Nothing})))
+            Assert.Equal(name & " renamed", NodeName(nodeId))
+            Assert.True(CBool(Run("DeleteNodeById", {nodeId})))
+            Assert.Null(Run("GetNodeById", {nodeId}))
+        End Using
+    End Sub
+
 End Class

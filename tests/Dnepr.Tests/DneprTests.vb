@@ -12,12 +12,14 @@ Public Class DneprTests
     Private Class Recorder
         Implements abIPBXModule4.iPBXModuleEvents
         Public ReadOnly NewCalls As New List(Of Long)
+        Public ReadOnly CallsReported As New List(Of Integer)
         Public Sub AfterNewCall(ByVal CallID As Long) Implements abIPBXModule4.iPBXModuleEvents.AfterNewCall
             NewCalls.Add(CallID)
         End Sub
         Public Sub AfterBillingComplete() Implements abIPBXModule4.iPBXModuleEvents.AfterBillingComplete
         End Sub
         Public Sub AfterTransferComplete(ByVal BytesReceived As Integer, ByVal CallsStored As Integer) Implements abIPBXModule4.iPBXModuleEvents.AfterTransferComplete
+            CallsReported.Add(CallsStored)
         End Sub
     End Class
 
@@ -79,6 +81,26 @@ Public Class DneprTests
         Assert.Equal(New Object() {3, "0501234567", "L004004", "2401519", "", day, Tm(36131), Tm(0), Tm(30), 3, 0D}, rows(2).Skip(1))
         Assert.Equal(New Object() {2, "", "2401520", "2401521", "", day, Tm(38700), Tm(180), Tm(20), 0, 0D}, rows(3).Skip(1))
         Assert.Equal(4, rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' A line whose talk time is not a number is skipped, the lines around it are stored once, and the host is told
+    ''' how many calls each block stored. A record on route 0 after one on route 4 keeps none of its numbers.
+    ''' </summary>
+    <Fact>
+    Public Sub ALineThatCannotBeReadIsSkippedAndEachCallIsStoredOnce()
+        Dim events As New Recorder, pbxId As Integer
+        Dim pbx = Host(events, pbxId)
+        Dim lines() As String = File.ReadAllLines(Path.Combine(RepoRoot, "001_garvoRio", "example", "sample.dnp"))
+        Dim unreadable As String = lines(2).Replace(" 65 60 0 3 ", " 65 6x 0 3 ")
+        Dim route0 As String = lines(2).Replace(" 65 60 0 3 ", " 65 60 0 0 ")
+        pbx.ParseData(lines(1) & vbLf & unreadable & vbLf & route0 & vbLf)
+        pbx.ParseData(lines(3) & vbLf)
+
+        Dim rows = StoredCalls(pbxId)
+        Assert.Equal(3, rows.Count)
+        Assert.Equal(New Object() {"", "", "", ""}, rows(1).Skip(2).Take(4))
+        Assert.Equal({2, 1}, events.CallsReported)
     End Sub
 
     <Fact>

@@ -43,6 +43,10 @@ Public Class ToolbarTests
             Assert.Equal(4, tb.ButtonsCount(""))
             Assert.Equal("BOLD", tb.ButtonKey(2))
             Assert.Equal("New", tb.ButtonTooltip("NEW"))
+            ' The colour properties hand OLE colours back as Integers; a system colour has the high bit set. (Mono has
+            ' no OLE colours, so the conversion is called on its own.)
+            Dim toSigned = GetType(tsToolbarnet.Toolbar).Assembly.GetType("tsToolbarnet.AxFocusHost").GetMethod("ToSignedInt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+            Assert.Equal(&H8000000F, toSigned.Invoke(Nothing, {&H8000000FUI}))
         End Using
     End Sub
 
