@@ -60,32 +60,27 @@ Friend NotInheritable Class UserRepository
         Dim result As New List(Of Integer)
 
         ' A failure of the query is passed on to the caller.
+        Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, "spGetUserRecords", True)
+
         Try
-            Dim sqlcomm As SqlCommand = MSSQL.NewCommand(_sqlcon, "spGetUserRecords", True)
+            ' An empty user name is sent as DBNull. A failure here is ignored and the query
+            ' still runs.
+            sqlcomm.Parameters("@Username").Value = If(user.Username.Length > 0, CObj(user.Username), DBNull.Value)
+        Catch ex As Exception
+        End Try
+        Dim rdr As SqlDataReader = sqlcomm.ExecuteReader(CommandBehavior.SingleResult)
 
-            Try
-                ' An empty user name is sent as DBNull. A failure here is ignored and the query
-                ' still runs.
-                sqlcomm.Parameters("@Username").Value = If(user.Username.Length > 0, CObj(user.Username), DBNull.Value)
-            Catch ex As Exception
-            End Try
-            Dim rdr As SqlDataReader = sqlcomm.ExecuteReader(CommandBehavior.SingleResult)
+        Try
+            While rdr.Read()
 
-            Try
-                While rdr.Read()
+                Dim name As String = rdr.Item("Username").ToString()
 
-                    Dim name As String = rdr.Item("Username").ToString()
-
-                    ' Rows are filtered again here. Only rows matching both the user name and the
-                    ' requested permission type contribute their RefID.
-                    If name = user.Username And CInt(rdr.Item("PermissionType")) = what Then result.Add(CInt(rdr.Item("RefID")))
-                End While
-            Finally
-                If rdr IsNot Nothing Then rdr.Dispose()
-            End Try
-
-        Catch
-            Throw
+                ' Rows are filtered again here. Only rows matching both the user name and the
+                ' requested permission type contribute their RefID.
+                If name = user.Username And CInt(rdr.Item("PermissionType")) = what Then result.Add(CInt(rdr.Item("RefID")))
+            End While
+        Finally
+            If rdr IsNot Nothing Then rdr.Dispose()
         End Try
 
 
