@@ -362,7 +362,7 @@ Public Class CurrencyEdit
                 Dim oCurrencies As List(Of Obneren.DAL.CurrencyName) = oDA.ListCurrencyNames()
 
                 ' FormatRow bolds the row whose ID equals mintMainID.
-                mintMainID = oDA.CountCurrencyNames()
+                mintMainID = oDA.GetMainCurrencyId()
 
                 lstCurrencyNames.BeginUpdate()
 
@@ -519,7 +519,7 @@ Public Class CurrencyEdit
                     conn.Open()
                     Dim oDA As New CurrencyNameRepository(conn)
 
-                    oDA.ProcessCurrencyName(mtlvColumnOrderList.SelectedObject.ID)
+                    oDA.SetMainCurrency(mtlvColumnOrderList.SelectedObject.ID)
 
                     'ahora ReBindeamos
                     RefreshItems()

@@ -31,27 +31,19 @@ Friend NotInheritable Class CurrencyNameRepository
         Return ret
     End Function
 
-    Public Function CountCurrencyNames() As Integer
-        Try
-            Dim cmd As New SqlClient.SqlCommand("currency_clean", rconn)
-            cmd.CommandType = CommandType.Text
-            Return CInt(cmd.ExecuteScalar())
-        Catch ex As Exception
-            Throw
-        End Try
+    Public Function GetMainCurrencyId() As Integer
+        Dim cmd As New SqlClient.SqlCommand("currency_clean", rconn)
+        cmd.CommandType = CommandType.Text
+        Return CInt(cmd.ExecuteScalar())
     End Function
     ''' <summary>
     ''' Errors are passed to the caller.
     ''' </summary>
-    Public Function ProcessCurrencyName(ByVal tarifID As Integer) As Integer
-        Try
-            Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(rconn, "currency_delete_datas", True)
-            cmd.Parameters("@ID").Value = tarifID
-            cmd.ExecuteNonQuery()
-            Return CInt(cmd.Parameters(0).Value)
-        Catch ex As Exception
-            Throw
-        End Try
+    Public Function SetMainCurrency(ByVal currencyId As Integer) As Integer
+        Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(rconn, "currency_delete_datas", True)
+        cmd.Parameters("@ID").Value = currencyId
+        cmd.ExecuteNonQuery()
+        Return CInt(cmd.Parameters(0).Value)
     End Function
 
 

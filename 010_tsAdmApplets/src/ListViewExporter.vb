@@ -22,11 +22,11 @@ Friend NotInheritable Class ListViewExporter
             Dim sTextQualifier As String = """"
             ' Each quoted field ends with a closing quote and a semicolon, so "Name" is written as
             ' "Name";.
-            Dim sDelimimiter As String = """;"
+            Dim sDelimiter As String = """;"
 
             ' The header starts with a literal "{0}" field to match the Tag field that begins each
             ' row.
-            Dim sLine As String = sTextQualifier & "{0}" & sDelimimiter
+            Dim sLine As String = sTextQualifier & "{0}" & sDelimiter
 
             'Write the Header First
             For i As Integer = 0 To lvw.Columns.Count - 1
@@ -35,7 +35,7 @@ Friend NotInheritable Class ListViewExporter
                 If bExportAll = True Or lvw.Columns(i).Width > 0 Then
                     sLine = sLine & sTextQualifier & _
                     Replace(lvw.Columns(i).Text, " ", "") & _
-                    sDelimimiter
+                    sDelimiter
                 End If
             Next i
             ' AddString trims the line and drops its last character, which is the final delimiter.
@@ -45,12 +45,12 @@ Friend NotInheritable Class ListViewExporter
             For Each LVI As ListViewItem In lvw.Items
                 ' Numeric values are written unquoted and followed by a tab. For example, Tag 42
                 ' gives "42" plus a tab, while Tag "x" gives "x";.
-                sLine = IIf(IsNumeric(LVI.Tag), LVI.Tag & vbTab, sTextQualifier & LVI.Tag & sDelimimiter)
+                sLine = IIf(IsNumeric(LVI.Tag), LVI.Tag & vbTab, sTextQualifier & LVI.Tag & sDelimiter)
 
                 For j As Integer = 0 To LVI.SubItems.Count - 1
                     ' Subitem j is matched to column j for the width check.
                     If bExportAll = True Or lvw.Columns(j).Width > 0 Then
-                        sLine = sLine + IIf(IsNumeric(LVI.SubItems(j).Text), LVI.SubItems(j).Text & vbTab, sTextQualifier & Replace(LVI.SubItems(j).Text, """", """""") & sDelimimiter)
+                        sLine = sLine + IIf(IsNumeric(LVI.SubItems(j).Text), LVI.SubItems(j).Text & vbTab, sTextQualifier & Replace(LVI.SubItems(j).Text, """", """""") & sDelimiter)
                     End If
                 Next j
                 sContents = sContents & AddString(sLine, 1) & vbCrLf

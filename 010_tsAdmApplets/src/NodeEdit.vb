@@ -454,7 +454,7 @@ Partial Public Class NodeEdit
                     Dim oPBXs As New PbxRepository(oConn)
                     ' The tree entry is removed only while the PBX still exists; database errors
                     ' are shown in a message box.
-                    If oPBXs.PbxExists(iID) Then
+                    If oPBXs.DeletePbx(iID) Then
                         mSettings.RemoveTreeSubitem("pbxedt:" & iID)
                         mSettings.SelectNode(("vdir:root"))
                     Else
@@ -478,7 +478,7 @@ Partial Public Class NodeEdit
             Try
                 oConn.Open()
                 Dim oPBXs As New PbxRepository(oConn)
-                If oPBXs.PbxExists(moLVNodes.SelectedObject.GetId()) Then
+                If oPBXs.DeletePbx(moLVNodes.SelectedObject.GetId()) Then
                     msSettings.RemoveTreeSubitem("pbxedt:" & moLVNodes.SelectedObject.GetId())
 
 

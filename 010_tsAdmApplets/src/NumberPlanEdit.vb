@@ -383,7 +383,7 @@ Public Class NumberPlanEdit
 
     Private Sub DeleteDNRange()
         Dim objDNRange As DNRange
-        Dim lstDNRangeStudents As New System.Collections.Generic.List(Of DNRange)
+        Dim lstDNRangesDeleted As New System.Collections.Generic.List(Of DNRange)
 
         Try
             If Me._DNRangesData.SelectedObjects.Count > 0 Then
@@ -399,14 +399,14 @@ Public Class NumberPlanEdit
                                 If myDAO.DeleteDnRange(objDNRange) Then
                                     ' Only rows the repository reports as deleted are removed from
                                     ' the list. Rows that failed stay visible.
-                                    lstDNRangeStudents.Add(objDNRange)
+                                    lstDNRangesDeleted.Add(objDNRange)
                                 End If
                             Next
                             myDAO = Nothing
 
-                            Me.lstDNRanges.RemoveObjects(lstDNRangeStudents)
+                            Me.lstDNRanges.RemoveObjects(lstDNRangesDeleted)
                         Catch ex As Exception
-                            Me.lstDNRanges.RemoveObjects(lstDNRangeStudents)
+                            Me.lstDNRanges.RemoveObjects(lstDNRangesDeleted)
                             MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     End Using

@@ -109,9 +109,9 @@ Friend NotInheritable Class PbxRepository
 
     ''' <summary>
     ''' Deletes the PBX and tells whether it was there (the callers remove its tree item when True),
-    ''' the same convention as ProviderRepository.ExistsById.
+    ''' the same convention as ProviderRepository.DeleteProviderById.
     ''' </summary>
-    Public Function PbxExists(ByVal id As Integer) As Boolean
+    Public Function DeletePbx(ByVal id As Integer) As Boolean
         Dim cmd As SqlCommand = NewCommand("tsp_PbxDelete")
         cmd.Parameters.AddWithValue("@ID", id)
         cmd.ExecuteNonQuery()

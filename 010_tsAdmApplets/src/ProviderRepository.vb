@@ -104,7 +104,7 @@ Friend Class ProviderRepository
         SqlCmd.ExecuteNonQuery()
         Return CInt(SqlCmd.Parameters(0).Value)
     End Function
-    Public Function ExistsById(ByVal ID As Integer) As Boolean
+    Public Function DeleteProviderById(ByVal ID As Integer) As Boolean
         Dim SqlCmd = MSSQL.NewCommand(Conn, "ProvidersDelete", True)
 
         With SqlCmd
@@ -114,10 +114,10 @@ Friend Class ProviderRepository
             Return .Parameters(0).Value > 0
         End With
     End Function
-    Public Function Exists(ByVal o As DAL.Provider) As Boolean
+    Public Function DeleteProvider(ByVal o As DAL.Provider) As Boolean
         ' For an ID of 0 or less, Nothing converts to False and no query runs.
         If o.ID > 0 Then
-            Return ExistsById(o.ID)
+            Return DeleteProviderById(o.ID)
         Else
             Return Nothing
         End If

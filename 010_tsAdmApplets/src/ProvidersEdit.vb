@@ -389,7 +389,7 @@ Public Class ProvidersEdit
                         connection.Open()
                         Dim ProvidersDAL As New ProviderRepository(connection)
                         For Each item As Obneren.DAL.Provider In ProviderList.SelectedObjects
-                            If ProvidersDAL.Exists(item) Then
+                            If ProvidersDAL.DeleteProvider(item) Then
                                 selectedList.Add(item)
                                 psetup.RemoveTreeSubitem(StringResolver.DecodeString(1237655916) & item.ID)
                             End If
@@ -425,7 +425,7 @@ Public Class ProvidersEdit
                 Try
                     connection.Open()
                     Dim ProvidersDAL As New ProviderRepository(connection)
-                    If ProvidersDAL.ExistsById(id) Then
+                    If ProvidersDAL.DeleteProviderById(id) Then
                         psetup.RemoveTreeSubitem(StringResolver.DecodeString(1237655916) & id)
                         psetup.SelectNode("Providers")
                     End If

@@ -24,7 +24,7 @@ Public Class frmCurrencyEdit
             Dim accessN As New CurrencyNameRepository(SqlConn)
             ' The currency whose ID equals the number of currency names is the target of every
             ' rate created here, so its own rate list and toolbar are locked.
-            If mCurrentObj.ID = accessN.CountCurrencyNames() Then
+            If mCurrentObj.ID = accessN.GetMainCurrencyId() Then
                 lstRates.Enabled = False
                 tsMain.Enabled = False
             End If
@@ -84,7 +84,7 @@ Public Class frmCurrencyEdit
                         Dim accessN As New CurrencyNameRepository(SqlConn)
                         ' The target currency is found the same way as in ShowRates and
                         ' FetchOnlineRate: the record whose ID equals the count of currency names.
-                        Dim domCurrency As Obneren.DAL.CurrencyName = accessN.GetCurrencyName(accessN.CountCurrencyNames())
+                        Dim domCurrency As Obneren.DAL.CurrencyName = accessN.GetCurrencyName(accessN.GetMainCurrencyId())
 
                         Dim mItem As New Obneren.DAL.CurrencyRate
                         mItem.CurrencyID = mCurrentCurrency.ID
@@ -178,7 +178,7 @@ Public Class frmCurrencyEdit
             Using SqlConn As New SqlConnection(ConnectionString)
                 SqlConn.Open()
                 Dim accessN As New CurrencyNameRepository(SqlConn)
-                Dim euroCurrency As Obneren.DAL.CurrencyName = accessN.GetCurrencyName(accessN.CountCurrencyNames())
+                Dim euroCurrency As Obneren.DAL.CurrencyName = accessN.GetCurrencyName(accessN.GetMainCurrencyId())
 
                 Dim client As New System.Net.WebClient()
                 Dim response As String = String.Empty

@@ -46,7 +46,7 @@ Public Class frmRouteEdit
 
                 Dim trc As New CurrencyNameRepository(cn)
 
-                CreditTypeComboBox.Items.Add(trc.GetCurrencyName(trc.CountCurrencyNames()).Name)
+                CreditTypeComboBox.Items.Add(trc.GetCurrencyName(trc.GetMainCurrencyId()).Name)
 
                 trc = Nothing
 

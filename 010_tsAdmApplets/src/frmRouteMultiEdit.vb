@@ -52,7 +52,7 @@ Public Class frmRouteMultiEdit
                 End With
 
                 With New CurrencyNameRepository(cn)
-                    Me.cmbCreditType.Items.Add(.GetCurrencyName(.CountCurrencyNames()).Name)
+                    Me.cmbCreditType.Items.Add(.GetCurrencyName(.GetMainCurrencyId()).Name)
                 End With
 
                 With New RouteRepository(cn)
