@@ -49,13 +49,8 @@ Public Class MailerConfiguration
     Public Shared Function FromFile(ByVal Name As String) As MailerConfiguration
         Dim FileName As String = Path.Combine(AppPaths.GetDataFolder(), Name + ".xml")
         Dim x As New XmlSerializer(GetType(MailerConfiguration))
-        Dim filestream As New FileStream(FileName, FileMode.Open, FileAccess.Read)
-        Dim RetVal As MailerConfiguration
-        Try
-            RetVal = CType(x.Deserialize(filestream), MailerConfiguration)
-        Finally
-            filestream.Dispose()
-        End Try
-        Return RetVal
+        Using filestream As New FileStream(FileName, FileMode.Open, FileAccess.Read)
+            Return CType(x.Deserialize(filestream), MailerConfiguration)
+        End Using
     End Function
 End Class

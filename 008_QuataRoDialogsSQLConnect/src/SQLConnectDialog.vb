@@ -249,9 +249,7 @@ Public Class SQLConnectDialog
                               cmbSQLServer.DroppedDown = True
                           Else
                               cmbSQLServer.Items.Clear()
-                              If errorMessage IsNot Nothing Then
-                                  MessageBox.Show(errorMessage, My.Resources.SQLConnect.ErrorCaption)
-                              End If
+                              MessageBox.Show(errorMessage, My.Resources.SQLConnect.ErrorCaption)
                           End If
                       End Sub)
             SetControlsEnabled(True)
@@ -346,9 +344,7 @@ Public Class SQLConnectDialog
                               cmbDatabaseName.Items.AddRange(list.ToArray)
                           ElseIf list Is Nothing Then
                               cmbDatabaseName.Items.Clear()
-                              If errorMessage IsNot Nothing Then
-                                  MessageBox.Show(String.Format(My.Resources.SQLConnect.CannotConnectTo, ConnectionInfo.DataSource, errorMessage), My.Resources.SQLConnect.ErrorCaption)
-                              End If
+                              MessageBox.Show(String.Format(My.Resources.SQLConnect.CannotConnectTo, ConnectionInfo.DataSource, errorMessage), My.Resources.SQLConnect.ErrorCaption)
                           End If
                       End Sub)
             SetControlsEnabled(True)

@@ -62,13 +62,9 @@ Friend NotInheritable Class ListViewExporter
                 fpath.Delete()
             End If
             Using myFile As New IO.FileStream(sFilePath, IO.FileMode.CreateNew, IO.FileAccess.Write)
-
                 Using writer As New IO.StreamWriter(myFile)
                     writer.Write(sContents)
-                    writer.Flush()
-                    writer.Close()
                 End Using
-                myFile.Close()
             End Using
             Return "Файл сохранен в " & sFilePath
         Catch ex As Exception

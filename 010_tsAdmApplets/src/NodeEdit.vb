@@ -452,7 +452,7 @@ Partial Public Class NodeEdit
                 Try
                     oConn.Open()
                     Dim oPBXs As New PbxRepository(oConn)
-                    ' The tree entry is removed only while the PBX still exists; database errors
+                    ' The tree entry is removed only when the PBX was deleted; database errors
                     ' are shown in a message box.
                     If oPBXs.DeletePbx(iID) Then
                         mSettings.RemoveTreeSubitem("pbxedt:" & iID)

@@ -119,7 +119,6 @@ Friend NotInheritable Class NodeRepository
         Dim cmd As SqlClient.SqlCommand = MSSQL.NewCommand(_connection, "tsp_NodeAdd", True)
         With cmd
             .Parameters("@name").Value = name
-            .Parameters("@Name").Value = name
             .Parameters("@description").Value = description
             .ExecuteNonQuery()
 
