@@ -83,9 +83,11 @@ Module modMain
 
                 End If
             End If
-            ' An exception anywhere leaves the result at 0, even if an event was already raised.
             SendCallToServer = res
         Catch
+            ' Passed on, so the caller records the error and does not count the call, even if an
+            ' event was already raised.
+            Throw
         End Try
     End Function
 

@@ -103,6 +103,21 @@ Public Class DneprTests
         Assert.Equal({2, 1}, events.CallsReported)
     End Sub
 
+    ''' <summary>A call the database does not take (its connection is gone) is not counted, and its error is kept.</summary>
+    <Fact>
+    Public Sub ACallTheDatabaseRefusesIsNotCountedAndItsErrorIsKept()
+        Dim events As New Recorder, pbxId As Integer
+        Dim pbx = Host(events, pbxId)
+        Dim cn As New ADODB.Connection
+        cn.Open("Provider=SQLOLEDB;Data Source=" & Server & ";Initial Catalog=Obneren" & Login)
+        pbx.SetActiveDatabase(cn)
+        cn.Close()
+        pbx.ParseData(File.ReadAllLines(Path.Combine(RepoRoot, "001_garvoRio", "example", "sample.dnp"))(1) & vbLf)
+
+        Assert.Equal({0}, events.CallsReported)
+        Assert.False(String.IsNullOrEmpty(pbx.LastErrorDescription))
+    End Sub
+
     <Fact>
     Public Sub ShowSetupOpensTheSetupDialog()
         Dim shown As String = Nothing
