@@ -61,7 +61,8 @@ Public Class frmChooseBackupFiles
         cmdMoveDown.Enabled = bEnable
         cmdOK.Enabled = lstBackupFiles.Items.Count > 0
 
-        cmdChooseDirectory_Click(cmbDatabaseLocation, New EventArgs())
+        ' A folder the user chose (index 2) stays; only the other choices follow the list.
+        If cmbDatabaseLocation.SelectedIndex <> 2 Then cmdChooseDirectory_Click(cmbDatabaseLocation, New EventArgs())
     End Sub
     Public Sub SetProcessingMode(ByVal IsProcessing As Boolean)
         picProgress.Visible = IsProcessing
