@@ -78,13 +78,13 @@ internal sealed class FileTailer
             return;
         }
         this.running = true;
+        stream = new FileStream(handle, FileAccess.ReadWrite, 4096, true);
         readThread = new Thread(new ThreadStart(this.ReadLoop));
         readThread.Start();
     }
 
     public void ReadLoop()
     {
-        stream = new FileStream(handle, FileAccess.ReadWrite, 4096, true);
         byte[] readBuffer = new byte[4096];
         ASCIIEncoding encoding = new ASCIIEncoding();
         while (true)
@@ -117,7 +117,7 @@ internal sealed class FileTailer
     {
         ASCIIEncoding encoding = new ASCIIEncoding();
         byte[] buffer = encoding.GetBytes(message);
-        // The stream exists only after ReadLoop has started on the read thread.
+        // The stream exists only after a Start that opened the device.
         stream.Write(buffer, 0, buffer.Length);
         stream.Flush();
     }
