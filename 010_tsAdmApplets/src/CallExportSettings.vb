@@ -40,8 +40,9 @@ Imports System.Xml.Serialization
         L_SERIALIZER = New XmlSerializer(GetType(CallExportSettings))
         L_STREAM = New MemoryStream(System.Text.Encoding.UTF8.GetBytes(ConfigurationText))
 
-        ' Malformed text throws here instead of falling back to defaults as FromFile does.
-        Dim L_ACN As CallExportSettings = L_SERIALIZER.Deserialize(L_STREAM)
+        ' Malformed text throws here instead of falling back to defaults as FromFile does. The
+        ' XmlTextReader keeps whitespace-only text, such as the default LineDelimiter.
+        Dim L_ACN As CallExportSettings = L_SERIALIZER.Deserialize(New System.Xml.XmlTextReader(L_STREAM))
         L_STREAM.Dispose()
         Return L_ACN
     End Function
@@ -72,7 +73,7 @@ Imports System.Xml.Serialization
                 Dim L_ACN_SERIALIZER As XmlSerializer
                 L_ACN_SERIALIZER = New XmlSerializer(GetType(CallExportSettings))
                 L_READ_SERIALIZER = L_ACN_SERIALIZER
-                L_ACN = L_READ_SERIALIZER.Deserialize(L_STREAM)
+                L_ACN = L_READ_SERIALIZER.Deserialize(New System.Xml.XmlTextReader(L_STREAM))
             Catch
                 ' Unreadable content yields default settings rather than an error.
                 L_ACN = New CallExportSettings

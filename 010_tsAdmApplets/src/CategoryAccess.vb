@@ -81,7 +81,7 @@ Friend NotInheritable Class CategoryAccess
         Dim cmd As SqlCommand = MSSQL.NewCommand(_connection, StringResolver.DecodeString(1237699129), True)
         With cmd
             .Parameters(StringResolver.DecodeString(1237655694)).Value = name
-            .Parameters(StringResolver.DecodeString(1237655674)).Value = name
+            .Parameters(StringResolver.DecodeString(1237655674)).Value = description
             .ExecuteNonQuery()
             Return CInt(.Parameters(0).Value)
         End With

@@ -472,15 +472,15 @@ Public Class DatabaseInfo
 
 #Region "Context menu handlers"
     Private Sub BackupClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextBackup.Click
-        ContextMove()
-    End Sub
-
-    Private Sub RestoreClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextRestore.Click
         ContextBackup()
     End Sub
 
-    Private Sub MoveClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextMove.Click
+    Private Sub RestoreClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextRestore.Click
         ContextRestore()
+    End Sub
+
+    Private Sub MoveClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextMove.Click
+        ContextMove()
     End Sub
 
     Private Sub RefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextRefresh.Click

@@ -480,7 +480,7 @@ Public Class NotificationsEdit
         mAddressBook.SenderName = txtFromName.Text
         mAddressBook.ToAddress = txtTo.Text
         mAddressBook.Subject = txtSubject.Text
-        mAddressBook.MessageTemplate = txtMessage.Text
+        mAddressBook.MessageTemplate = txtMessage.Text.Replace(vbNewLine, gcMessageTemplate)
 
 
         mAddressBook.ToFile("mailer")

@@ -498,13 +498,13 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
     End Sub
 
     Private Sub ctrl_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        Dim utf As Encoding = Encoding.Unicode
+        Dim utf As Encoding = Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage)
         Dim charValue As Char() = New Char(0) {}
 
         charValue(0) = e.KeyChar
-        ' Encoding.Unicode is UTF-16 little-endian, so byte 0 is the low byte of the character.
-        ' 'A' (U+0041) gives bytes 41 00 and stays 'A'. U+0416 gives 16 04 and becomes Chr(&H16).
-        ' Only characters up to U+00FF pass through unchanged.
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
         Dim newValue As Char = Chr(utf.GetBytes(charValue)(0))
         If e.KeyChar <> newValue Then
             e.KeyChar = newValue

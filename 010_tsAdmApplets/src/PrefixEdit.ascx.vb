@@ -452,7 +452,7 @@ Partial Public Class PrefixEdit
                         Dim objManager As New PrefixAccess(objConnection)
                         ' An unchecked length box sends -1. Val reads the leading number, so "12a"
                         ' gives 12 and "" gives 0. If no provider is selected, the DirectCast
-                        ' result is Nothing, its .ID throws, and the empty Catch drops the add.
+                        ' result is Nothing, its .ID throws, and the Catch shows the error.
                         Dim intID As Integer = objManager.AddPrefix(CurrentTariff, _
                                                                     frmEdit.GetNameTextBox.Text, _
                                                                     frmEdit.GetCodeTextBox.Text, _

@@ -307,12 +307,12 @@ Public Class ProviderEdit
     End Sub
 
     Private Sub TextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles NameTextBox.KeyPress, DescriptionTextBox.KeyPress
-        Dim enc As System.Text.Encoding = System.Text.Encoding.Unicode
+        Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage)
         Dim chars(0) As Char
         chars(0) = e.KeyChar
-        ' UTF-16 is little-endian here, so only the low byte of the typed character survives and
-        ' is passed to Chr. Characters up to U+007F come back unchanged, but U+0141 becomes "A"
-        ' (low byte 0x41).
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0141 under a Polish culture, comes back unchanged. Any other
+        ' character becomes "?".
         Dim newChar As Char = Chr(enc.GetBytes(chars)(0))
         If e.KeyChar <> newChar Then
             e.KeyChar = newChar

@@ -199,7 +199,7 @@ Public Class ProvidersEdit
             Case "AM_FIND" : btImportISX_Click()
             Case "AM_RENAME" : btRename_Click()
             Case "IMPORT" : btImport_Click(Nothing, EventArgs.Empty)
-            Case "Providers" : mnuTreeImportOnline_Click(Nothing, EventArgs.Empty)
+            Case "PROVIDERS" : mnuTreeImportOnline_Click(Nothing, EventArgs.Empty)
             Case "EXPORT" : mnuExport_Click(Nothing, EventArgs.Empty)
             Case StringResolver.DecodeString(1237676743) : btAddCopy_Click()
             Case Else : Return False

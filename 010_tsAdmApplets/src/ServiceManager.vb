@@ -221,10 +221,11 @@ Friend Module ServiceManager
 
     Public Function GetServiceImagePath(ByVal ServiceName As String) As String
         Try
-            ' Returns the key's Description value. A missing key throws on GetValue and yields
+            ' Returns the key's ObjectName value, the account the service runs as, which the caller
+            ' shows and compares with LocalSystem. A missing key throws on GetValue and yields
             ' String.Empty.
-            Using objRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", ServiceName), True)
-                Return objRegKey.GetValue("Description")
+            Using objRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", ServiceName), False)
+                Return objRegKey.GetValue("ObjectName")
             End Using
         Catch
             Return String.Empty

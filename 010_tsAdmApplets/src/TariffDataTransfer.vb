@@ -189,7 +189,8 @@ Friend NotInheritable Class TariffDataTransfer
         ImportThread.Name = StringResolver.DecodeString(1237656515)
         Dim Progress As New frmProgress()
         data.ProgressForm = Progress
-        ImportThread.Start(data)
+        ' The worker starts once the form is shown, so its window exists for every Invoke.
+        AddHandler Progress.Shown, Sub() ImportThread.Start(data)
         Progress.ShowDialog()
     End Sub
 

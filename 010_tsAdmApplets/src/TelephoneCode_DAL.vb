@@ -148,9 +148,11 @@ Friend NotInheritable Class TelephoneCodeRepository
             .Parameters(StringResolver.DecodeString(1237655674)).Value = description
             .Parameters(StringResolver.DecodeString(1237699800)).Value = categoryId
             If zoneId.HasValue Then
-                ' With no zoneId, the zone parameter keeps whatever the previous insert on this
-                ' repository set.
                 .Parameters(StringResolver.DecodeString(1237699790)).Value = zoneId
+            Else
+                ' The command is kept between inserts, so a code without a zone clears the zone
+                ' an earlier insert set.
+                .Parameters(StringResolver.DecodeString(1237699790)).Value = DBNull.Value
             End If
             .Parameters(StringResolver.DecodeString(1237703145)).Value = callType
             .ExecuteNonQuery()

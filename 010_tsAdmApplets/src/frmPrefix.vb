@@ -3,8 +3,8 @@ Public Class frmPrefix
     Public ConnectionString As String
     Private Sub frmPrefix_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim bc As Prefix = DataItem.DataSource
-        ' Any failure below, including CInt on non-numeric text, is swallowed and skips the
-        ' remaining steps.
+        ' Any failure below, including CInt on non-numeric text, is shown and skips the remaining
+        ' steps.
         Try
             Using con As New SqlClient.SqlConnection(ConnectionString)
                 con.Open()
@@ -42,8 +42,8 @@ Public Class frmPrefix
                 Me.dtaTo.Value = Date.Now
                 Me.dtaTo.Checked = False
             End If
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

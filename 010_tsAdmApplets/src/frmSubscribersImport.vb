@@ -553,7 +553,7 @@ Public Class frmSubscribersImport
 
                             PlaneProcedures.InsertPlane(conObneren, iID, New Date(2000, 1, 1), CDec(diRecord.Value), StringResolver.DecodeString(1237666240), String.Empty, 0)
 
-                        ElseIf diRecord.Key = StringResolver.DecodeString(1237666226) OrElse diRecord.Key = StringResolver.DecodeString(1237666208) OrElse diRecord.Value = StringResolver.DecodeString(1237666194) Then
+                        ElseIf diRecord.Key = StringResolver.DecodeString(1237666226) OrElse diRecord.Key = StringResolver.DecodeString(1237666208) OrElse diRecord.Key = StringResolver.DecodeString(1237666194) Then
 
                             If diRecord.Value.Length > 0 Then
 

@@ -195,7 +195,7 @@ Partial Class frmTarifEdit
         'txtDigitsAfterDescimal
         '
         resources.ApplyResources(Me.txtDigitsAfterDescimal, "txtDigitsAfterDescimal")
-        Me.txtDigitsAfterDescimal.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "RoundTo", True))
+        Me.txtDigitsAfterDescimal.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "RoundCostTo", True))
         Me.txtDigitsAfterDescimal.Name = "txtDigitsAfterDescimal"
         '
         'TarifSettingsItem
@@ -210,7 +210,7 @@ Partial Class frmTarifEdit
         'chkRoundCostDown
         '
         resources.ApplyResources(Me.chkRoundCostDown, "chkRoundCostDown")
-        Me.chkRoundCostDown.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "RoundDown", True))
+        Me.chkRoundCostDown.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "RoundCostDown", True))
         Me.chkRoundCostDown.Name = "chkRoundCostDown"
         Me.chkRoundCostDown.UseVisualStyleBackColor = True
         '
@@ -224,7 +224,7 @@ Partial Class frmTarifEdit
         'chkRoundDurationDown
         '
         resources.ApplyResources(Me.chkRoundDurationDown, "chkRoundDurationDown")
-        Me.chkRoundDurationDown.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "RoundDown", True))
+        Me.chkRoundDurationDown.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "RoundDurationDown", True))
         Me.chkRoundDurationDown.Name = "chkRoundDurationDown"
         Me.chkRoundDurationDown.UseVisualStyleBackColor = True
         '
@@ -490,13 +490,13 @@ Partial Class frmTarifEdit
         'txtConnectionCostBound
         '
         resources.ApplyResources(Me.txtConnectionCostBound, "txtConnectionCostBound")
-        Me.txtConnectionCostBound.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "RoundTo", True))
+        Me.txtConnectionCostBound.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "ConnectionCostBoundAbs", True))
         Me.txtConnectionCostBound.Name = "txtConnectionCostBound"
         '
         'cmbConnectionCostBoundMode
         '
         resources.ApplyResources(Me.cmbConnectionCostBoundMode, "cmbConnectionCostBoundMode")
-        Me.cmbConnectionCostBoundMode.DataBindings.Add(New System.Windows.Forms.Binding("SelectedIndex", Me.TarifSettingsItem, "RoundTo", True))
+        Me.cmbConnectionCostBoundMode.DataBindings.Add(New System.Windows.Forms.Binding("SelectedIndex", Me.TarifSettingsItem, "ConnectionCostBoundIdx", True))
         Me.cmbConnectionCostBoundMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbConnectionCostBoundMode.FormattingEnabled = True
         Me.cmbConnectionCostBoundMode.Items.AddRange(New Object() {resources.GetString("cmbConnectionCostBoundMode.Items"), resources.GetString("cmbConnectionCostBoundMode.Items1")})
@@ -527,7 +527,7 @@ Partial Class frmTarifEdit
         'txtSubstractSeconds
         '
         resources.ApplyResources(Me.txtSubstractSeconds, "txtSubstractSeconds")
-        Me.txtSubstractSeconds.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "RoundTo", True))
+        Me.txtSubstractSeconds.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "SubstractSeconds", True))
         Me.txtSubstractSeconds.Name = "txtSubstractSeconds"
         '
         'Label5
@@ -538,7 +538,7 @@ Partial Class frmTarifEdit
         'txtFreeSeconds
         '
         resources.ApplyResources(Me.txtFreeSeconds, "txtFreeSeconds")
-        Me.txtFreeSeconds.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "RoundTo", True))
+        Me.txtFreeSeconds.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "FreeSeconds", True))
         Me.txtFreeSeconds.Name = "txtFreeSeconds"
         '
         'FrameBar2
@@ -568,7 +568,7 @@ Partial Class frmTarifEdit
         'chkSeparateDNs
         '
         resources.ApplyResources(Me.chkSeparateDNs, "chkSeparateDNs")
-        Me.chkSeparateDNs.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "RoundDown", True))
+        Me.chkSeparateDNs.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "AccountsDNs", True))
         Me.chkSeparateDNs.Name = "chkSeparateDNs"
         Me.chkSeparateDNs.UseVisualStyleBackColor = True
         '
@@ -588,7 +588,7 @@ Partial Class frmTarifEdit
         resources.ApplyResources(Me.chkAccounting, "chkAccounting")
         Me.chkAccounting.Checked = True
         Me.chkAccounting.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.chkAccounting.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "RoundDown", True))
+        Me.chkAccounting.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.TarifSettingsItem, "UseAccounts", True))
         Me.chkAccounting.Name = "chkAccounting"
         Me.chkAccounting.UseVisualStyleBackColor = True
         '

@@ -31,10 +31,11 @@ Public Class frmTarifSettingEdit
 
     Private Sub CheckControls(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRate.TextChanged, txtTo.TextChanged, txtFrom.TextChanged
         Try
-            ' CInt rounds, so "23.4" passes. Text it cannot convert throws, and the empty Catch
-            ' leaves OK as it was.
+            ' CInt rounds, so "23.4" passes. Text it cannot convert throws, and the Catch turns OK
+            ' off.
             cmdOK.Enabled = (txtRate.Text.Length > 0 AndAlso IsNumeric(txtRate.Text) AndAlso CInt(txtFrom.Text) < 24 AndAlso CInt(txtTo.Text) < 24)
         Catch
+            cmdOK.Enabled = False
         End Try
     End Sub
 

@@ -119,4 +119,21 @@ Public Class EquipmentTests
         End Using
     End Sub
 
+    ''' <summary>A letter of the user's code page typed into the provider page's name box stays that letter.</summary>
+    <Fact>
+    Public Sub ProviderEdit_NameBoxKeepsALetterOfTheUsersCodePage()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
+        Try
+            Using page As New tsAdmApplets.ProviderEdit
+                Dim typed As New KeyPressEventArgs(ChrW(&H416))
+                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(page.Controls.Find("txtName", True).Single(), {typed})
+                Assert.Equal(ChrW(&H416), typed.KeyChar)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
 End Class

@@ -46,6 +46,7 @@ Public Class MaintenanceTests
             Call New tsAdmApplets.CallExportSettings With {.RPCUDPPort = 40400}.ToFile("ExportScripts")
             Host.PressButton("BConnect")
             Assert.Equal("40400", Box(applet, "txtPort").Text)
+            Assert.Equal(vbCrLf, tsAdmApplets.CallExportSettings.FromFile("ExportScripts").LineDelimiter)
         Finally
             If saved Is Nothing Then File.Delete(settingsFile) Else File.WriteAllText(settingsFile, saved)
         End Try
