@@ -376,9 +376,10 @@ Public Class CallExportEdit
                                        ByVal e As KeyPressEventArgs)
         Dim ch(0) As Char
         ch(0) = e.KeyChar
-        ' Encoding.Unicode is UTF-16 little-endian, so byte 0 is the low byte of the character
-        ' code. 'é' (U+00E9) stays 0xE9, but U+0416 becomes Chr(&H16), so the high byte is lost.
-        Dim by As Char = Chr(CInt(Encoding.Unicode.GetBytes(ch)(0)))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim by As Char = Chr(CInt(Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(ch)(0)))
         Select Case e.KeyChar
             Case by
             Case Else

@@ -33,9 +33,10 @@ Public Class CommonHandlers
     Public Shared Sub FixEncodingKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
         Dim UnicodeBytes(0) As Char
         UnicodeBytes(0) = e.KeyChar
-        ' This keeps only the low byte of the UTF-16 code. For example, U+0161 has low byte 0x61,
-        ' so it becomes "a".
-        Dim AsciiChar As Char = Chr(System.Text.Encoding.Unicode.GetBytes(UnicodeBytes)(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim AsciiChar As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(UnicodeBytes)(0))
         If e.KeyChar <> AsciiChar Then
             e.KeyChar = AsciiChar
         End If

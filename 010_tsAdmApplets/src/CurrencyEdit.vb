@@ -608,13 +608,13 @@ Public Class CurrencyEdit
     End Sub
 
     ''' <summary>
-    ''' Each typed character is replaced by the character built from the low byte of its UTF-16
-    ''' code. For example, 'Ł' (U+0141) becomes 'A' (0x41). Characters up to U+007F pass through
-    ''' unchanged.
+    ''' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+    ''' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+    ''' character becomes "?".
     ''' </summary>
     Private Sub Keys_Pressed(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        If (e.KeyChar <> Chr(Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))) Then
-            e.KeyChar = Chr(Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        If (e.KeyChar <> Chr(Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))) Then
+            e.KeyChar = Chr(Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         End If
 
     End Sub

@@ -570,10 +570,10 @@ Partial Public Class DatabaseBackup
 
     Private Sub lstBackups_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles lstBackups.KeyPress
         Dim [cChar]() As Char = New Char() {e.KeyChar}
-        ' Encoding.Unicode yields UTF-16 little-endian bytes, so byte 0 is the low byte and every
-        ' character above U+00FF is replaced by the character for its low byte; for example U+0141
-        ' gives &H41 and becomes "A". Characters up to U+00FF pass through unchanged.
-        Dim cKeyChar As Char = Chr(Encoding.Unicode.GetBytes([cChar])(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim cKeyChar As Char = Chr(Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes([cChar])(0))
 
         If e.KeyChar <> cKeyChar Then e.KeyChar = cKeyChar
     End Sub
@@ -589,7 +589,7 @@ Partial Public Class DatabaseBackup
                 Me.txtCellEdit.Hide()
             Case Else
                 Dim [cChar]() As Char = New Char() {e.KeyChar}
-                Dim cKeyChar As Char = Chr(Encoding.Unicode.GetBytes([cChar])(0))
+                Dim cKeyChar As Char = Chr(Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes([cChar])(0))
 
                 If e.KeyChar <> cKeyChar Then e.KeyChar = cKeyChar
         End Select

@@ -479,10 +479,10 @@ Partial Public Class DayTypesEdit
     End Sub
 
     Private Sub DayTypes_keyPressEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        ' Replaces the typed character with Chr of the low byte of its UTF-16 code. Characters up
-        ' to U+007F have a low byte equal to their code, so they pass unchanged. Any other
-        ' character is replaced.
-        Dim CorrectKey As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim CorrectKey As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> CorrectKey Then e.KeyChar = CorrectKey
     End Sub
 

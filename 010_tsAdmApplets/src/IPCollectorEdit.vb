@@ -288,10 +288,10 @@ Partial Public Class IPCollectorEdit
     End Sub
     Private Sub NumericAscii_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtLogsFolder.KeyPress
         Dim chars As [Char]() = {e.KeyChar}
-        ' UTF-16 is little-endian, so byte 0 is the low byte of the character code. ASCII
-        ' characters pass unchanged. Any other character is replaced by Chr of its low byte, e.g.
-        ' U+0416 becomes Chr(&H16).
-        Dim result As [Char] = Chr(System.Text.Encoding.Unicode.GetBytes(chars)(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim result As [Char] = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(chars)(0))
         If e.KeyChar <> result Then
             ' then replacement was necesary, so replace in form
             e.KeyChar = result

@@ -577,9 +577,10 @@ Imports BrightIdeasSoftware
     End Sub
 
     Private Sub NoBeeps(sender As Object, e As KeyPressEventArgs)
-        ' Keeps only the low byte of the UTF-16 code unit, so U+0141 becomes U+0041 ("A").
-        ' Characters up to U+00FF pass through unchanged.
-        Dim c As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim c As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> c Then
             e.KeyChar = c
         End If

@@ -570,9 +570,10 @@ Partial Public Class NodeEdit
     End Sub
 
     Private Sub ControlKeyPress(sender As Object, e As KeyPressEventArgs)
-        ' The character is replaced by Chr of the low byte of its UTF-16 code, e.g. U+0441 becomes
-        ' &H41, "A"; characters up to U+00FF keep the same code.
-        Dim ch As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim ch As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> ch Then
             e.KeyChar = ch
         End If
@@ -615,7 +616,7 @@ Partial Public Class NodeEdit
     End Sub
 
     Private Sub TextNameBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles NameTextBox.KeyPress
-        Dim ch As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        Dim ch As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> ch Then
             e.KeyChar = ch
         End If

@@ -563,9 +563,10 @@ Partial Public Class NodesEdit
 
     Private Sub TextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim c As Char
-        ' Replaces each typed character with the character whose code is the low byte of its
-        ' UTF-16 form. ASCII passes through unchanged; for example U+0416 becomes Chr(&H16).
-        c = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        c = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> c Then e.KeyChar = c
     End Sub
 

@@ -574,12 +574,12 @@ Public Class NotificationsEdit
                                                                                                          txtSubject.KeyPress, _
                                                                                                          txtMessage.KeyPress, txtPassword.KeyPress
         Dim Chars() As Char
-        Dim Enc As System.Text.Encoding = System.Text.Encoding.Unicode
+        Dim Enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage)
         Chars = New Char(0) {}
         Chars(0) = e.KeyChar
-        ' Only the low byte of the UTF-16 code is kept, so every character above U+00FF is
-        ' replaced. For example, 'A' (U+0041) stays 0x41, while U+0416 becomes Chr(&H16). The
-        ' password box is included, so the same applies to passwords.
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?". The password box is included, so the same applies to passwords.
         Dim ValidChar As Char = Chr(Enc.GetBytes(Chars)(0))
 
         If e.KeyChar <> ValidChar Then e.KeyChar = ValidChar

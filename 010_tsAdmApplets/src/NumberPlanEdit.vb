@@ -531,10 +531,10 @@ Public Class NumberPlanEdit
     End Sub
 
     Private Sub DateInput_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        ' Takes the low byte of the character's UTF-16 code and maps it back through Chr, so
-        ' characters above U+00FF are replaced. For example, U+0141 gives byte 0x41 and becomes
-        ' "A", while plain ASCII passes through unchanged.
-        Dim CharKey As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim CharKey As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
 
         If e.KeyChar <> CharKey Then
             e.KeyChar = CharKey

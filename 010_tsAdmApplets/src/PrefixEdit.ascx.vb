@@ -558,7 +558,8 @@ Partial Public Class PrefixEdit
                 End Using
 
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -645,10 +646,10 @@ Partial Public Class PrefixEdit
 #Region " EditBox_KeyPress "
 
     Private Sub EditBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        ' Only the first byte of the UTF-16 encoding is kept, which is the low byte of the code
-        ' unit. For 'A' (U+0041) that is 0x41, so ASCII keys pass through unchanged; for U+0141 it
-        ' is also 0x41, and the key becomes Chr(&H41).
-        Dim NewChar As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim NewChar As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> NewChar Then
             e.KeyChar = NewChar
         End If

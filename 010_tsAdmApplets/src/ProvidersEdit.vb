@@ -507,7 +507,7 @@ Public Class ProvidersEdit
     End Sub
 
     Private Sub ValidateText(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        Dim setvalue As Char = Chr(System.Text.Encoding.Unicode.GetBytes({e.KeyChar})(0))
+        Dim setvalue As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes({e.KeyChar})(0))
         If e.KeyChar <> setvalue Then e.KeyChar = setvalue
     End Sub
 

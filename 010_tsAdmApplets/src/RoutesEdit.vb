@@ -534,9 +534,10 @@ Imports tsAdmApplets.Obneren.DAL
         End Select
     End Sub
     Private Sub NameKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        ' Keeps only the low byte of the key's UTF-16 code, e.g. U+0416 becomes Chr(&H16). ASCII
-        ' keys pass through unchanged.
-        Dim c As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim c As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> c Then e.KeyChar = c
     End Sub
 

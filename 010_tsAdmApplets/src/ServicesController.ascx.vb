@@ -401,9 +401,10 @@ Public Class ServicesController
         'Bloquea caracteres que no se usan en contraseñas:
         Dim a(0) As Char
         a(0) = e.KeyChar
-        ' The character is replaced by the one for its first UTF-16 byte, which is its low byte.
-        ' U+0041 passes unchanged, while U+0141 becomes "A".
-        Dim convertedChar As Char = Chr(Encoding.Unicode.GetBytes(a)(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim convertedChar As Char = Chr(Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(a)(0))
         ' the user could "press" a char by some other means than typing
         If e.KeyChar <> convertedChar Then
             e.KeyChar = convertedChar

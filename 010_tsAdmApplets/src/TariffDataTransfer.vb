@@ -516,8 +516,10 @@ Friend NotInheritable Class TariffDataTransfer
 
     Private Sub ImportTelephoneCodes(ByVal plansSet As DataSet, ByVal connection As SqlConnection, ByVal customerId As Integer, ByVal dicZones As Dictionary(Of Integer, Integer), ByVal dicCategories As Dictionary(Of Integer, Integer))
         ' Maps code IDs in the file to new database IDs. It is reset on each import and seeded
-        ' with 0 -> 0, so a code whose parent column is 0 is treated as a root.
+        ' with 0 -> 0, so a code whose parent column is 0 is treated as a root. The codes
+        ' repository is made anew on this import's connection.
         mTariffRule = New Dictionary(Of Integer, Integer) From {{0, 0}}
+        mTelephoneCodes = Nothing
         Dim tblCodes = plansSet.Tables(StringResolver.DecodeString(1237655387))
         ' Sorting the view on the ID column lets FindRows in ImportTelephoneCode look a row up by
         ' ID. It must be set before the loop starts.
@@ -565,7 +567,9 @@ Friend NotInheritable Class TariffDataTransfer
                 ImportTelephoneCode(connection, customerId, tmp(0).Row, tblCodes, dicZones, dicCategories)
                 ImportTelephoneCode(connection, customerId, row, tblCodes, dicZones, dicCategories)
             Else
-                Debugger.Break()
+                ' A parent that is not in the file stops the import, as a missing zone or
+                ' category does.
+                Throw New KeyNotFoundException(CStr(row(StringResolver.DecodeString(1237655805))))
             End If
         End If
     End Sub

@@ -744,11 +744,10 @@ Public Class TarifsEdit
     End Sub
 
     Private Sub lstTarifs_CellEditStartingKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        ' Takes the first byte of the UTF-16 little-endian encoding, which is the low byte of the
-        ' character code, and turns it back into a character with Chr. Any character above U+00FF
-        ' is replaced by the character for its low byte, so U+0141 becomes U+0041 'A', while 'A'
-        ' itself passes through unchanged.
-        Dim p As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim p As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> p Then
             e.KeyChar = p
         End If

@@ -581,15 +581,15 @@ Public Class TelephonesTEdit
     End Sub
 
     Private Sub mabox1_KeyPress(sender As Object, e As KeyPressEventArgs)
-        Dim oEncoding As System.Text.Encoding = System.Text.Encoding.Unicode
+        Dim oEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage)
         Dim c As Char
         Dim b() As Char
 
         ReDim b(0)
         b(0) = e.KeyChar
-        ' Keeps only the low byte of the UTF-16 code unit, so characters up to U+007F pass
-        ' unchanged and others are cut down. For example U+0141 gives bytes 41 01, so the key
-        ' becomes "A".
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
         c = Chr((oEncoding.GetBytes(b))(0))
         If e.KeyChar <> c Then
             e.KeyChar = c

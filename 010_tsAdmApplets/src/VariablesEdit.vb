@@ -473,10 +473,10 @@ Public Class VariablesEdit
     End Sub
 
     Private Sub EditorControl_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        ' Replaces each typed character with the one whose code is the low byte of its UTF-16 code
-        ' unit, so ASCII passes unchanged. For example, U+0441 has low byte &H41 and arrives as
-        ' "A".
-        Dim expected As Char = Chr(System.Text.Encoding.Unicode.GetBytes(New Char() {e.KeyChar})(0))
+        ' The culture's ANSI code page is the one Chr reads the byte back with, so a character of
+        ' that page, such as U+0416 under a Russian culture, passes through unchanged. Any other
+        ' character becomes "?".
+        Dim expected As Char = Chr(System.Text.Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage).GetBytes(New Char() {e.KeyChar})(0))
         If e.KeyChar <> expected Then
             e.KeyChar = expected
         End If

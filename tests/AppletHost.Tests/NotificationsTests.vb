@@ -81,4 +81,18 @@ Public Class NotificationsTests
         Assert.NotNull(Received(Subject))
     End Sub
 
+    <Fact>
+    Public Sub PasswordBoxKeepsALetterOfTheUsersCodePage()
+        Dim Applet As Object = Host.LoadApplet(GetType(tsAdmApplets.NotificationsEdit))
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
+        Try
+            Dim Typed As New KeyPressEventArgs(ChrW(&H416))
+            GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box(Applet, "txtPassword"), {Typed})
+            Assert.Equal(ChrW(&H416), Typed.KeyChar)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+    End Sub
+
 End Class
