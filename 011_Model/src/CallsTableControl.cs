@@ -253,7 +253,9 @@ public sealed class CallsTableControl : UserControl
 	private void FilterBySample_Click(object sender, System.EventArgs e)
 	{
 		// Only the column of the first selected cell is used, and only the first collected value
-		// goes into the filter, so selecting several cells still filters on one value.
+		// goes into the filter, so selecting several cells still filters on one value. With no
+		// cell selected there is nothing to filter on.
+		if (CallsGrid.SelectedCells.Count == 0) return;
 		System.Int32 selectedCellCol = CallsGrid.SelectedCells[0].ColumnIndex;
 		System.String colName = CallsGrid.Columns[selectedCellCol].Name;
 		

@@ -856,13 +856,14 @@ public sealed class ResultsForm : Form
 			string scanDialnumber = "";
 			// The first five characters of the dialed number are dropped before matching. Numbers
 			// longer than 10 characters match by suffix only: "12345678901" gives "%678901".
-			// Shorter numbers match the remaining digits anywhere in the slave number.
+			// Shorter numbers match the remaining digits anywhere in the slave number; one of five
+			// characters or fewer leaves none, so it matches every slave number.
 			if (origScanDialnumber.Length > 10) {
 				// Each apostrophe is doubled so that it cannot end the quoted literal in the row
 				// filter.
 				scanDialnumber = "%" + origScanDialnumber.Substring(5).Replace("'","''");
 			} else {
-				scanDialnumber = "%" + origScanDialnumber.Substring(5).Replace("'","''") + "%";
+				scanDialnumber = "%" + origScanDialnumber.Substring(Math.Min(5, origScanDialnumber.Length)).Replace("'","''") + "%";
 			}
 			
 			

@@ -300,6 +300,16 @@ public class ResultsTests
             Assert.Equal(new DateTime(2026, 12, 1, 15, 2, 0), table.Rows[1]["SlaveDate"]);
             Assert.Equal(new TimeSpan(0, -2, 0), table.Rows[1]["DateDelta"]);
             Assert.Equal((int)CompareTable.MarkState.Marked, table.Rows[1]["SERVICE"]);
+            // A dial number of five characters or fewer leaves nothing to match on: every call in the time window is offered.
+            table.Rows[1]["MasterDialnumber"] = "999";
+            script = new DialogScript().On<CallMatchDialog>(d =>
+            {
+                Assert.Equal(1, d.callsTable.GetDataView().Count);
+                d.DialogResult = DialogResult.Cancel;
+            });
+            script.Start();
+            Get<ToolStripMenuItem>(results, "tsmFindMatched").PerformClick();
+            Assert.Null(script.Error);
             // Mark as found on the first row.
             grid.Selection.Focus(new SourceGrid.Position(1, 1), true);
             Get<ToolStripMenuItem>(results, "tsMenuMarkAsFound").PerformClick();

@@ -99,6 +99,10 @@ public class FileTests
             Assert.False(errorShown);
             Assert.Equal(2, grid.GetDataView().Count);
             Assert.Equal("4957654321", grid.GetDataView()[0]["Number"]);
+            // Filter by sample with no cell selected has nothing to filter on and leaves the filter as it is.
+            grid.CallsGrid.ClearSelection();
+            Get<ToolStripMenuItem>(grid, "mnuFilterBySample").PerformClick();
+            Assert.Equal(2, grid.GetDataView().Count);
         }
     }
 
