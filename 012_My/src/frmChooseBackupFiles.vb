@@ -279,6 +279,8 @@ Public Class frmChooseBackupFiles
                     _command.ExecuteNonQuery()
                 Catch ex As Exception
                 End Try
+                ' The drop is for this file alone; the later files of the chain restore onto it.
+                SetDropExisting(False)
             End If
             _command.CommandTimeout = 0
             _command.CommandText = String.Format(StringResolver.DecodeString(348961350), _
@@ -302,7 +304,7 @@ Public Class frmChooseBackupFiles
                 End Using
             Catch ex As Exception
                 _ownerForm.Invoke(New UiCallback(Sub()
-                                                     If CType(ex, SqlException).Number = 3101 Then
+                                                     If TypeOf ex Is SqlException AndAlso CType(ex, SqlException).Number = 3101 Then
                                                          If MessageBox.Show(ResourceStrings.GetLocalizedText2(), Application.ProductName, MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.OK Then
                                                              Me.SetDropExisting(True)
                                                              Me.RestoreNextFile()
