@@ -33,7 +33,7 @@ internal sealed class IpcListener
                 if (data != null)
                 {
                     if (data != string.Empty)
-                        this.channelHandler(data, null);
+                        this.channelHandler?.Invoke(data, null);
                 }
             }
         }
