@@ -83,6 +83,7 @@ namespace BrightIdeasSoftware
         public void EndInit() { }
 
         // ---- model objects ---------------------------------------------------------------------------------------
+        // SetObjects and AddObjects may be called from a worker thread: they then run on the list's own thread.
         public virtual IEnumerable Objects
         {
             get => objects;
@@ -91,6 +92,7 @@ namespace BrightIdeasSoftware
 
         public virtual void SetObjects(IEnumerable collection)
         {
+            if (InvokeRequired) { Invoke((MethodInvoker)(() => SetObjects(collection))); return; }
             objects = collection == null ? new ArrayList() : new ArrayList(collection.Cast<object>().ToList());
             checkedModels.Clear();
             SortObjects();
@@ -102,6 +104,7 @@ namespace BrightIdeasSoftware
         public virtual void AddObjects(ICollection modelObjects)
         {
             if (modelObjects == null) return;
+            if (InvokeRequired) { Invoke((MethodInvoker)(() => AddObjects(modelObjects))); return; }
             objects.AddRange(modelObjects.Cast<object>().ToList());
             BuildList(true);
         }
