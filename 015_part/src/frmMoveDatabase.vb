@@ -230,7 +230,9 @@ Public Class frmMoveDatabase
                     Try
                         .ExecuteNonQuery()
                     Catch ex As SqlException
-                        ' Only this error number leads to the prompt and the log file change.
+                        ' Only this error number leads to the prompt and the log file change. Any
+                        ' other error stops the move, so the files of a database still online are
+                        ' left where they are.
                         If ex.Number = 3703 Then
                             Dim result As DialogResult
                             _owner.Invoke(Sub() result = MessageBox.Show(MessageResources.GetLocalizedText03(), Application.ProductName, MessageBoxButtons.OKCancel, MessageBoxIcon.Warning))
@@ -254,6 +256,8 @@ Public Class frmMoveDatabase
                                 ' so cancelling just restores the form.
                                 Throw New Exception(String.Empty)
                             End If
+                        Else
+                            Throw
                         End If
                     End Try
 
