@@ -346,10 +346,13 @@ Public Class DatabaseInfo
         Dim nSelectedIndex As Integer
         Dim nTopIndex As Integer
         Dim nHorizontalScroll As Integer
+        ' The list whose update has begun and not yet ended, if any.
+        Dim lstInUpdate As ListView = Nothing
         'Set-up application related cursor
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         ' Any failure from here on, including connection, query or a missing column, is swallowed
-        ' by the outer Catch. That refresh is then abandoned, and the timer still rearms.
+        ' by the outer Catch. That refresh is then abandoned, a list left in update is ended and
+        ' the window update lock released, and the timer still rearms.
         Using oConnection = New SqlClient.SqlConnection(m_ServerName)
             Try
                 oConnection.Open()
@@ -367,6 +370,7 @@ Public Class DatabaseInfo
                                                  nTopIndex = ListViewState.GetTopIndex(lstDatabase)
                                                  nHorizontalScroll = ListViewState.GetHorizontalScroll(lstDatabase)
                                                  lstDatabase.BeginUpdate()
+                                                 lstInUpdate = lstDatabase
                                                  ListViewState.LockWindowUpdate(lstDatabase.Handle)
                                              End Sub))
                     lstDatabase.ClearObjects()
@@ -412,6 +416,7 @@ Public Class DatabaseInfo
                                              nTopIndex = ListViewState.GetTopIndex(lstConnections)
                                              nHorizontalScroll = ListViewState.GetHorizontalScroll(lstConnections)
                                              lstConnections.BeginUpdate()
+                                             lstInUpdate = lstConnections
                                              ListViewState.LockWindowUpdate(lstConnections.Handle)
                                          End Sub))
                 ' The same command and database name are reused for the connections query.
@@ -450,8 +455,15 @@ Public Class DatabaseInfo
                                              ListViewState.SetHorizontalScroll(lstConnections, nHorizontalScroll)
                                              ' IntPtr.Zero releases the window update lock.
                                              ListViewState.LockWindowUpdate(IntPtr.Zero)
+                                             lstInUpdate = Nothing
                                          End Sub))
             Catch
+                If lstInUpdate IsNot Nothing Then
+                    Me.Invoke(New UiCallback(Sub()
+                                                 lstInUpdate.EndUpdate()
+                                                 ListViewState.LockWindowUpdate(IntPtr.Zero)
+                                             End Sub))
+                End If
             End Try
         End Using
     End Sub

@@ -432,11 +432,12 @@ Public Class ObserversLastCalls
                 Using cmdSelect As New SqlCommand(strSQL, cnCallsDB)
                     Using drCalls As SqlDataReader = cmdSelect.ExecuteReader
                         If _lastCallId <> 0 Then
-                            ' Add calls
+                            ' Add calls. They too arrive highest ID first, so each is inserted at
+                            ' index 0 and _lastCallId keeps the highest ID of the batch.
                             While drCalls.Read
                                 Dim ci As New CallInfo(drCalls)
-                                lstCalls.Add(ci)
-                                _lastCallId = ci.ID
+                                lstCalls.Insert(0, ci)
+                                _lastCallId = Math.Max(_lastCallId, ci.ID)
                             End While
                         Else
                             ' Insert calls

@@ -426,8 +426,8 @@ Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
                     End With
                 End Using
             End If
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

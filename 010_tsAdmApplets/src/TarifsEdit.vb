@@ -572,7 +572,8 @@ Public Class TarifsEdit
                         Next
                         az = Nothing
                         lstTarifs.RefreshObjects(lst1)
-                    Catch
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
 
                 End Using
@@ -603,7 +604,8 @@ Public Class TarifsEdit
                         Next
                         az = Nothing
                         lstTarifs.RefreshObjects(lst1)
-                    Catch
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 End Using
             End If
@@ -677,7 +679,8 @@ Public Class TarifsEdit
                     End With
                 End Using
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -22,8 +22,8 @@ Public Class frmCurrencyEdit
             accessA = Nothing
 
             Dim accessN As New CurrencyNameRepository(SqlConn)
-            ' The currency whose ID equals the number of currency names is the target of every
-            ' rate created here, so its own rate list and toolbar are locked.
+            ' The main currency is the target of every rate created here, so its own rate list and
+            ' toolbar are locked.
             If mCurrentObj.ID = accessN.GetMainCurrencyId() Then
                 lstRates.Enabled = False
                 tsMain.Enabled = False

@@ -549,9 +549,10 @@ Public Class frmSubscribersImport
 
                         ElseIf diRecord.Key = StringResolver.DecodeString(1237666269) AndAlso diRecord.Value.Length > 0 Then
 
-                            ' We call the method to save the record
+                            ' We call the method to save the record. A value that is not a number
+                            ' is skipped, as a date that does not parse is above.
 
-                            PlaneProcedures.InsertPlane(conObneren, iID, New Date(2000, 1, 1), CDec(diRecord.Value), StringResolver.DecodeString(1237666240), String.Empty, 0)
+                            If IsNumeric(diRecord.Value) Then PlaneProcedures.InsertPlane(conObneren, iID, New Date(2000, 1, 1), CDec(diRecord.Value), StringResolver.DecodeString(1237666240), String.Empty, 0)
 
                         ElseIf diRecord.Key = StringResolver.DecodeString(1237666226) OrElse diRecord.Key = StringResolver.DecodeString(1237666208) OrElse diRecord.Key = StringResolver.DecodeString(1237666194) Then
 

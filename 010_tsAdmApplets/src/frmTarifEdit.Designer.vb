@@ -445,13 +445,13 @@ Partial Class frmTarifEdit
         'txtConnectionCostAddMore
         '
         resources.ApplyResources(Me.txtConnectionCostAddMore, "txtConnectionCostAddMore")
-        Me.txtConnectionCostAddMore.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "RoundTo", True))
+        Me.txtConnectionCostAddMore.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "ConnectionCostAfterAbs", True))
         Me.txtConnectionCostAddMore.Name = "txtConnectionCostAddMore"
         '
         'cmbConnectionCostAddMoreMode
         '
         resources.ApplyResources(Me.cmbConnectionCostAddMoreMode, "cmbConnectionCostAddMoreMode")
-        Me.cmbConnectionCostAddMoreMode.DataBindings.Add(New System.Windows.Forms.Binding("SelectedIndex", Me.TarifSettingsItem, "RoundTo", True))
+        Me.cmbConnectionCostAddMoreMode.DataBindings.Add(New System.Windows.Forms.Binding("SelectedIndex", Me.TarifSettingsItem, "ConnectionCostAfterIdx", True))
         Me.cmbConnectionCostAddMoreMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbConnectionCostAddMoreMode.FormattingEnabled = True
         Me.cmbConnectionCostAddMoreMode.Items.AddRange(New Object() {resources.GetString("cmbConnectionCostAddMoreMode.Items"), resources.GetString("cmbConnectionCostAddMoreMode.Items1")})
@@ -470,13 +470,13 @@ Partial Class frmTarifEdit
         'txtConnectionCostAddLess
         '
         resources.ApplyResources(Me.txtConnectionCostAddLess, "txtConnectionCostAddLess")
-        Me.txtConnectionCostAddLess.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "RoundTo", True))
+        Me.txtConnectionCostAddLess.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TarifSettingsItem, "ConnectionCostBeforeAbs", True))
         Me.txtConnectionCostAddLess.Name = "txtConnectionCostAddLess"
         '
         'cmbConnectionCostAddLessMode
         '
         resources.ApplyResources(Me.cmbConnectionCostAddLessMode, "cmbConnectionCostAddLessMode")
-        Me.cmbConnectionCostAddLessMode.DataBindings.Add(New System.Windows.Forms.Binding("SelectedIndex", Me.TarifSettingsItem, "RoundTo", True))
+        Me.cmbConnectionCostAddLessMode.DataBindings.Add(New System.Windows.Forms.Binding("SelectedIndex", Me.TarifSettingsItem, "ConnectionCostBeforeIdx", True))
         Me.cmbConnectionCostAddLessMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbConnectionCostAddLessMode.FormattingEnabled = True
         Me.cmbConnectionCostAddLessMode.Items.AddRange(New Object() {resources.GetString("cmbConnectionCostAddLessMode.Items"), resources.GetString("cmbConnectionCostAddLessMode.Items1")})
