@@ -351,9 +351,8 @@ public sealed class CallsTableControl : UserControl
 	/// </summary>
 	public void TriggerSampleFilter(bool exclude)
 	{
-		// The exclude argument does not reach the handler, because the sender passed is this
-		// control rather than the exclude menu item, so an including filter is always built.
-		FilterBySample_Click(this, new System.EventArgs());
+		// The handler tells an excluding filter by its sender, so exclude passes the exclude menu item.
+		FilterBySample_Click(exclude ? mnuFilterExcludeSample : (object)this, new System.EventArgs());
 	}
 	#endregion
 	
@@ -385,7 +384,8 @@ public sealed class CallsTableControl : UserControl
 				}
 				else if(findForm.optStartCurrent.Checked)
 				{
-					rowPointer = CallsGrid.SelectedCells[0].RowIndex;
+					// With no cell selected there is no current row, and the search starts as From top does.
+					rowPointer = CallsGrid.SelectedCells.Count > 0 ? CallsGrid.SelectedCells[0].RowIndex : -1;
 				}
 				
 				System.String SearchCriteria = findForm.txtFindText.Text;

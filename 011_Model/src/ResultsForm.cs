@@ -654,7 +654,8 @@ public sealed class ResultsForm : Form
 						exporterHTML.Export(grdCallsCompare);
 						filestream.Close();
 					}
-				} catch (Exception) {
+				} catch (Exception ex) {
+					ErrorLogger.Report(ex);
 				}
 
 				
@@ -671,7 +672,8 @@ public sealed class ResultsForm : Form
 					// The exporter reports percents, and 101 when the file is written.
 					exporterXLS.AddProgressHandler(delegate(int percent) { statusProgressBar.Value = Math.Min(percent, 100); statusProgressBar.Visible = percent <= 100; });
 					exporterXLS.Export("", null);
-				} catch (Exception) {
+				} catch (Exception ex) {
+					ErrorLogger.Report(ex);
 				}
 
 				this.Cursor = Cursors.Default;

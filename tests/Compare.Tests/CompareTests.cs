@@ -338,6 +338,20 @@ public class ResultsTests
                 Assert.Contains(">2026-12-01T00:00:00<", sheet);
                 Assert.EndsWith("</Workbook>\n", sheet);
                 Assert.False(Get<ToolStripProgressBar>(results, "statusProgressBar").Visible);
+                // An export into a folder that does not exist shows its error: the timer counts each dialog and closes it.
+                int errorsShown = 0;
+                System.Windows.Forms.Timer watch = new System.Windows.Forms.Timer { Interval = 100 };
+                watch.Tick += delegate
+                {
+                    foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
+                        if (f != results && f.Visible) { errorsShown++; f.Close(); }
+                };
+                watch.Start();
+                string missing = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "results");
+                results.ExportFile(missing + ".html", 1);
+                results.ExportFile(missing + ".xml", 2);
+                watch.Stop();
+                Assert.Equal(2, errorsShown);
             }
         }
         finally

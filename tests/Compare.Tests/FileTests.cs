@@ -103,6 +103,11 @@ public class FileTests
             grid.CallsGrid.ClearSelection();
             Get<ToolStripMenuItem>(grid, "mnuFilterBySample").PerformClick();
             Assert.Equal(2, grid.GetDataView().Count);
+            // The sample filter triggered with exclude leaves the rows without the selected value.
+            grid.CallsGrid.Rows[0].Cells[0].Selected = true;
+            grid.TriggerSampleFilter(true);
+            Assert.Equal(1, grid.GetDataView().Count);
+            Assert.Equal("4950000001", grid.GetDataView()[0]["Number"]);
         }
     }
 
@@ -142,6 +147,13 @@ public class FileTests
                     Assert.False(notFound, hit[0]);
                     Assert.Equal(hit[1] + "," + hit[2], grid.CallsGrid.CurrentCell.RowIndex + "," + grid.CallsGrid.CurrentCell.ColumnIndex);
                 }
+                // From the current row with no cell selected, the search starts at the top.
+                grid.CallsGrid.ClearSelection();
+                find.optStartCurrent.Checked = true;
+                find.txtFindText.Text = "4951111111";
+                find.cmdFind.PerformClick();
+                Assert.False(notFound);
+                Assert.Equal(0, grid.CallsGrid.CurrentCell.RowIndex);
             }
             finally
             {
