@@ -26,6 +26,7 @@ public sealed class FlowFileWriter
     private long currentFileSize;
     private ManualResetEvent messageEvent;
     private ItemBuffer queue;
+    private SessionRecord lastBroadcast;
     private bool started;
 
     private Dictionary<TemplateEntry, FlowTemplate> templates = new Dictionary<TemplateEntry, FlowTemplate>();
@@ -285,8 +286,8 @@ public sealed class FlowFileWriter
 
         NFC_UpdateFlowFilter(rawData, addRecivedData, iPAddress, queue);
 
-        // Broadcasts every record in the queue snapshot, not only those added by this packet. This
-        // means the same record can be sent again on later packets for as long as it stays queued.
+        // Broadcasts the records of the queue snapshot that follow the last one broadcast. When that
+        // one has left the queue (the aggregator takes all records at once), every record held is new.
         if (IsEnabled())
         {
             List<SessionRecord> records = queue.Snapshot();
@@ -294,7 +295,7 @@ public sealed class FlowFileWriter
             {
                 try
                 {
-                    for (int i = 0; i < records.Count; i++)
+                    for (int i = records.LastIndexOf(lastBroadcast) + 1; i < records.Count; i++)
                     {
                         var line = string.Format(StringResolver.DecodeString(-1350747464),
                             records[i].Server,
@@ -314,6 +315,7 @@ public sealed class FlowFileWriter
                         // If the TCP server failed to start, tcpServer is null. The exception this
                         // raises is caught below and ends the loop for this packet.
                         tcpServer.Broadcast(line);
+                        lastBroadcast = records[i];
                     }
                 }
                 catch (Exception ex)
